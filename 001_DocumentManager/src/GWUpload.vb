@@ -1,0 +1,225 @@
+Imports System.ServiceModel
+Imports System.Security.Cryptography.X509Certificates
+Imports System.IO
+Imports System.ComponentModel
+
+''' <summary>
+''' Submits each job on a background worker once the form is shown. The uploaded property then lists
+''' the client IDs that were accepted.
+''' </summary>
+Public Class GWUpload
+    Dim gwJobs As String
+    Dim login As String
+    Dim pw As String
+    Dim uploadedJobs() As String
+
+    Dim _gwJobs() As GWJobToSend
+
+    Public Sub New(ByVal gwJobs As List(Of GWJobToSend), ByVal plogin As String, ByVal ppw As String)
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+        _gwJobs = gwJobs.ToArray
+        login = plogin
+        pw = ppw
+    End Sub
+    ''' <summary>
+    ''' Stays Nothing when no job was accepted.
+    ''' </summary>
+    Public ReadOnly Property uploaded() As String()
+        Get
+            Return uploadedJobs
+        End Get
+    End Property
+    ''' <summary>
+    ''' Only the list constructor fills _gwJobs, which the upload loop reads; this one stores the
+    ''' text in gwJobs.
+    ''' </summary>
+    Public Sub New(ByVal passedS As String, ByVal userName As String, ByVal password As String)
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+        login = userName
+        pw = password
+        gwJobs = passedS
+       
+    End Sub
+    Private Sub UploadGWJobs(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BKWorker.DoWork
+        Dim ro As DocumentManager.DorteMex.job
+        Dim ps As New DocumentManager.DorteMex.PrimaryServicesClient
+        Dim preferences As DocumentManager.DorteMex.preferenceTemplate
+        Dim docs() As DocumentManager.DorteMex.originalDocument
+        Dim results As DocumentManager.DorteMex.submitJobRsp
+        Dim documentbytes() As Byte
+        Dim doc As DorteMex.originalDocument
+        Dim cancel As MsgBoxResult
+        ps.ClientCredentials.UserName.UserName = login
+        ps.ClientCredentials.UserName.Password = pw
+        'Just use the object array.
+        Dim i As Long = 0
+        Dim j As Integer = 0
+        For Each job As GWJobToSend In _gwJobs
+            ' e.Cancel is set by the Catch blocks below, so a failed job stops the remaining ones
+            ' and RunWorkerCompleted sees Cancelled.
+            If e.Cancel Then
+                Exit Sub
+            End If
+            'Make the job (rest of it)
+            ro = New DorteMex.job
+            ro.clientId = job.encSSN
+            ro.clientName = job.clientName
+            ro.firmName = "Fabrikam"
+
+            ' jobType is text compared with numeric cases; a value outside 0 to 3 leaves ro.type
+            ' Nothing.
+            Select Case job.jobType
+                Case 0
+                    ro.type = "ORGANIZE"
+                Case 1
+                    ro.type = "ORGANIZE_TRADES"
+                Case 2
+                    ro.type = "POPULATE"
+                Case 3
+                    ro.type = "POPULATE_TRADES"
+            End Select
+            'Get the zip file and convert it to a byte array
+
+            ReDim docs(0)
+            ' The whole zip is read into memory and sent as one document. A failure here is
+            ' outside the Try, so it ends DoWork and arrives as e.Error.
+            documentbytes = File.ReadAllBytes(job.ZipFile)
+            'Make the doc
+            doc = New DocumentManager.DorteMex.originalDocument
+            doc.id = Path.GetFileName(job.ZipFile)
+            doc.document = documentbytes
+            doc.clientId = ro.clientId
+            docs(0) = doc
+            'Make the preferences
+            Try
+                preferences = New DorteMex.preferenceTemplate
+                If job.emailAddress <> "" Then
+                    preferences.emailFlag = True
+                    preferences.email = job.emailAddress
+                End If
+                'Send the job.
+                BKWorker.ReportProgress((i + 0.5) * 100 / _gwJobs.Count)
+
+                results = ps.submitJob(ro, docs, preferences)
+
+                ' 308 is the code this handler treats as a client already submitted.
+                If results.errorCode = 308 Then
+                    cancel = MsgBox("A job for " & job.clientName & " has already been submitted.  Are you sure you want to submit a new job?", _
+                                    vbQuestion + vbYesNo + vbMsgBoxSetForeground, "Already Submitted")
+                    If cancel = vbNo Then
+
+                        ' Jumping to nextjob skips the progress report and the i increment, so
+                        ' later percentages are counted from a lower i.
+                        GoTo nextjob
+                    Else
+                        Dim iTimes As Integer = 0
+                        ' Resubmits with a counter suffix, "ABC (1)", then "ABC (2)", until the
+                        ' service returns another code. The base ID is uppercased.
+                        While results.errorCode = 308
+
+                            iTimes = iTimes + 1
+                            ro.clientId = job.encSSN.ToUpper & " (" & iTimes.ToString & ")"
+                            results = ps.submitJob(ro, docs, preferences)
+
+                        End While
+                    End If
+
+                End If
+
+                If results.error = True Then
+                    MsgBox("Error code: " & results.errorCode.ToString & " Error Summary: " & _
+                           results.errorSummary.ToString & " Error Detail: " & results.errorDetails.ToString)
+                Else
+
+                    'Add this job to the GW.Cfg file so we can check the status later
+                    Dim aWriter As StreamWriter
+                    ' The trailing backslash is trimmed so the path has exactly one separator.
+                    ' Each line is appended, never rewritten.
+                    aWriter = My.Computer.FileSystem.OpenTextFileWriter(dbfPath.TrimEnd("\"c) & "\GW.CFG", True)
+                    ' Fields are joined by "><" with a trailing "><": id, download folder, status,
+                    ' time, download state, job type. Any reader splits on that order.
+                    aWriter.WriteLine(results.job.id.ToString & "><" & job.downloadFolder & _
+                                      "><" & "Pending" & "><" & System.DateTime.Now.ToString & "><Not Downloaded><" & ro.type & "><")
+                    aWriter.Close()
+
+                    ' j counts only accepted jobs, so the array grows by one and stays contiguous.
+                    ' The stored ID may carry the " (n)" suffix.
+                    ReDim Preserve uploadedJobs(j)
+                    uploadedJobs(j) = ro.clientId
+                    j = j + 1
+
+
+                End If
+
+            Catch ex As TimeoutException
+                MsgBox("Upload failed to complete because the process timed out.", MsgBoxStyle.Critical, "Timeout Error")
+                e.Cancel = True
+            Catch ex As Exception
+                MsgBox(ex.Message)
+                e.Cancel = True
+            End Try
+            BKWorker.ReportProgress(((i + 1) * 100) / _gwJobs.Count)
+            i += 1
+nextjob:
+
+        Next
+    End Sub
+    Private Sub backgroundWorker1_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BKWorker.ProgressChanged
+        ' Keeps the value within the bar's default Maximum of 100, since a larger value throws.
+        If e.ProgressPercentage < 101 Then TotalPB.Value = e.ProgressPercentage
+    End Sub
+
+    Private Sub backgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BKWorker.RunWorkerCompleted
+
+        If e.Cancelled Then
+            Me.WindowState = FormWindowState.Normal
+            UploadingLBL.Text = "Upload Failed"
+            CloseBTN.Text = "&Close"
+        ElseIf e.Error IsNot Nothing Then
+        Else
+            Me.WindowState = FormWindowState.Normal
+            TotalPB.Value = TotalPB.Maximum
+            UploadingLBL.Text = "Upload Complete"
+            CloseBTN.Text = "&Close"
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Handles Shown, so the worker starts only after the form is visible.
+    ''' </summary>
+    Private Sub GWUpload_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
+        If True Then
+            Try
+
+
+                Dim dummy As String
+                'Use this for the backgroundworker.
+                dummy = "String"
+                BKWorker.RunWorkerAsync()
+            Catch ex As Exception
+                MsgBox(ex.Message & "1")
+            End Try
+        Else
+            UploadGWJobsA()
+
+            Me.WindowState = FormWindowState.Normal
+            TotalPB.Value = TotalPB.Maximum
+            UploadingLBL.Text = "Upload Complete"
+
+        End If
+
+    End Sub
+
+    Private Sub CloseBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseBTN.Click
+        BKWorker.CancelAsync()
+        Me.Close()
+    End Sub
+    Private Sub UploadGWJobsA()
+
+
+    End Sub
+
+
+End Class

@@ -1,0 +1,124 @@
+Imports System.Text
+
+Public Class AddNewClient
+    Public addPath As String
+    Private Sub ADDBTN_Click(sender As Object, e As EventArgs) Handles AddBTN.Click
+
+        ' A non-empty business/estate name takes priority, and the first and last name fields are
+        ' then ignored.
+        If EntityTXT.Text <> "" Then
+
+            ' With mask "0000" and ExcludePromptAndLiterals, Text holds only the digits typed, so
+            ' a length of 4 means all four were entered.
+            If SSNTXT.Text = "" Or SSNTXT.Text.Length <> 4 Then
+                MessageBox.Show("Last four digits of ID number must be entered.", "Missing Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                SSNTXT.Focus()
+                Exit Sub
+            End If
+            ' For example, "Acme Trust" and 1234 give "Acme Trust (1234)" under the letter folder
+            ' "A".
+            Dim folder As String = EntityTXT.Text.Trim & " (" & SSNTXT.Text & ")"
+            Dim letterFld As String = EntityTXT.Text.Substring(0, 1).ToUpper
+            AddClient(folder, letterFld)
+            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.Close()
+
+        ElseIf FirstNameTXT.Text <> "" And LastNameTXT.Text <> "" And SSNTXT.Text.Length = 4 Then
+
+            ' For example, "Smith", "Ann" and 1234 give "Smith, Ann (1234)" under "S".
+            Dim folder As String = LastNameTXT.Text.Trim & ", " & FirstNameTXT.Text.Trim & " (" & SSNTXT.Text & ")"
+            Dim letterFld As String = LastNameTXT.Text.Substring(0, 1).ToUpper
+            AddClient(folder, letterFld)
+            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.Close()
+        Else
+            Dim empty As String = ""
+            If empty = FirstNameTXT.Text Then
+                MessageBox.Show("First name must be entered.", "Missing Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                FirstNameTXT.Focus()
+            ElseIf empty = LastNameTXT.Text Then
+                MessageBox.Show("Last name must be entered.", "Missing Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                LastNameTXT.Focus()
+            ElseIf SSNTXT.Text.Length <> 4 Then
+                MessageBox.Show("Last four digits of ID number must be entered.", "Missing Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                SSNTXT.Focus()
+            End If
+        End If
+
+    End Sub
+
+    Private Sub AddClient(ByVal clientFolderName As String, ByVal letterFolder As String)
+
+        Dim DDM As String = DocumentManager.DDM.dataPath
+
+        Dim sBaseFolder As String = DDM.TrimEnd("\") & "\Clients"
+
+        ' If the Clients folder is missing, nothing is created and addPath stays unset.
+        If My.Computer.FileSystem.DirectoryExists(sBaseFolder) Then
+            'Does the letter folder (A, B...Z) exist?
+            sBaseFolder = sBaseFolder & "\" & letterFolder
+            If Not My.Computer.FileSystem.DirectoryExists(sBaseFolder) Then
+                Try
+                    MkDir(sBaseFolder)
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, "Make Folder")
+                End Try
+            End If
+
+            ' Does Client Name Folder Exist
+            sBaseFolder = sBaseFolder & "\" & clientFolderName
+            If Not My.Computer.FileSystem.DirectoryExists(sBaseFolder) Then
+                Try
+                    MkDir(sBaseFolder)
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, "Make Folder")
+                    Exit Sub
+                End Try
+            End If
+            ' addPath is set only once the client folder exists, and has no trailing backslash.
+            addPath = sBaseFolder
+            sBaseFolder = sBaseFolder & "\"
+
+            'If DDMFLDRS doesn't exist, create one
+            If Not My.Computer.FileSystem.FileExists(DDM.TrimEnd("\") & "\DDMFLDRS.CFG") Then
+                With My.Computer.FileSystem.OpenTextFileWriter(DDM.TrimEnd("\") & "\DDMFLDRS.CFG", False, Encoding.ASCII)
+                    .WriteLine("DDMROOTCLIENTNAMEDDM")
+                    .WriteLine("DDMROOTCLIENTNAMEDDM\Tax")
+                    .WriteLine("DDMROOTCLIENTNAMEDDM\Tax\<CURYEAR>")
+                    .Close()
+                End With
+            End If
+
+
+            ' The trailing backslash here pairs with the one appended to sBaseFolder, so
+            ' "DDMROOTCLIENTNAMEDDM\Tax" maps to "<client folder>\Tax".
+            Dim sreplaceroop As String = "DDMROOTCLIENTNAMEDDM\"
+
+            Dim sFoldersFile As String = My.Computer.FileSystem.ReadAllText(DDM.TrimEnd("\") & "\DDMFLDRS.CFG")
+            Dim saFolders() As String = Split(sFoldersFile, vbCrLf, , vbBinaryCompare)
+            ' Index 0 is skipped because the first template line is the client folder itself,
+            ' which was created above.
+            For x As Integer = 1 To UBound(saFolders)
+                Dim sSubFolder As String = saFolders(x)
+                sSubFolder = sSubFolder.Replace("<CURYEAR>", "2014")
+
+                Try
+                    ' A failure on one line is ignored so the remaining subfolders are still
+                    ' attempted.
+                    MkDir(sSubFolder.Replace(sreplaceroop, sBaseFolder))
+                Catch ex As Exception
+
+                End Try
+
+            Next
+
+        End If
+
+    End Sub
+
+    Private Sub CancelBTN_Click(sender As Object, e As EventArgs) Handles CancelBTN.Click
+
+        Me.Close()
+
+    End Sub
+End Class

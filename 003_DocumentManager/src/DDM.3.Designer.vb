@@ -1,0 +1,51 @@
+Partial Class DDM
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TSB_Link_File As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TSB_Scan As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents TSB_USE_SCANNER_BED As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSB_USE_DOC_FEEDER As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSB_Email As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSB_Drag_Off As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TSB_Drag_On As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TSB_Help As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TSB_Exit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents DdmTree1 As DocumentManager.DDMTree
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents DdmListView1 As DocumentManager.DDMListView
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents TVWContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents NewCabinetToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewDrawerForToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewFolderForToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RenameToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BackupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LVWContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents OpenToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RenameToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExportToNewLocationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MergeFilesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AppendToPDFToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UseScannerBedToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UseDocumentFeederToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents EmailToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PropertiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+End Class
