@@ -188,8 +188,8 @@ Public Class FENMEDEX
         For Each n As TreeNode In tn.Nodes
             ' The recursive call creates the child folder before its files are copied into it, so
             ' these two lines must stay in this order.
-            Call RecursiveDDMExport(n, extPath + "\" + n.Text)
-            Call DDMFileExport(n.Tag, extPath + "\" + n.Text)
+            Call RecursiveDDMExport(n, Path.Combine(extPath, n.Text))
+            Call DDMFileExport(n.Tag, Path.Combine(extPath, n.Text))
         Next
     End Sub
 
@@ -197,7 +197,7 @@ Public Class FENMEDEX
     Private Sub DDMFileExport(ByVal intPath As String, ByVal extPath As String)
         If My.Computer.FileSystem.DirectoryExists(intPath) Then
             For Each fileName In My.Computer.FileSystem.GetFiles(intPath)
-                Dim fs As String = extPath + "\" + Path.GetFileName(fileName)
+                Dim fs As String = Path.Combine(extPath, Path.GetFileName(fileName))
                 Dim intFileDate As Date = My.Computer.FileSystem.GetFileInfo(fileName).LastWriteTime
                 If My.Computer.FileSystem.FileExists(fs) Then
                     Dim extFileDate As Date = My.Computer.FileSystem.GetFileInfo(fs).LastWriteTime
@@ -216,18 +216,18 @@ Public Class FENMEDEX
                             Else
                                 ' Numbers are always added to the original base name, so the
                                 ' result is report(2).pdf and never report(1)(2).pdf.
-                                uqName = extPath + "\" + Path.GetFileNameWithoutExtension(fs) + "(" + ci.ToString + ")" + Path.GetExtension(fs)
+                                uqName = Path.Combine(extPath, Path.GetFileNameWithoutExtension(fs)) + "(" + ci.ToString + ")" + Path.GetExtension(fs)
                                 ci = ci + 1
                             End If
                         End While
                         ' If the loop stopped on a free name, extFileDate still holds the date of
                         ' the last existing copy, which differed, so the file is copied.
                         If Not intFileDate = extFileDate Then
-                            My.Computer.FileSystem.CopyFile(fileName, uqName, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+                            My.Computer.FileSystem.CopyFile(fileName, uqName)
                         End If
                     End If
                 Else
-                    My.Computer.FileSystem.CopyFile(fileName, fs, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.CopyFile(fileName, fs)
                 End If
             Next
         Else

@@ -71,9 +71,9 @@ Public Class Form1
         SigPlusNET1.SetKeyString("0000000000000000")
         Dim image As System.Drawing.Image
         image = SigPlusNET1.GetSigImage()
-        ' The whole path is uppercased before the extension is swapped, so "c:\sigs\a.sig" gives
-        ' the bitmap "C:\SIGS\A.BMP" beside the .sig file.
-        image.Save(saveFileName.ToUpper.Replace(".SIG", ".BMP"), System.Drawing.Imaging.ImageFormat.Bmp)
+        ' Only the extension is swapped, so "/sigs/a.sig" gives the bitmap "/sigs/a.BMP" beside the
+        ' .sig file.
+        image.Save(IO.Path.ChangeExtension(saveFileName, ".BMP"), System.Drawing.Imaging.ImageFormat.Bmp)
         SigPlusNET1.ExportSigFile(saveFileName)
         ' Closing the main form ends the application, so a successful save is the last step of a
         ' run.
