@@ -73,6 +73,7 @@ Public Class SelectScanner
         Catch ex As Exception
             Exit Try
         End Try
+        Me.DialogResult = DialogResult.OK
         Me.Close()
 
     End Sub

@@ -29,7 +29,7 @@ Public Class DorteMexBatch
     Dim s As New System.Text.StringBuilder(512)
     Dim shome As String = "0"
     Dim duplexstr As String
-    GetPrivateProfileString("Belritec Document Manager", "Duplex", shome, s, s.MaxCapacity, DortemexStatus.exeDir & "\DMSSetup.INI")
+    GetPrivateProfileString("Belritec Document Manager", "Duplex", shome, s, s.MaxCapacity, Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
     duplexstr = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Belritec Software\Belritec DDM\Scanners", "Duplex", s.ToString))
     If IsNothing(duplexstr) Then
       DuplexCHK.Checked = False
@@ -41,9 +41,9 @@ Public Class DorteMexBatch
       End If
     End If
 
-    'retrieve login and password information
+    'retrieve login and password information (PtchMgr12.INI, the file the cabinet's Setup>Options writes)
     Dim shome2 As String = ""
-    GetPrivateProfileString("PatchManager", "ACCT", shome2, s, s.MaxCapacity, DortemexStatus.exeDir & "\PatchManager.INI")
+    GetPrivateProfileString("PatchManager", "ACCT", shome2, s, s.MaxCapacity, Path.Combine(DortemexStatus.exeDir, "PtchMgr12.INI"))
     Dim accountNumber As String
     If s.ToString.Trim = "" Then
       accountNumber = ""
@@ -51,7 +51,7 @@ Public Class DorteMexBatch
       accountNumber = s.ToString.Trim
     End If
     shome2 = ""
-    GetPrivateProfileString("PatchManager", "PWD", shome2, s, s.MaxCapacity, DortemexStatus.exeDir & "\PatchManager.INI")
+    GetPrivateProfileString("PatchManager", "PWD", shome2, s, s.MaxCapacity, Path.Combine(DortemexStatus.exeDir, "PtchMgr12.INI"))
     Dim drakepassword As String
     If s.ToString.Trim = "" Then
       drakepassword = ""
@@ -93,7 +93,7 @@ Public Class DorteMexBatch
 
   Private Sub DorteMexBatch_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
     '5.1.1355
-    datapath = DortemexStatus.dataPath.TrimEnd("\"c) & "\Clients\"
+    datapath = Path.Combine(DortemexStatus.dataPath, "Clients")
 
     BatchTVW.BeginUpdate()
     BatchTVW.Nodes.Clear()
@@ -185,7 +185,7 @@ Public Class DorteMexBatch
     End If
 
     scantarget = BatchTVW.SelectedNode.Text
-    Dim scantargetfullpath As String = BuildScanPath(BatchTVW.SelectedNode.Text)
+    Dim scantargetfullpath As String = BuildScanPath(Path.Combine(datapath, BatchTVW.SelectedNode.Parent.Text, BatchTVW.SelectedNode.Text))
     If scantargetfullpath = "ERROR" Then
       Exit Sub
     End If
@@ -256,8 +256,8 @@ Public Class DorteMexBatch
 
       'go through and help prevent problems if the users scans into DorteMex directly.
       'this occured on a photocopier
-      DDMpath = DDMpath.Replace("\gwScan.pdf", "")
-      Dim zipPath As String = DDMpath & "\gwtosend.zip"
+      DDMpath = DDMpath.Replace(Path.DirectorySeparatorChar & "gwScan.pdf", "")
+      Dim zipPath As String = Path.Combine(DDMpath, "gwtosend.zip")
 
       If My.Computer.FileSystem.FileExists(zipPath) Then
         Kill(zipPath)
@@ -292,7 +292,7 @@ Public Class DorteMexBatch
 
   Public Function BuildScanPath(ByVal passedPath As String) As String
     Dim fullPath As String
-    fullPath = passedPath & "\DorteMex"
+    fullPath = Path.Combine(passedPath, "DorteMex")
     Dim strCurrentDir As String
     If Not My.Computer.FileSystem.DirectoryExists(fullPath) Then
       Try
@@ -314,7 +314,7 @@ Public Class DorteMexBatch
         Return "ERROR"
       End Try
     End If
-    Return fullPath & "\gwScan.pdf"
+    Return Path.Combine(fullPath, "gwScan.pdf")
   End Function
 
   Private Sub GetTokens()

@@ -130,9 +130,8 @@ Partial Public Class DortemexStatus
         Dim gwPath As String
         Dim job As GWJobToSend
         Dim r As StreamReader
-        ' Trimming the trailing "\" means the path comes out the same whether or not dbfPath ends
-        ' in a backslash.
-        gwPath = dbfPath.TrimEnd("\") & "\DorteMex"
+        ' Path.Combine gives the same path whether or not dbfPath ends in a separator.
+        gwPath = Path.Combine(dbfPath, "DorteMex")
 
         ' Job files are found by the encrypted SSN as a file name prefix, and only the first match
         ' is used.
@@ -140,7 +139,7 @@ Partial Public Class DortemexStatus
             ClearJobScreen(True)
             job = New GWJobToSend(Path.GetFileName(My.Computer.FileSystem.GetFiles(gwPath, FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*")(0)))
             FilestosubmitLBX.Items.Clear()
-            r = My.Computer.FileSystem.OpenTextFileReader(dbfPath.TrimEnd("\") & "\DorteMex\" & job.toFilename)
+            r = My.Computer.FileSystem.OpenTextFileReader(Path.Combine(dbfPath, "DorteMex", job.toFilename))
             Do While r.EndOfStream = False
                 FilestosubmitLBX.Items.Add(r.ReadLine)
             Loop
@@ -200,8 +199,8 @@ Partial Public Class DortemexStatus
 
         ' The existing job is read before its file is deleted below, so its created date carries
         ' over.
-        If My.Computer.FileSystem.GetFiles(dbfPath.TrimEnd("\") & "\DorteMex", FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*").Count > 0 Then
-            oldJob = New GWJobToSend(Path.GetFileName(My.Computer.FileSystem.GetFiles(dbfPath.TrimEnd("\") & "\DorteMex", FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*")(0)))
+        If My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"), FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*").Count > 0 Then
+            oldJob = New GWJobToSend(Path.GetFileName(My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"), FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*")(0)))
         End If
 
         ' Organizer takes precedence over the checkboxes. Otherwise trades adds 1 and data entry
@@ -258,11 +257,11 @@ Partial Public Class DortemexStatus
 
         job.readyToSend = isReady
 
-        If Not My.Computer.FileSystem.DirectoryExists(dbfPath.TrimEnd("\") & "\DorteMex") Then
-            MkDir(dbfPath.TrimEnd("\") & "\DorteMex")
+        If Not My.Computer.FileSystem.DirectoryExists(Path.Combine(dbfPath, "DorteMex")) Then
+            MkDir(Path.Combine(dbfPath, "DorteMex"))
         End If
 
-        gwPath = dbfPath.TrimEnd("\") & "\DorteMex"
+        gwPath = Path.Combine(dbfPath, "DorteMex")
 
         ' The first existing file for this client is removed before a new one is written under the
         ' name built from the current job.
@@ -271,7 +270,7 @@ Partial Public Class DortemexStatus
         End If
 
         ' False means the file is overwritten rather than appended to.
-        w = My.Computer.FileSystem.OpenTextFileWriter(dbfPath.TrimEnd("\") & "\DorteMex\" & job.toFilename, False)
+        w = My.Computer.FileSystem.OpenTextFileWriter(Path.Combine(dbfPath, "DorteMex", job.toFilename), False)
 
         For Each s In FilestosubmitLBX.Items
             w.WriteLine(s)

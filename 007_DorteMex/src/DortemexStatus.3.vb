@@ -50,7 +50,7 @@ Partial Public Class DortemexStatus
         jobLVItem.SubItems.Add(gwJob.userName)
         jobLVItem.SubItems.Add(typeID)
         ' The last subitem is the job file under dbfPath\DorteMex.
-        jobLVItem.SubItems.Add(dbfPath.TrimEnd("\") + "\DorteMex\" + gwJob.toFilename())
+        jobLVItem.SubItems.Add(Path.Combine(dbfPath, "DorteMex", gwJob.toFilename()))
 
         If Not gwJob.readyToSend Then
             jobLVItem.StateImageIndex = 2
@@ -66,6 +66,8 @@ Partial Public Class DortemexStatus
         Dim cs As String = "CLIENTS\"
         Dim clientName As String
         Dim encSSN As String
+        ' The path is read with Windows separators, whichever the system's are.
+        pPath = pPath.Replace(Path.DirectorySeparatorChar, "\"c)
         If Not pPath.ToUpper.Contains(cs) Then
 
             Try
@@ -146,10 +148,10 @@ returnOutofGetClientFolderFromPath:
             If Not My.Computer.FileSystem.DirectoryExists(selClientCMBI.Path) Then
                 ' Only paths containing \DT\ are created, grandparent first and then parent,
                 ' because each level needs the one above it.
-                If selClientCMBI.Path.ToUpper.Contains("\DT\") Then
-                    Dim last As Long = selClientCMBI.Path.LastIndexOf("\")
+                If selClientCMBI.Path.ToUpper.Contains(Path.DirectorySeparatorChar & "DT" & Path.DirectorySeparatorChar) Then
+                    Dim last As Long = selClientCMBI.Path.LastIndexOf(Path.DirectorySeparatorChar)
                     Dim tempStrng As String = selClientCMBI.Path.Substring(0, last)
-                    last = tempStrng.LastIndexOf("\")
+                    last = tempStrng.LastIndexOf(Path.DirectorySeparatorChar)
                     Dim tempStrng2 As String = tempStrng.Substring(0, last)
                     Try
                         If Not My.Computer.FileSystem.DirectoryExists(tempStrng2) Then
@@ -284,8 +286,8 @@ returnOutofGetClientFolderFromPath:
                         MsgBox("More than 10 files cannot be submitted in a DorteMex job.  Multiple PDFs can be merged together using the right click menu when two PDFs are selected in the main DDM window.", MsgBoxStyle.Critical, "Too Many Files")
                         Exit For
                     ElseIf Not TypePassword.hasPassword(fileToAdd, FileType.PDF) Then
-                        ' Paths are stored upper-cased.
-                        FilestosubmitLBX.Items.Add(fileToAdd.ToUpper)
+                        ' Paths are stored as chosen: file names are case-sensitive here.
+                        FilestosubmitLBX.Items.Add(fileToAdd)
                         edited = True
                     Else
                         MsgBox(fileToAdd + " is password protected and cannot be submitted in a DorteMex job.  Please first remove the password and then try to upload.", MsgBoxStyle.Critical, "Password Protected")
@@ -307,7 +309,9 @@ returnOutofGetClientFolderFromPath:
             MsgBox("You must select a client to build a job for before adding files.", MsgBoxStyle.Critical, "No client Selected")
         Else
             Dim selClientCMBI As WhichClientCMBItem = WhichClientCMB.SelectedItem
-            Dim pathForScan As String = DorteMexBatch.BuildScanPath(selClientCMBI.Path).ToUpper
+            Dim pathForScan As String = DorteMexBatch.BuildScanPath(selClientCMBI.Path)
+            ' Only the file name is upper-cased (GWSCAN.PDF): the folders are case-sensitive here.
+            If pathForScan <> "ERROR" Then pathForScan = Path.Combine(Path.GetDirectoryName(pathForScan), Path.GetFileName(pathForScan).ToUpper)
 
             If pathForScan = "ERROR" Then
                 Exit Sub
@@ -325,7 +329,7 @@ returnOutofGetClientFolderFromPath:
                     ' Moves the earlier scan aside so the new scan can use the base name. If the
                     ' base name was already listed, the renamed file is listed too, and the
                     ' existing entry then stands for the new scan.
-                    FileSystem.Rename(pathForScan, pathForScan.Replace("GWSCAN", "gwScan(" + fileCount.ToString + ")"))
+                    FileSystem.Rename(pathForScan, pathForScan.Replace("GWSCAN", "GWSCAN(" + fileCount.ToString + ")"))
                     If FilestosubmitLBX.Items.Contains(pathForScan) Then
                         FilestosubmitLBX.Items.Add(pathForScan.Replace("GWSCAN", "GWSCAN(" + fileCount.ToString + ")"))
                     End If
@@ -450,9 +454,9 @@ returnOutofGetClientFolderFromPath:
         JobsLVW.Items.Clear()
         Dim gwFile As String
         Dim showComp As Boolean = ShowCompleteCHK.Checked
-        If My.Computer.FileSystem.FileExists(dbfPath.TrimEnd("\") + "\GW.CFG") Then
-            gwFile = My.Computer.FileSystem.ReadAllText(dbfPath.TrimEnd("\") + "\GW.CFG")
-            Dim jobs() As String = Split(gwFile, vbCrLf)
+        If My.Computer.FileSystem.FileExists(Path.Combine(dbfPath, "GW.CFG")) Then
+            gwFile = My.Computer.FileSystem.ReadAllText(Path.Combine(dbfPath, "GW.CFG"))
+            Dim jobs() As String = Split(gwFile.Replace(vbCrLf, vbLf), vbLf)
             ReDim gwJobs(jobs.GetUpperBound(0))
             gwJobs = jobs
             For Each savedJob As String In gwJobs
@@ -527,7 +531,7 @@ returnOutofGetClientFolderFromPath:
                 Dim jobPath As String = getPathFromSSN(SSN)
                 If jobPath = "" Then
                     If intOrExt Then
-                        jobPath = DortemexStatus.extDataPath.TrimEnd("\") + "\CLIENTS\" + tempJob.clientName.Substring(0, 1) + "\" + tempJob.clientName + "\TAX\2014\DorteMex"
+                        jobPath = Path.Combine(DortemexStatus.extDataPath, "CLIENTS", tempJob.clientName.Substring(0, 1), tempJob.clientName, "TAX", "2014", "DorteMex")
                     Else
                         Dim SSNLong As Long = Val(GWDownload.decryptSSN(SSN))
 
@@ -535,17 +539,17 @@ returnOutofGetClientFolderFromPath:
                         ' digits: 12345 becomes "000012345", so the job goes under
                         ' dbPath\5\<encSSN>\documents\DORTEMEX, the layout GetClientFolderFromPath
                         ' splits on "\DOCUMENTS\DORTEMEX".
-                        jobPath = dbPath.TrimEnd("\") + "\" + SSNLong.ToString("000000000").Last + "\" + SSN + "\documents\DORTEMEX"
+                        jobPath = Path.Combine(dbPath, SSNLong.ToString("000000000").Last, SSN, "documents", "DORTEMEX")
                     End If
                 Else
-                    jobPath = jobPath.TrimEnd("\") + "\DORTEMEX"
+                    jobPath = Path.Combine(jobPath, "DORTEMEX")
                 End If
                 ' Each GW.CFG line is id><path><status><submitted><completed><type><. The trailing
                 ' "><" gives an empty last field when LoadListView splits it.
                 ary(i) = tempJob.id.ToString + "><" + jobPath + "><" + tempJob.status.ToString + "><" + tempJob.submittedTime.ToString + "><" + tempJob.completedTime.ToString + "><" + tempJob.type + "><"
                 i += 1
             Next
-            System.IO.File.WriteAllLines(dbfPath.TrimEnd("\") + "\GW.CFG", ary)
+            System.IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), ary)
         End If
         ' The list is reloaded from GW.CFG even when the service reported an error.
         LoadListView()

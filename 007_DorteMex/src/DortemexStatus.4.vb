@@ -49,8 +49,8 @@ Partial Public Class DortemexStatus
                         End If
                         ' GW.CFG lines are fields joined by "><". Field 0 is the job id and field
                         ' 2 is the status, so every line needs at least three fields.
-                        If My.Computer.FileSystem.FileExists(dbfPath.TrimEnd("\"c) & "\" & "GW.CFG") Then
-                            Dim xx() As String = IO.File.ReadAllLines(dbfPath.TrimEnd("\"c) & "\" & "GW.CFG")
+                        If My.Computer.FileSystem.FileExists(Path.Combine(dbfPath, "GW.CFG")) Then
+                            Dim xx() As String = IO.File.ReadAllLines(Path.Combine(dbfPath, "GW.CFG"))
                             For i As Integer = 0 To xx.GetUpperBound(0)
                                 Dim parts() As String = Strings.Split(xx(i), "><")
                                 If parts(0).Trim = job.id.Trim Then
@@ -59,7 +59,7 @@ Partial Public Class DortemexStatus
                                 End If
                             Next
                             ' The whole file is rewritten once for each changed job.
-                            IO.File.WriteAllLines(dbfPath.TrimEnd("\"c) & "\" & "GW.CFG", xx)
+                            IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), xx)
                         End If
                         retval = True
 
@@ -107,8 +107,8 @@ Partial Public Class DortemexStatus
     End Sub
 
     ''' <summary>
-    ''' The check below only needs one checked Completed job. With CheckBoxes on, StateImageIndex 1
-    ''' marks a checked item, so every checked item is passed on, whatever its status.
+    ''' The check below only needs one checked Completed job. Every checked item is passed on unless
+    ''' it carries state image 2, the mark of a job that is not Completed.
     ''' </summary>
     Private Sub DownloadBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownloadBTN.Click
         Dim DLX As GWDownload
@@ -126,7 +126,7 @@ Partial Public Class DortemexStatus
         Dim done() As ListViewItem = {}
 
         For Each item As ListViewItem In JobsLVW.Items
-            If item.StateImageIndex = 1 Then
+            If item.Checked AndAlso item.StateImageIndex <> 2 Then
                 ReDim Preserve done(done.GetUpperBound(0) + 1)
                 done(done.GetUpperBound(0)) = item
             End If
@@ -139,8 +139,8 @@ Partial Public Class DortemexStatus
         ' Each downloaded entry is "jobId|jobType". The matching GW.CFG line needs at least seven
         ' fields, since fields 2, 4 and 6 are written.
         For Each d As String In DLX.downloaded
-            If My.Computer.FileSystem.FileExists(dbfPath.TrimEnd("\"c) & "\" & "GW.CFG") Then
-                Dim xx() As String = IO.File.ReadAllLines(dbfPath.TrimEnd("\"c) & "\" & "GW.CFG")
+            If My.Computer.FileSystem.FileExists(Path.Combine(dbfPath, "GW.CFG")) Then
+                Dim xx() As String = IO.File.ReadAllLines(Path.Combine(dbfPath, "GW.CFG"))
                 For i As Integer = 0 To xx.GetUpperBound(0)
                     Dim parts() As String = Strings.Split(xx(i), "><")
                     If parts(0).Trim = d.Split("|"c)(0).Trim Then
@@ -152,7 +152,7 @@ Partial Public Class DortemexStatus
                     End If
                 Next
 
-                IO.File.WriteAllLines(dbfPath.TrimEnd("\"c) & "\" & "GW.CFG", xx)
+                IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), xx)
             End If
             xxx = True
         Next
@@ -179,8 +179,8 @@ Partial Public Class DortemexStatus
         DLX.ShowDialog()
         Dim xxx As Boolean = False
         For Each d As String In DLX.downloaded
-            If My.Computer.FileSystem.FileExists(dbfPath.TrimEnd("\"c) & "\" & "GW.CFG") Then
-                Dim xx() As String = IO.File.ReadAllLines(dbfPath.TrimEnd("\"c) & "\" & "GW.CFG")
+            If My.Computer.FileSystem.FileExists(Path.Combine(dbfPath, "GW.CFG")) Then
+                Dim xx() As String = IO.File.ReadAllLines(Path.Combine(dbfPath, "GW.CFG"))
                 For i As Integer = 0 To xx.GetUpperBound(0)
                     Dim parts() As String = Strings.Split(xx(i), "><")
                     If parts(0).Trim = d.Split("|"c)(0).Trim Then
@@ -191,7 +191,7 @@ Partial Public Class DortemexStatus
                         xx(i) = Strings.Join(parts, "><")
                     End If
                 Next
-                IO.File.WriteAllLines(dbfPath.TrimEnd("\"c) & "\" & "GW.CFG", xx)
+                IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), xx)
             End If
             xxx = True
         Next
@@ -313,7 +313,7 @@ Partial Public Class DortemexStatus
             root = root.TrimEnd("#"c)
         End If
 
-        Dim whop As String = dbfPath & "\name14.ndx"
+        Dim whop As String = Path.Combine(dbfPath, "name14.ndx")
 
 
         If My.Computer.FileSystem.FileExists(whop) Then
@@ -356,7 +356,7 @@ Partial Public Class DortemexStatus
                     ' The folder is root, then the last digit of the 9-digit SSN, then the
                     ' encrypted SSN, then "documents". For example, 12345 pads to "000012345" and
                     ' gives folder "5".
-                    If Not intOrExt Then fname = root.TrimEnd("\"c) & "\" & ssn.ToString("000000000").Last & "\" & xssn & "\" & "documents" Else fname = Nothing
+                    If Not intOrExt Then fname = Path.Combine(root, ssn.ToString("000000000").Last, xssn, "documents") Else fname = Nothing
 
                     ' A root starting with "\" takes its drive from exeDir. For example, "D:\app"
                     ' gives "D:".
@@ -385,7 +385,7 @@ Partial Public Class DortemexStatus
         Dim nxt As String
         ' Files whose names don't start with SENT, in any case, are saved jobs that have not been
         ' sent yet.
-        For Each nxt In My.Computer.FileSystem.GetFiles(dbfPath.TrimEnd("\"c) & "\DorteMex")
+        For Each nxt In My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"))
             nxt = Path.GetFileName(nxt)
             If Not nxt.ToUpper.StartsWith("SENT") Then
                 Dim test As New GWJobToSend(nxt)
@@ -456,7 +456,7 @@ Partial Public Class DortemexStatus
         Dim derp As String
         Dim FIL As String
         Try
-            FLN = My.Computer.FileSystem.GetFiles(dbfPath.TrimEnd("\"c) & "\DorteMex", FileIO.SearchOption.SearchTopLevelOnly, encSSN & "*")(0)
+            FLN = My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"), FileIO.SearchOption.SearchTopLevelOnly, encSSN & "*")(0)
             derp = System.IO.Path.GetFileName(FLN)
             xta = Date.Now.ToString("MdyyHmm")
 
@@ -470,7 +470,7 @@ Partial Public Class DortemexStatus
         Dim buh As String
         ' loaded existing jobs
 
-        For Each fil In My.Computer.FileSystem.GetFiles(dbfPath.TrimEnd("\"c) & "\DorteMex")
+        For Each fil In My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"))
             buh = IO.Path.GetFileName(fil)
 
             If Not buh.ToUpper.StartsWith("SENT") Then
@@ -490,7 +490,7 @@ Partial Public Class DortemexStatus
 
         Try
             Dim FLN As String
-            FLN = My.Computer.FileSystem.GetFiles(dbfPath.TrimEnd("\"c) & "\DorteMex", FileIO.SearchOption.SearchTopLevelOnly, encSSN & "*")(0)
+            FLN = My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"), FileIO.SearchOption.SearchTopLevelOnly, encSSN & "*")(0)
 
             My.Computer.FileSystem.DeleteFile(FLN)
         Catch ex As Exception
@@ -502,7 +502,7 @@ Partial Public Class DortemexStatus
 
         ' loaded existing jobs
         Dim buh As String
-        For Each fil In My.Computer.FileSystem.GetFiles(dbfPath.TrimEnd("\"c) & "\DorteMex")
+        For Each fil In My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"))
             buh = IO.Path.GetFileName(fil)
 
             If Not buh.ToUpper.StartsWith("SENT") Then

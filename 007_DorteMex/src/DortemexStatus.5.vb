@@ -53,17 +53,17 @@ Partial Public Class DortemexStatus
                 End If
                 ' Any failure here or while zipping exits the whole submit, so nothing is
                 ' uploaded, even for jobs already zipped.
-                If Not My.Computer.FileSystem.DirectoryExists(klnt.Path & "\DorteMex") Then
+                If Not My.Computer.FileSystem.DirectoryExists(Path.Combine(klnt.Path, "DorteMex")) Then
 
                     Try
 
-                        My.Computer.FileSystem.CreateDirectory(klnt.Path & "\DorteMex")
+                        My.Computer.FileSystem.CreateDirectory(Path.Combine(klnt.Path, "DorteMex"))
                     Catch ex As Exception
                         MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
                         Exit Sub
                     End Try
                 End If
-                Dim uploadZipFilename As String = klnt.Path & "\DorteMex\" & "gwtosend.zip"
+                Dim uploadZipFilename As String = Path.Combine(klnt.Path, "DorteMex", "gwtosend.zip")
                 Try
                     Using projectZip As New ZipFile
                         Dim str As StreamReader = My.Computer.FileSystem.OpenTextFileReader(fileToSend)
@@ -84,7 +84,7 @@ Partial Public Class DortemexStatus
                 End Try
                 projectToZip.ZipFile = uploadZipFilename
                 projectToZip.clientName = getNameFromSSN(projectToZip.encSSN)
-                projectToZip.downloadFolder = getPathFromSSN(projectToZip.encSSN) & "\DorteMex"
+                projectToZip.downloadFolder = Path.Combine(getPathFromSSN(projectToZip.encSSN), "DorteMex")
                 jobsToUpload.Add(projectToZip)
             End If
         Next job
@@ -105,11 +105,11 @@ Partial Public Class DortemexStatus
 
     Private Sub ADDMBTN_Click(sender As Object, e As EventArgs) Handles ADDMBTN.Click
         If intOrExt Then
-            ' The trim gives exactly one separator: "C:\App\" and "C:\App" both become
+            ' Path.Combine gives exactly one separator: "C:\App\" and "C:\App" both become
             ' "C:\App\drkdms.exe".
-            Process.Start(exeDir.TrimEnd("\") & "\drkdms.exe")
+            Process.Start(Path.Combine(exeDir, "drkdms.exe"))
         Else
-            Process.Start(exeDir.TrimEnd("\") & "\ddmcur.exe")
+            Process.Start(Path.Combine(exeDir, "ddmcur.exe"))
         End If
     End Sub
 
@@ -157,9 +157,9 @@ Partial Public Class DortemexStatus
                 dataPath = args(1)
                 ' This forces one trailing separator. With "#", both are stripped instead:
                 ' "D:\Data#" becomes "D:\Data".
-                dataPath = dataPath.TrimEnd("\") & "\"
+                dataPath = dataPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
                 If dataPath.Contains("#") Then
-                    dataPath = dataPath.TrimEnd("\")
+                    dataPath = dataPath.TrimEnd(Path.DirectorySeparatorChar)
                     dataPath = dataPath.TrimEnd("#")
 
 
@@ -185,8 +185,8 @@ Partial Public Class DortemexStatus
             End If
         End If
         ' The relative path resolves against the current working directory, not exeDir.
-        If My.Computer.FileSystem.FileExists("..\cf\Config.14") Then
-            ReadTaxSetupFile("..\cf\Config.14")
+        If My.Computer.FileSystem.FileExists(Path.Combine("..", "cf", "Config.14")) Then
+            ReadTaxSetupFile(Path.Combine("..", "cf", "Config.14"))
         End If
         ' EndUpdate is called in BackgroundWorker2's completion handler, so the two must stay
         ' paired.
@@ -214,13 +214,14 @@ Partial Public Class DortemexStatus
 
     ''' <summary>
     ''' The setup file is fixed-width with fields at character offsets. A file shorter than 4412
-    ''' characters makes Substring throw.
+    ''' characters makes Substring throw. Its paths are written with "\" and take the system's
+    ''' separator as they are read.
     ''' </summary>
     Public Sub ReadTaxSetupFile(taxsetupPath As String)
         Dim TaxSetupStr As StreamReader = Microsoft.VisualBasic.FileIO.FileSystem.OpenTextFileReader(taxsetupPath)
         Dim TaxSetup As String = TaxSetupStr.ReadToEnd()
         TaxSetupStr.Close()
-        pdataPath = TaxSetup.Substring(0, 256).Trim()
+        pdataPath = TaxSetup.Substring(0, 256).Trim().Replace("\"c, Path.DirectorySeparatorChar)
         If pdataPath.Contains("#") Then
             pdataPath = pdataPath.TrimEnd("\")
             pdataPath = pdataPath.TrimEnd("#")
@@ -234,7 +235,7 @@ Partial Public Class DortemexStatus
 
         ' A two-character drive field gets a fixed suffix. A blank field leaves a leading "\" that
         ' gets the exe's drive.
-        pdbfPath = TaxSetup.Substring(4410, 2).Trim() & "\BELRITEC14\DBF\"
+        pdbfPath = (TaxSetup.Substring(4410, 2).Trim() & "\BELRITEC14\DBF\").Replace("\"c, Path.DirectorySeparatorChar)
         If pdbfPath.StartsWith("\") Then
             pdbfPath = System.IO.Path.GetPathRoot(exeDir).TrimEnd("\") & pdbfPath
         End If
@@ -242,7 +243,7 @@ Partial Public Class DortemexStatus
         ' A single digit: "0" gives False, other digits True. A blank or a letter makes CBool
         ' throw.
         pIntOrExt = CBool(TaxSetup.Substring(3846, 1).Trim())
-        pExtPath = TaxSetup.Substring(3847, 66).Trim()
+        pExtPath = TaxSetup.Substring(3847, 66).Trim().Replace("\"c, Path.DirectorySeparatorChar)
         If pExtPath.StartsWith("\") Then
             pExtPath = System.IO.Path.GetPathRoot(exeDir).TrimEnd("\") & pExtPath
         End If
@@ -251,12 +252,12 @@ Partial Public Class DortemexStatus
         BBSPass = TaxSetup.Substring(4239, 15).Trim()
         Dim MySetting As New StringBuilder(512)
 
-        GetPrivateProfileString("Belritec Document Manager", "Data Path", pExtPath, MySetting, MySetting.MaxCapacity, extPath.TrimEnd("\") & "\DMSSetup.INI")
+        GetPrivateProfileString("Belritec Document Manager", "Data Path", pExtPath, MySetting, MySetting.Capacity, Path.Combine(extPath, "DMSSetup.INI"))
         ' A missing key returns pExtPath as the default, and a blank value also falls back to it.
         If MySetting.ToString.Trim = "" Then
             pExtDataPath = pExtPath
         Else
-            pExtDataPath = MySetting.ToString.Trim
+            pExtDataPath = MySetting.ToString.Trim.Replace("\"c, Path.DirectorySeparatorChar)
         End If
         If pExtDataPath.StartsWith("\") Then
             pExtDataPath = System.IO.Path.GetPathRoot(exeDir).TrimEnd("\") & pExtDataPath

@@ -71,7 +71,7 @@ Public Class GWDownload
                     clientId = clientId.Trim
                     Invoke(New getPathDel(AddressOf setTargetDIR), clientId)
                     If gTargetdir <> "" Then
-                        gTargetdir = gTargetdir.TrimEnd("\") & "\DorteMex"
+                        gTargetdir = Path.Combine(gTargetdir, "DorteMex")
                     End If
 
                     Dim target_dir As String = gTargetdir
@@ -79,15 +79,15 @@ Public Class GWDownload
                     If target_dir = "" Then
                         'couldn't find the client folder, just get the 
                         'target dir from the job's path
-                        target_dir = job.SubItems(3).Text.TrimEnd("\")
+                        target_dir = job.SubItems(3).Text.TrimEnd(Path.DirectorySeparatorChar)
                     End If
                     If Not My.Computer.FileSystem.DirectoryExists(target_dir) Then
                         Dim j As Long = 0
-                        For Each subdir As String In target_dir.Split("\")
-                            procFile = procFile & subdir & "\"
+                        For Each subdir As String In target_dir.Split(Path.DirectorySeparatorChar)
+                            procFile = procFile & subdir & Path.DirectorySeparatorChar
                             If j > 3 Then
                                 Try
-                                    MkDir(procFile.TrimEnd("\"))
+                                    MkDir(procFile.TrimEnd(Path.DirectorySeparatorChar))
                                 Catch ex As Exception
                                     'directory already there.
                                 End Try
@@ -97,7 +97,7 @@ Public Class GWDownload
                         procFile = ""
                     End If
 
-                    Dim gwr_doc As String = target_dir & "\gwreturn.zip"
+                    Dim gwr_doc As String = Path.Combine(target_dir, "gwreturn.zip")
                     File.WriteAllBytes(gwr_doc, gwr.completedJob.document) 'copy out downloaded binary data (zip file)
 
                     Dim xmlFile As String = ""
@@ -128,7 +128,7 @@ Public Class GWDownload
                     End Using
 
 
-                    Dim datPath As String = DortemexStatus.dataPath.TrimEnd("\").Replace("\DT", "\IMPORT")
+                    Dim datPath As String = DortemexStatus.dataPath.TrimEnd(Path.DirectorySeparatorChar).Replace(Path.DirectorySeparatorChar & "DT", Path.DirectorySeparatorChar & "IMPORT")
                     If xmlFile <> "" Then
                         'GW returned xml return (1040)
                         Dim acctSSN As String = decryptSSN(clientId)
@@ -139,9 +139,9 @@ Public Class GWDownload
                                 If Not My.Computer.FileSystem.DirectoryExists(datPath) Then
                                     MkDir(datPath)
                                 End If
-                                FileCopy(target_dir.TrimEnd("\") & "\" & xmlFile, datPath & "\" & acctSSN & "-2014.xml")
+                                FileCopy(Path.Combine(target_dir, xmlFile), Path.Combine(datPath, acctSSN & "-2014.xml"))
                                 If xlsFile <> "" Then
-                                    FileCopy(target_dir.TrimEnd("\") & "\" & xlsFile, datPath & "\" & acctSSN & "-2014.xls")
+                                    FileCopy(Path.Combine(target_dir, xlsFile), Path.Combine(datPath, acctSSN & "-2014.xls"))
                                 End If
                             Catch ex As Exception
                                 'file is already there 
@@ -149,7 +149,7 @@ Public Class GWDownload
                         End If
                     ElseIf xlsFile <> "" Then
                         'GW returned xls return
-                        createCSV(target_dir.TrimEnd("\") & "\" & xlsFile, target_dir.TrimEnd("\") & "\" & xlsFile.Replace(".xls", ".csv"))
+                        createCSV(Path.Combine(target_dir, xlsFile), Path.Combine(target_dir, xlsFile.Replace(".xls", ".csv")))
                         Dim tsSSN As String = decryptSSN(clientId)
                         If tsSSN <> "ERROR" Then
                             If tsSSN = "" Then
@@ -176,7 +176,7 @@ Public Class GWDownload
                                     If Not My.Computer.FileSystem.DirectoryExists(datPath) Then
                                         MkDir(datPath)
                                     End If
-                                    FileCopy(target_dir.TrimEnd("\") & "\" & xlsFile, datPath & "\" & tsSSN & "-2014.xls")
+                                    FileCopy(Path.Combine(target_dir, xlsFile), Path.Combine(datPath, tsSSN & "-2014.xls"))
                                 Catch ex As Exception
 
                                 End Try
@@ -185,7 +185,7 @@ Public Class GWDownload
                     End If
                     'Show file if returned:
                     If xlsFileDiag <> "" Then
-                        System.Diagnostics.Process.Start(target_dir.TrimEnd("\") & "\" & xlsFileDiag)
+                        System.Diagnostics.Process.Start(Path.Combine(target_dir, xlsFileDiag))
                     End If
                     Try
                         Kill(gwr_doc)
@@ -362,43 +362,25 @@ Public Class GWDownload
 
     Private Sub createCSV(xlsIn As String, csvOut As String)
 
-        Dim connectionString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & xlsIn & ";Extended Properties=""Excel 8.0;IMEX=1;HDR=NO""", xlsIn)
-        Dim objConn As New System.Data.OleDb.OleDbConnection(connectionString)
-        Dim objTable As New System.Data.DataTable()
+        ' The first sheet, every row (no header row), every cell as text in quotes. ExcelDataReader
+        ' reads the sheet here, where the Jet OLE DB provider is not to be had.
+        Dim objConn As ExcelDataReader.IExcelDataReader = Nothing
         Try
-            objConn.Open()
-
-            Dim schemaTable As System.Data.DataTable = objConn.GetOleDbSchemaTable(
-                System.Data.OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
-
-            Dim sheetIndex As Integer = 1
-
-            Dim excelSheetName = (schemaTable.Rows(sheetIndex - 1)("table_name").ToString().Replace("'", ""))
-
-            Dim queryString = String.Format("select * from [{0}]", excelSheetName)
-
-            Dim myCommand As New System.Data.OleDb.OleDbDataAdapter(queryString, objConn)
-
-            myCommand.Fill(objTable)
+            objConn = ExcelDataReader.ExcelReaderFactory.CreateReader(File.OpenRead(xlsIn))
             Using sw As New IO.StreamWriter(csvOut)
-                For Each row As System.Data.DataRow In objTable.Rows
-                    Dim firstCell As Boolean = True
-                    For Each col As System.Data.DataColumn In objTable.Columns
-                        If Not firstCell Then
-                            sw.Write(",")
-                        Else
-                            firstCell = False
-                        End If
-                        Dim value As String = row(col.ColumnName).ToString()
+                While objConn.Read()
+                    For col As Integer = 0 To objConn.FieldCount - 1
+                        If col > 0 Then sw.Write(",")
+                        Dim value As String = If(objConn.GetValue(col), "").ToString()
                         sw.Write("""" & value & """")
                     Next
                     sw.WriteLine()
-                Next
+                End While
             End Using
         Catch ex As Exception
             MsgBox("An error occurd: " & ex.Message)
         Finally
-            objConn.Close()
+            If objConn IsNot Nothing Then objConn.Close()
         End Try
     End Sub
 

@@ -11,9 +11,6 @@ Public Class GWUpload
     Private uploadedJobs() As String
     Private _gwJobs As GWJobToSend()
 
-    ''' <summary>
-    ''' Only this constructor fills _gwJobs, which the worker iterates.
-    ''' </summary>
     Public Sub New(ByVal gwJobs As System.Collections.Generic.List(Of GWJobToSend), ByVal plogin As String, ByVal ppw As String)
         MyBase.New()
         InitializeComponent()
@@ -36,6 +33,11 @@ Public Class GWUpload
         login = userName
         pw = password
         gwJobs = passedS
+        ' DorteMexBatch's records, "<"-separated: "client|folder|job type|zip file|tokens| ". The
+        ' client's name stands for its ID, as the batch list matches uploaded() by name.
+        _gwJobs = (From rec In gwJobs.Split("<"c) Where rec.Trim <> "" Let f = rec.Split("|"c)
+                   Select New GWJobToSend With {.encSSN = f(0), .clientName = f(0), .jobType = f(2), .ZipFile = f(3),
+                                                .downloadFolder = Path.GetDirectoryName(f(3)), .emailAddress = ""}).ToArray
 
     End Sub
 
@@ -114,7 +116,7 @@ Public Class GWUpload
                 Else
                     ' Each accepted job appends one "><"-separated line to GW.CFG: job id,
                     ' download folder, Pending, submit time, Not Downloaded and job type.
-                    Dim txt As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(DortemexStatus.dbfPath.TrimEnd("\") & "\GW.CFG", True)
+                    Dim txt As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(Path.Combine(DortemexStatus.dbfPath, "GW.CFG"), True)
                     txt.WriteLine(jobReturn.job.id.ToString & "><" & gwJ.downloadFolder & "><Pending><" & DateTime.Now.ToString & "><Not Downloaded><" & j.type & "><")
                     txt.Close()
                     ' This grows by one per accepted job. It stays Nothing when no job is

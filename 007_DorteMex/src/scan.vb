@@ -39,9 +39,9 @@ Public Class Scan
 
         InitializeComponent()
 
-        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\common.txt") = True Then
-            commonStr = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\common.txt")
-            Dim myA() As String = Split(commonStr, vbNewLine)
+        If My.Computer.FileSystem.FileExists(Path.Combine(Application.StartupPath, "common.txt")) = True Then
+            commonStr = My.Computer.FileSystem.ReadAllText(Path.Combine(Application.StartupPath, "common.txt"))
+            Dim myA() As String = commonStr.Split({vbCrLf, vbLf}, StringSplitOptions.None)
             ' The first line of common.txt never reaches the list: the copy starts at index 1, so
             ' a file with lines "x", "W2", "1099" offers only "W2" and "1099". An empty file
             ' yields an empty list.
@@ -56,7 +56,7 @@ Public Class Scan
                                          "0", _
                                          reply, _
                                          reply.MaxCapacity, _
-                                         DortemexStatus.exeDir & "\DMSSetup.INI")
+                                         Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
 
         ' The INI value is only the fallback. The registry value wins when present; a missing key
         ' gives Nothing, which unchecks duplex.
@@ -77,7 +77,7 @@ Public Class Scan
                                          "1", _
                                          reply, _
                                          reply.MaxCapacity, _
-                                         DortemexStatus.exeDir & "\DMSSetup.INI")
+                                         Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
 
         ' Same precedence as duplex, but AddName defaults to checked when both sources are
         ' missing.
@@ -100,7 +100,7 @@ Public Class Scan
         ' becomes its folder, so the scan appends to the same file.
         If scanFrom = 2 Or scanFrom = 3 Then
             FileNameCombo.Text = Path.GetFileNameWithoutExtension(passedDocPath)
-            docPath = passedDocPath.Replace("\" & Path.GetFileName(passedDocPath), "")
+            docPath = Path.GetDirectoryName(passedDocPath)
             FileNameCombo.Enabled = False
         End If
     End Sub
@@ -150,16 +150,16 @@ Public Class Scan
         End If
 
         If FileNameCombo.Text <> "" Then
-            fileName = docPath & "\" & FileNameCombo.Text & fileExt.ToLower
+            fileName = Path.Combine(docPath, FileNameCombo.Text & fileExt.ToLower)
 
             If AddNameCHK.Checked Then
-                If My.Computer.FileSystem.FileExists(Application.StartupPath & "\common.txt") = True Then
-                    commonStr = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\common.txt")
-                    Dim myA() As String = Split(commonStr, vbNewLine)
+                If My.Computer.FileSystem.FileExists(Path.Combine(Application.StartupPath, "common.txt")) = True Then
+                    commonStr = My.Computer.FileSystem.ReadAllText(Path.Combine(Application.StartupPath, "common.txt"))
+                    Dim myA() As String = commonStr.Split({vbCrLf, vbLf}, StringSplitOptions.None)
                     ' This is an exact, case-sensitive line match. Names are only appended when
                     ' common.txt already exists; it is never created here.
                     If Not myA.Contains(FileNameCombo.Text) Then
-                        writeCommon = My.Computer.FileSystem.OpenTextFileWriter(Application.StartupPath & "\common.txt", True)
+                        writeCommon = My.Computer.FileSystem.OpenTextFileWriter(Path.Combine(Application.StartupPath, "common.txt"), True)
                         writeCommon.WriteLine(FileNameCombo.Text)
                         writeCommon.Close()
                     End If
@@ -182,8 +182,8 @@ Public Class Scan
                 prefix = 1
             End If
 
-            WritePrivateProfileString("Belritec Document Manager", "Duplex", fileText, DortemexStatus.exeDir & "\DMSSetup.INI")
-            WritePrivateProfileString("Belritec Document Manager", "AddName", prefix, DortemexStatus.exeDir & "\DMSSetup.INI")
+            WritePrivateProfileString("Belritec Document Manager", "Duplex", fileText, Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
+            WritePrivateProfileString("Belritec Document Manager", "AddName", prefix, Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
 
             scanResult = StartScan(scanFrom, fileName, fileText)
 
@@ -247,7 +247,7 @@ Public Class Scan
                                          "1", _
                                          reply, _
                                          reply.MaxCapacity, _
-                                         DortemexStatus.exeDir & "\DMSSetup.INI")
+                                         Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
 
         ' A blank value, "1" or "True" passes -1 to SetHideUI; any other value passes 0.
         If reply.ToString().Trim() = "" Then

@@ -4,6 +4,7 @@ using System.Linq;
 using System.Windows.Forms;
 using System.IO;
 using System.ServiceModel;
+using ZALNETEC;
 
 namespace SFP
 {
@@ -185,7 +186,7 @@ namespace SFP
 
                         PortalService.PortalServiceSoapClient ws = new PortalService.PortalServiceSoapClient();
 
-                        string fileName = Utility.FileName(file.filePath, "\\");
+                        string fileName = Utility.FileName(file.filePath, Path.DirectorySeparatorChar.ToString());
                         string actualFolder = "Users\\Clients\\" + clientPath;
                         string sreturn = string.Empty; 
                         if (type == SFPFileType.Organizer)
@@ -257,7 +258,7 @@ namespace SFP
 
                     PortalService.PortalServiceSoapClient ws = new PortalService.PortalServiceSoapClient();
 
-                    string fileName = Utility.FileName(file.filePath, "\\");
+                    string fileName = Utility.FileName(file.filePath, Path.DirectorySeparatorChar.ToString());
                     string actualFolder = "Users\\Clients\\" + pClient.portalName + CurrentPortalData.Instance.FromPreparerFolder;
                     string sreturn = string.Empty;
                     if (type == SFPFileType.Organizer)

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.Xml.Linq;
 using System.Linq;
-using SFPControls;
 
 namespace SFP
 {
@@ -19,8 +18,8 @@ namespace SFP
         {
             // reportsPath must be assigned before defaultOrganizerXML, because the organizer path
             // is built from it.
-            reportsPath = CurrentAppPath() + "REPORTS\\";
-            DDMLoginsXML = CurrentAppPath() + "DDM\\SCODES.DAT";
+            reportsPath = Path.Combine(CurrentAppPath(), "REPORTS") + Path.DirectorySeparatorChar;
+            DDMLoginsXML = Path.Combine(CurrentAppPath(), "DDM", "SCODES.DAT");
             defaultOrganizerXML = reportsPath + "OrganizerXML.xml";
             ddmpreparerXML = new DDMPreparerXML(DDMLoginsXML);
         }
@@ -149,7 +148,7 @@ namespace SFP
 
 
         private bool createPortalAlways = true;
-        private SFPControls.MatchCriteria matchCriteria = SFPControls.MatchCriteria.NameLast4;
+        private MatchCriteria matchCriteria = MatchCriteria.NameLast4;
 
         public MatchCriteria Criteria
         {
@@ -172,20 +171,20 @@ namespace SFP
 
 
         /// <summary>
-        /// Returns the folder up to three characters past the first "BELRITEC" in the upper-cased base
-        /// directory. For "C:\BELRITEC12\BIN\", "BELRITEC" starts at index 3, so the result is the first
-        /// 11 characters, "C:\BELRITEC12\". Without "BELRITEC" in the path, the fixed default is
-        /// returned. The result is always upper case.
+        /// Returns the folder up to three characters past the first "BELRITEC" (in any case) in the
+        /// base directory. For "C:\BELRITEC12\BIN\", "BELRITEC" starts at index 3, so the result is the
+        /// first 14 characters, "C:\BELRITEC12\". Without "BELRITEC" in the path, the fixed default
+        /// BELRITEC12 folder on the root of the program's drive is returned.
         /// </summary>
         public string CurrentAppPath()
         {
             try
             {
-                string path = AppDomain.CurrentDomain.BaseDirectory.ToUpper();
+                string path = AppDomain.CurrentDomain.BaseDirectory;
                 string sdc = "BELRITEC";
-                if (path.Contains(sdc))
-                    return path.Substring(0, path.IndexOf(sdc) + 8);
-                return "c:\\BELRITEC12\\";
+                if (path.ToUpper().Contains(sdc))
+                    return path.Substring(0, path.ToUpper().IndexOf(sdc) + 11);
+                return Path.Combine(Path.GetPathRoot(path), "BELRITEC12") + Path.DirectorySeparatorChar;
             }
             catch (Exception ex)
             {
@@ -307,7 +306,7 @@ namespace SFP
                                                  (new XAttribute("linkSSN", d.linkSSN)),
                                                  new XElement("files",
                                                      from f in d.files.Where(f => f.uploaded.Equals(false))
-                                                         select new XElement("file", new XAttribute("path", f.filePath))))
+                                                         select new XElement("File", new XAttribute("path", f.filePath))))
                                         )
                                      )
                                  );

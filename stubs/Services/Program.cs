@@ -25,6 +25,12 @@ namespace ServiceStandIn
         public SoapFault(string message) : base(message) { }
     }
 
+    /// <summary>Answered with 401 and a Basic challenge, so the client sends its login.</summary>
+    public class LoginRequired : Exception
+    {
+        public LoginRequired() : base("A login is required.") { }
+    }
+
     public static class Program
     {
         public static string DataDir { get; private set; }
@@ -79,6 +85,12 @@ namespace ServiceStandIn
             {
                 reply = service.Handle(action, body, req);
                 Console.WriteLine("{0} {1}", name, action);
+            }
+            catch (LoginRequired)
+            {
+                context.Response.StatusCode = 401;
+                context.Response.AddHeader("WWW-Authenticate", "Basic realm=\"" + name + "\"");
+                return;
             }
             catch (Exception ex)
             {

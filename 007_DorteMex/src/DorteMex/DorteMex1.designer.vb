@@ -9,7 +9,7 @@ Imports System.Xml.Serialization
 Namespace DorteMex
 	
     <Serializable(), _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://wsserver.primaryservices.example/"), _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://wsserver.primaryservices.dortemex.telrotia.com/"), _
      DesignerCategoryAttribute("code"), _
      System.Diagnostics.DebuggerStepThrough(), _
      CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.0.30319.34234")> _
@@ -79,7 +79,7 @@ Namespace DorteMex
      DesignerCategoryAttribute("code"), _
      System.Diagnostics.DebuggerStepThrough(), _
      CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.0.30319.34234"), _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://wsserver.primaryservices.example/")> _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://wsserver.primaryservices.dortemex.telrotia.com/")> _
     Public Class jobQueryCriteria
         Implements INotifyPropertyChanged
 
@@ -146,7 +146,7 @@ Namespace DorteMex
      DesignerCategoryAttribute("code"), _
      System.Diagnostics.DebuggerStepThrough(), _
      CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.0.30319.34234"), _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://wsserver.primaryservices.example/")> _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://wsserver.primaryservices.dortemex.telrotia.com/")> _
     Public Class originalDocument
         Implements INotifyPropertyChanged
 

@@ -203,6 +203,16 @@ namespace SFP.PortalService {
     [System.Diagnostics.DebuggerStepThroughAttribute()]
     [System.Runtime.Serialization.DataContractAttribute(Namespace="http://www.fileportal.example/")]
     public partial class UploadFileResponseBody {
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=0)]
+        public string UploadFileResult;
+        
+        public UploadFileResponseBody() {
+        }
+        
+        public UploadFileResponseBody(string UploadFileResult) {
+            this.UploadFileResult = UploadFileResult;
+        }
     }
 
     [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
@@ -444,5 +454,147 @@ namespace SFP.PortalService {
             this.DownloadFileResult = DownloadFileResult;
             this.fData = fData;
         }
+    }
+
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.ServiceModel.MessageContractAttribute(IsWrapped=false)]
+    public partial class ServiceEntryResponse {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Name="ServiceEntryResponse", Namespace="http://www.fileportal.example/", Order=0)]
+        public SFP.PortalService.ServiceEntryResponseBody Body;
+        
+        public ServiceEntryResponse() {
+        }
+        
+        public ServiceEntryResponse(SFP.PortalService.ServiceEntryResponseBody Body) {
+            this.Body = Body;
+        }
+    }
+
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.Runtime.Serialization.DataContractAttribute(Namespace="http://www.fileportal.example/")]
+    public partial class ServiceEntryResponseBody {
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=0)]
+        public string ServiceEntryResult;
+        
+        public ServiceEntryResponseBody() {
+        }
+        
+        public ServiceEntryResponseBody(string ServiceEntryResult) {
+            this.ServiceEntryResult = ServiceEntryResult;
+        }
+    }
+
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.ServiceModel.MessageContractAttribute(IsWrapped=false)]
+    public partial class UploadFileRequest {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Name="UploadFile", Namespace="http://www.fileportal.example/", Order=0)]
+        public SFP.PortalService.UploadFileRequestBody Body;
+        
+        public UploadFileRequest() {
+        }
+        
+        public UploadFileRequest(SFP.PortalService.UploadFileRequestBody Body) {
+            this.Body = Body;
+        }
+    }
+
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.ServiceModel.MessageContractAttribute(IsWrapped=false)]
+    public partial class UploadOrganizerRequest {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Name="UploadOrganizer", Namespace="http://www.fileportal.example/", Order=0)]
+        public SFP.PortalService.UploadOrganizerRequestBody Body;
+        
+        public UploadOrganizerRequest() {
+        }
+        
+        public UploadOrganizerRequest(SFP.PortalService.UploadOrganizerRequestBody Body) {
+            this.Body = Body;
+        }
+    }
+
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.ServiceModel.MessageContractAttribute(IsWrapped=false)]
+    public partial class UploadOrganizerResponse {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Name="UploadOrganizerResponse", Namespace="http://www.fileportal.example/", Order=0)]
+        public SFP.PortalService.UploadOrganizerResponseBody Body;
+        
+        public UploadOrganizerResponse() {
+        }
+        
+        public UploadOrganizerResponse(SFP.PortalService.UploadOrganizerResponseBody Body) {
+            this.Body = Body;
+        }
+    }
+
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.Runtime.Serialization.DataContractAttribute(Namespace="http://www.fileportal.example/")]
+    public partial class UploadOrganizerResponseBody {
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=0)]
+        public string UploadOrganizerResult;
+        
+        public UploadOrganizerResponseBody() {
+        }
+        
+        public UploadOrganizerResponseBody(string UploadOrganizerResult) {
+            this.UploadOrganizerResult = UploadOrganizerResult;
+        }
+    }
+
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.ServiceModel.MessageContractAttribute(IsWrapped=false)]
+    public partial class DownloadFileAResponse {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Name="DownloadFileAResponse", Namespace="http://www.fileportal.example/", Order=0)]
+        public SFP.PortalService.DownloadFileAResponseBody Body;
+        
+        public DownloadFileAResponse() {
+        }
+        
+        public DownloadFileAResponse(SFP.PortalService.DownloadFileAResponseBody Body) {
+            this.Body = Body;
+        }
+    }
+
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.ServiceModel.ServiceContractAttribute(Namespace="http://www.fileportal.example/", ConfigurationName="PortalService.PortalServiceSoap")]
+    public interface PortalServiceSoap {
+        
+        [System.ServiceModel.OperationContractAttribute(Action="http://www.fileportal.example/ServiceEntry", ReplyAction="*")]
+        SFP.PortalService.ServiceEntryResponse ServiceEntry(SFP.PortalService.ServiceEntryRequest request);
+        
+        [System.ServiceModel.OperationContractAttribute(Action="http://www.fileportal.example/UploadFile", ReplyAction="*")]
+        SFP.PortalService.UploadFileResponse UploadFile(SFP.PortalService.UploadFileRequest request);
+        
+        [System.ServiceModel.OperationContractAttribute(Action="http://www.fileportal.example/UploadFileB", ReplyAction="*")]
+        SFP.PortalService.UploadFileBResponse UploadFileB(SFP.PortalService.UploadFileBRequest request);
+        
+        [System.ServiceModel.OperationContractAttribute(Action="http://www.fileportal.example/UploadOrganizer", ReplyAction="*")]
+        SFP.PortalService.UploadOrganizerResponse UploadOrganizer(SFP.PortalService.UploadOrganizerRequest request);
+        
+        [System.ServiceModel.OperationContractAttribute(Action="http://www.fileportal.example/DownloadFileA", ReplyAction="*")]
+        SFP.PortalService.DownloadFileAResponse DownloadFileA(SFP.PortalService.DownloadFileARequest request);
+        
+        [System.ServiceModel.OperationContractAttribute(Action="http://www.fileportal.example/DownloadFile", ReplyAction="*")]
+        SFP.PortalService.DownloadFileResponse DownloadFile(SFP.PortalService.DownloadFileRequest request);
     }
 }

@@ -10,7 +10,7 @@ namespace SFP.classes
        private static readonly Logger instance = new Logger();
        
        private Logger() {
-           logFilePath = Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory.ToUpper(), Logfilename);
+           logFilePath = Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, Logfilename);
        }
 
        public static Logger Instance

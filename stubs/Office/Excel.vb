@@ -1,0 +1,110 @@
+' Stand-in for the Excel host program (Microsoft.Office.Interop.Excel), the members the suite calls:
+' open a workbook (with its password), add a new one, save it (with a password, or none), close,
+' quit, and the cells of a named sheet. A wrong password raises Excel's error 1004, as the callers
+' expect. File form: OfficeFile.vb. Cells hold what the program puts in; a workbook read from
+' disk has its bytes kept but its cells are not read (no spreadsheet reader here), so they start
+' empty.
+Namespace Excel
+
+    Public Enum XlSaveAsAccessMode
+        xlNoChange = 1
+        xlShared = 2
+        xlExclusive = 3
+    End Enum
+
+    Public Class Application
+        Public Property Visible As Boolean
+        Public ReadOnly Property Workbooks As New Workbooks()
+
+        Public Sub Quit()
+        End Sub
+    End Class
+
+    Public Class Workbooks
+
+        Public Function Open(ByVal Filename As String, Optional ByVal UpdateLinks As Object = Nothing, Optional ByVal [ReadOnly] As Object = Nothing,
+                             Optional ByVal Format As Object = Nothing, Optional ByVal Password As Object = Nothing,
+                             Optional ByVal WriteResPassword As Object = Nothing, Optional ByVal IgnoreReadOnlyRecommended As Object = Nothing,
+                             Optional ByVal Origin As Object = Nothing, Optional ByVal Delimiter As Object = Nothing, Optional ByVal Editable As Object = Nothing,
+                             Optional ByVal Notify As Object = Nothing, Optional ByVal Converter As Object = Nothing, Optional ByVal AddToMru As Object = Nothing,
+                             Optional ByVal Local As Object = Nothing, Optional ByVal CorruptLoad As Object = Nothing) As Workbook
+            Dim wb As New Workbook()
+            wb.Content = OfficeFile.Load(Filename, OfficeFile.Given(Password), 1004, "Excel")
+            wb.FullName = Filename
+            Return wb
+        End Function
+
+        Public Function Add(Optional ByVal Template As Object = Nothing) As Workbook
+            Return New Workbook()
+        End Function
+
+    End Class
+
+    Public Class Workbook
+
+        Friend Content As Byte() = New Byte() {}
+        Friend FullName As String = ""
+
+        Public ReadOnly Property Worksheets As New Sheets()
+
+        Public Sub SaveAs(Optional ByVal Filename As Object = Nothing, Optional ByVal FileFormat As Object = Nothing, Optional ByVal Password As Object = Nothing,
+                          Optional ByVal WriteResPassword As Object = Nothing, Optional ByVal ReadOnlyRecommended As Object = Nothing,
+                          Optional ByVal CreateBackup As Object = Nothing, Optional ByVal AccessMode As XlSaveAsAccessMode = XlSaveAsAccessMode.xlNoChange)
+            Dim target As String = If(OfficeFile.Given(Filename), FullName)
+            OfficeFile.Save(target, Content, OfficeFile.Given(Password))
+            FullName = target
+        End Sub
+
+        Public Sub Close(Optional ByVal SaveChanges As Object = Nothing, Optional ByVal Filename As Object = Nothing, Optional ByVal RouteWorkbook As Object = Nothing)
+        End Sub
+
+    End Class
+
+    ' The workbook's sheets by name; a sheet is made on first use.
+    Public Class Sheets
+        Private ReadOnly byName As New Dictionary(Of String, Worksheet)(StringComparer.OrdinalIgnoreCase)
+
+        Default Public ReadOnly Property Item(ByVal Index As Object) As Object
+            Get
+                Dim name As String = CStr(Index)
+                If Not byName.ContainsKey(name) Then byName(name) = New Worksheet()
+                Return byName(name)
+            End Get
+        End Property
+    End Class
+
+    Public Class Worksheet
+        Public ReadOnly Property Cells As New Range(Me, 0, 0)
+        Friend ReadOnly Values As New Dictionary(Of Long, Object)
+    End Class
+
+    ' Cells(row, column) of a sheet, and the value of one cell.
+    Public Class Range
+        Private ReadOnly sheet As Worksheet
+        Private ReadOnly row, column As Integer
+
+        Friend Sub New(ByVal sheet As Worksheet, ByVal row As Integer, ByVal column As Integer)
+            Me.sheet = sheet
+            Me.row = row
+            Me.column = column
+        End Sub
+
+        Default Public ReadOnly Property Item(ByVal RowIndex As Object, ByVal ColumnIndex As Object) As Range
+            Get
+                Return New Range(sheet, CInt(RowIndex), CInt(ColumnIndex))
+            End Get
+        End Property
+
+        Public Property Value As Object
+            Get
+                Dim v As Object = Nothing
+                sheet.Values.TryGetValue(CLng(row) << 16 Or column, v)
+                Return v
+            End Get
+            Set(ByVal v As Object)
+                sheet.Values(CLng(row) << 16 Or column) = v
+            End Set
+        End Property
+    End Class
+
+End Namespace
