@@ -33,9 +33,9 @@ Public Class SelectScanner
                 ' DoWork.
                 While EZTwain.GetNextSourceName(strb)
                     If (strb.ToString().Trim() = strDefScanner.Trim()) Then
-                        idx = ScannersCMB.Items.Add(strb)
+                        idx = ScannersCMB.Items.Add(strb.ToString())
                     Else
-                        Dim lastindx As Long = ScannersCMB.Items.Add(strb)
+                        Dim lastindx As Long = ScannersCMB.Items.Add(strb.ToString())
                     End If
                 End While
                 ' idx stays -1 when no name matches the default, leaving nothing selected.

@@ -56,7 +56,7 @@ Public Class Scan
                                          "0", _
                                          reply, _
                                          reply.MaxCapacity, _
-                                         Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
+                                         DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
 
         ' The INI value is only the fallback. The registry value wins when present; a missing key
         ' gives Nothing, which unchecks duplex.
@@ -77,7 +77,7 @@ Public Class Scan
                                          "1", _
                                          reply, _
                                          reply.MaxCapacity, _
-                                         Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
+                                         DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
 
         ' Same precedence as duplex, but AddName defaults to checked when both sources are
         ' missing.
@@ -182,8 +182,8 @@ Public Class Scan
                 prefix = 1
             End If
 
-            WritePrivateProfileString("Belritec Document Manager", "Duplex", fileText, Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
-            WritePrivateProfileString("Belritec Document Manager", "AddName", prefix, Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
+            WritePrivateProfileString("Belritec Document Manager", "Duplex", fileText, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
+            WritePrivateProfileString("Belritec Document Manager", "AddName", prefix, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
 
             scanResult = StartScan(scanFrom, fileName, fileText)
 
@@ -247,7 +247,7 @@ Public Class Scan
                                          "1", _
                                          reply, _
                                          reply.MaxCapacity, _
-                                         Path.Combine(DortemexStatus.exeDir, "DMSSetup.INI"))
+                                         DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
 
         ' A blank value, "1" or "True" passes -1 to SetHideUI; any other value passes 0.
         If reply.ToString().Trim() = "" Then

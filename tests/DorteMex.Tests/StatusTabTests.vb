@@ -31,6 +31,7 @@ Public Class StatusTabTests
                                         "12><" & folder & "><Downloaded><1/1/2026><1/3/2026><POPULATE><2",
                                         "9><" & folder & "><Pending><1/4/2026><Not Downloaded><ORGANIZE_TRADES><"})
         Dim f = host.Start()
+        f.TabControl1.SelectedTab = f.StatusPAGE
         Assert.Equal({"7", "9"}, f.JobsLVW.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
         Assert.Equal("ADAMS, ANN (6789)", f.JobsLVW.Items(0).SubItems(1).Text)
         f.ShowCompleteCHK.Checked = False
@@ -78,6 +79,7 @@ Public Class StatusTabTests
         host.BuyTokens(2)
         Dim f = host.Start()
         SubmitTabTests.SubmitJob(host, f, trades:=True)
+        f.TabControl1.SelectedTab = f.StatusPAGE
         Refresh(f)
         f.JobsLVW.Items(0).Checked = True
         Download(f, Sub() f.DownloadBTN.PerformClick())

@@ -14,7 +14,7 @@ Public Class SubmitTabTests
     ' Picks the file in the (cancelled) Add Files dialog, as its FileNames are read either way.
     Friend Shared Function AddFile(f As DortemexStatus, file As String) As List(Of String)
         f.AddFilesDLG.FileName = file
-        Return Dialogs.WhileShowing(Sub() f.AddFilesBTN.PerformClick(), Sub(d) If d.Text = "Open" Then d.Close() Else Host.Press(d, "OK"))
+        Return Dialogs.WhileShowing(Sub() f.AddFilesBTN.PerformClick(), Sub(d) If d.Text = "Open" Then d.Close() Else Host.Press(d, "OK")).Except({"Open"}).ToList()
     End Function
 
     ''' <summary>Builds a ready job for the first client through the tab and submits it.</summary>
