@@ -121,10 +121,12 @@ Partial Public Class DDM
     ''' as well.
     ''' </summary>
     Public Const TAXYEAR As String = "2014"
-    Public Const LicenseKey As String = "YOUR_LICENSE_KEY"
     Public exeDir As String
     Private pTSUserName As String
     Private Const DAT_DESCRIPTION As Long = 1
     Private Const DAT_STATUS As Long = 2
     Private Const DAT_VERIFY As Long = 3
+    ' The list's sort column and order, as the column click leaves them (DDM.4.vb).
+    Private m_SortingColumn As ColumnHeader
+    Private m_SortOrder As SortOrder
 End Class

@@ -274,11 +274,11 @@ Public Class DorteMexBatch
     End Function
 
     Private Sub GetTokens()
-        Dim ws As New DorteMex.PrimaryServicesClient()
+        Dim ws As New DorteMex.DorteMex.PrimaryServicesClient()
         ws.ClientCredentials.UserName.UserName = login
         ws.ClientCredentials.UserName.Password = pw
 
-        Dim tokens As DorteMex.tokenInventoryRsp
+        Dim tokens As DorteMex.DorteMex.tokenInventoryRsp
         Try
             tokens = ws.getTokenInfo
         Catch ex As Exception
@@ -288,7 +288,7 @@ Public Class DorteMexBatch
 
         If tokens.error Then MsgBox(tokens.errorDetails)
 
-        Dim inv As DorteMex.tokenInventory = tokens.tokenInventory
+        Dim inv As DorteMex.DorteMex.tokenInventory = tokens.tokenInventory
         TokensAvailableLBL.Text = inv.balance.ToString
         TokensTotalLBL.Text = inv.bought.ToString
         TokensUsedLBL.Text = (inv.spent + inv.onHold).ToString

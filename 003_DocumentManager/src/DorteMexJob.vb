@@ -291,12 +291,12 @@ Public Class DorteMexJob
 
 
     Private Sub GetTokens()
-        Dim client = New DorteMex.PrimaryServicesClient()
+        Dim client = New DorteMex.DorteMex.PrimaryServicesClient()
 
         client.ClientCredentials.UserName.UserName = login
         client.ClientCredentials.UserName.Password = pw
 
-        Dim ti As DorteMex.tokenInventoryRsp
+        Dim ti As DorteMex.DorteMex.tokenInventoryRsp
         Try
             ti = client.getTokenInfo()
         Catch ex As Exception
@@ -308,7 +308,7 @@ Public Class DorteMexJob
             MsgBox(ti.errorDetails)
         End If
 
-        Dim info As DorteMex.tokenInventory = ti.tokenInventory
+        Dim info As DorteMex.DorteMex.tokenInventory = ti.tokenInventory
         TokensAvailableLBL.Text = info.balance.ToString
         TokensBoughtLBL.Text = info.bought.ToString
         ' Used counts both spent and held tokens. For example, 10 spent + 2 on hold shows 12.

@@ -1,7 +1,7 @@
 Imports System.Threading
 Imports System.ComponentModel
 Imports System.IO
-Imports DocumentManager.DorteMex
+Imports DorteMex.DorteMex
 
 ''' <summary>
 ''' Job list window. The job file GW.CFG in DDM.dataPath has one job per line, with fields joined by
@@ -246,7 +246,7 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
             Exit Sub
         End If
         ' An empty jobQueryCriteria asks the service for every job on the account.
-        Dim Claws As New DorteMex.PrimaryServicesClient
+        Dim Claws As New DorteMex.DorteMex.PrimaryServicesClient
         Claws.ClientCredentials.UserName.UserName = login 'UserID
         Claws.ClientCredentials.UserName.Password = pw 'Password
         Dim inpQuery As New jobQueryCriteria
@@ -290,7 +290,7 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
         Dim clientName As String
 
-        Dim Claws As New DorteMex.PrimaryServicesClient
+        Dim Claws As New DorteMex.DorteMex.PrimaryServicesClient
         Claws.ClientCredentials.UserName.UserName = login 'UserID
         Claws.ClientCredentials.UserName.Password = pw 'Password
 
@@ -423,7 +423,7 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
         Dim tokenRet As tokenInventoryRsp
         Dim tokenInv As tokenInventory
-        Dim Claws As New DorteMex.PrimaryServicesClient
+        Dim Claws As New DorteMex.DorteMex.PrimaryServicesClient
         Claws.ClientCredentials.UserName.UserName = login 'UserID
         Claws.ClientCredentials.UserName.Password = pw 'Password
 

@@ -68,7 +68,7 @@ Public Class EmailControl
                                         .ApplicationName = "Sample Scheduler" _
                                     })
 
-                service.Users.Messages.Send(email1, credential.UderId).Execute() 'send in your email id whose auth token you have received above.
+                service.Users.Messages.Send(email1, credential.UserId).Execute() 'send in your email id whose auth token you have received above.
                 service.Dispose()
                 ' Jumps past the SMTP path to the close step, which also runs after an error has
                 ' been shown.

@@ -31,8 +31,8 @@ Public Class GWDownload
 
     Public downloaded(-1) As String
     Private Sub DownloadGWJobs(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        Dim apiclient As DorteMex.PrimaryServicesClient
-        apiclient = New DorteMex.PrimaryServicesClient()
+        Dim apiclient As DorteMex.DorteMex.PrimaryServicesClient
+        apiclient = New DorteMex.DorteMex.PrimaryServicesClient()
 
         apiclient.ClientCredentials.UserName.UserName = login
         apiclient.ClientCredentials.UserName.Password = pw
@@ -40,14 +40,14 @@ Public Class GWDownload
         Dim cnt As Integer
         cnt = 0
         For Each checked As ListViewItem In checkedlvi
-            Dim newjob As DorteMex.job = New DorteMex.job()
+            Dim newjob As DorteMex.DorteMex.job = New DorteMex.DorteMex.job()
             newjob.id = checked.SubItems(0).Text
 
 
-            Dim dwn As DorteMex.downloadResult = New DorteMex.downloadResult()
+            Dim dwn As DorteMex.DorteMex.downloadResult = New DorteMex.DorteMex.downloadResult()
             dwn.job = newjob
             Try
-                Dim result As DorteMex.downloadResultRsp
+                Dim result As DorteMex.DorteMex.downloadResultRsp
                 result = apiclient.downloadResult(newjob)
                 If result.error = True Then
                     MsgBox("Error code: " & result.errorCode.ToString & " Error Summary: " & result.errorSummary.ToString & " Error Detail: " & result.errorDetails.ToString)

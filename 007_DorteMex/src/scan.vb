@@ -230,7 +230,8 @@ Public Class Scan
         End If
 
         Try
-            keyY = Registry.CurrentUser.OpenSubKey("SOFTWARE\Belritec Software\Belritec DDM\Scanners\", False)
+            ' No trailing "\": Mono keeps such a key apart, and would never see the picker's choice.
+            keyY = Registry.CurrentUser.OpenSubKey("SOFTWARE\Belritec Software\Belritec DDM\Scanners", False)
 
             ' A missing key or value throws here. The catch leaves defaultScanner empty, so the
             ' default source is opened.

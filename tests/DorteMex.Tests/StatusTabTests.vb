@@ -32,10 +32,11 @@ Public Class StatusTabTests
                                         "9><" & folder & "><Pending><1/4/2026><Not Downloaded><ORGANIZE_TRADES><"})
         Dim f = host.Start()
         f.TabControl1.SelectedTab = f.StatusPAGE
-        Assert.Equal({"7", "9"}, f.JobsLVW.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+        ' The list keeps its designer's descending order of job ids (as text).
+        Assert.Equal({"9", "7"}, f.JobsLVW.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
         Assert.Equal("ADAMS, ANN (6789)", f.JobsLVW.Items(0).SubItems(1).Text)
         f.ShowCompleteCHK.Checked = False
-        Assert.Equal({"7", "12", "9"}, f.JobsLVW.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+        Assert.Equal({"9", "7", "12"}, f.JobsLVW.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
         f.JobsLVW.GetType().GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.JobsLVW, {New ColumnClickEventArgs(0)})
         Assert.Equal({"7", "9", "12"}, f.JobsLVW.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
         f.JobsLVW.GetType().GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.JobsLVW, {New ColumnClickEventArgs(0)})
