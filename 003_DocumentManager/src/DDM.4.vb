@@ -521,7 +521,7 @@ Partial Public Class DDM
         GetPrivateProfileString("Belritec Document Manager", "Data Path", "\BelritecDDM\", sb, sb.MaxCapacity, exeDir & "\DMSSetup.INI")
         ' An empty setting or a missing folder falls back to the program folder.
         If sb.ToString.Trim = "" Or Not My.Computer.FileSystem.DirectoryExists(sb.ToString.Trim) Then
-            pdataPath = exeDir.TrimEnd("\") & "\"
+            pdataPath = exeDir.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         Else
             pdataPath = sb.ToString.Trim
         End If
@@ -534,10 +534,10 @@ Partial Public Class DDM
         End If
 
         ' Always ends in exactly one backslash, so callers can append names directly.
-        pdataPath = pdataPath.TrimEnd("\") & "\"
+        pdataPath = pdataPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         DataPathStatusBar.Text = pdataPath.ToUpper
-        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\DocumentStatus.txt") Then
-            Dim bufferText As String = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\DocumentStatus.txt")
+        If My.Computer.FileSystem.FileExists(Path.Combine(Application.StartupPath, "DocumentStatus.txt")) Then
+            Dim bufferText As String = My.Computer.FileSystem.ReadAllText(Path.Combine(Application.StartupPath, "DocumentStatus.txt"))
             Dim sresult As String() = Split(bufferText, vbCrLf)
             ' Item 0 stays blank and the file's lines fill 1 onward. The last split piece is not
             ' copied, e.g. "A" CrLf "B" CrLf "C" shows "", "A", "B". When the file ends in CrLf,

@@ -23,7 +23,7 @@ Partial Public Class DDM
     Private Sub GLobalerrorhandler(ByVal sender As Object, ByVal args As _
                         UnhandledExceptionEventArgs)
         Dim e As Exception = DirectCast(args.ExceptionObject, Exception)
-        Using sw As IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(exeDir.TrimEnd("\") & "\mironix.log", True)
+        Using sw As IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(Path.Combine(exeDir, "mironix.log"), True)
             sw.WriteLine(Now.ToString())
             sw.WriteLine("Message: " + e.Message.ToString())
             sw.WriteLine()
@@ -177,7 +177,12 @@ Partial Public Class DDM
             Case Keys.F9
                 PropertiesToolStripMenuItem.PerformClick()
             Case Keys.F10
-                Process.Start(DdmTree1.getPathFromNode(DdmTree1.SelectedNode))
+                ' Mono opens no folder itself; on Linux the desktop's opener (xdg-open) does.
+                If Path.DirectorySeparatorChar = "/"c Then
+                    Process.Start("xdg-open", """" & DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & """")
+                Else
+                    Process.Start(DdmTree1.getPathFromNode(DdmTree1.SelectedNode))
+                End If
             Case Keys.C And e.Control
                 CopyToClipboardToolStripMenuItem.PerformClick()
             Case Keys.X And e.Control
@@ -190,7 +195,7 @@ Partial Public Class DDM
     End Sub
 
     Private Sub DDM_Load(ByVal sender As System.Object, ByVal e As EventArgs) Handles MyBase.Load
-        Dim pwfile As String = exeDir.TrimEnd("\") & "\DDSPW.DAT"
+        Dim pwfile As String = Path.Combine(exeDir, "DDSPW.DAT")
         If My.Computer.FileSystem.FileExists(pwfile) = False Then
             MsgBox("The Document Manager has detected missing security information." & vbCrLf _
                    & vbCrLf _

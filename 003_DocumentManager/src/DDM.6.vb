@@ -552,6 +552,13 @@ Partial Public Class DDM
     End Sub
 
     Private Sub CloseAllBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseAllBTN.Click
+        ' The selection ends on its cabinet. Moving it there first keeps Mono's CollapseAll, which
+        ' collapses parents before children, from expanding them again to show a deeper selection.
+        Dim cabinetNode As TreeNode = DdmTree1.SelectedNode
+        Do While cabinetNode IsNot Nothing AndAlso cabinetNode.Parent IsNot Nothing
+            cabinetNode = cabinetNode.Parent
+        Loop
+        If cabinetNode IsNot Nothing Then DdmTree1.SelectedNode = cabinetNode
         DdmTree1.CollapseAll()
     End Sub
 

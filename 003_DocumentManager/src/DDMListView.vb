@@ -48,7 +48,7 @@ Public Class DDMListView
         ' The Clients folder under the data path always shows an empty list. The comparison
         ' ignores case, and a trailing backslash on the data path is trimmed, so it matches
         ' whether or not the data path ends in one.
-        If passedFolder.ToUpper = DDM.dataPath.ToUpper.TrimEnd("\") & "\CLIENTS" Then
+        If passedFolder.ToUpper = System.IO.Path.Combine(DDM.dataPath.ToUpper, "CLIENTS") Then
 
         Else
             DirInfo = New System.IO.DirectoryInfo(passedFolder)

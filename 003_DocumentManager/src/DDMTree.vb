@@ -148,7 +148,7 @@ Partial Public Class DDMTree
         Dim tnChild(5000) As TreeNode
         Dim iCount As Int32 = 0
         Try
-            Dim di As New System.IO.DirectoryInfo(ddmPath & tn.FullPath)
+            Dim di As New System.IO.DirectoryInfo(ddmPath & tn.FullPath.Replace("\", System.IO.Path.DirectorySeparatorChar))
             Dim iLevel As Int32 = tn.Level
             Dim diChild As System.IO.DirectoryInfo
             For Each diChild In di.GetDirectories
@@ -182,7 +182,7 @@ Partial Public Class DDMTree
         Dim tnChild(5000) As TreeNode
         Dim iCount As Int32 = 0
         Try
-            Dim di As New System.IO.DirectoryInfo(ddmPath & tn.FullPath)
+            Dim di As New System.IO.DirectoryInfo(ddmPath & tn.FullPath.Replace("\", System.IO.Path.DirectorySeparatorChar))
             Dim iLevel As Int32 = tn.Level
             Dim diChild As System.IO.DirectoryInfo
 
@@ -216,7 +216,7 @@ Partial Public Class DDMTree
         ddmPath = datapath
         ' This makes the root end in exactly one backslash, e.g. "C:\Data\\" gives "C:\Data\".
         ' ddmPath & FullPath is then a disk path: "C:\Data\" & "CLIENTS\A\Smith".
-        ddmPath = ddmPath.TrimEnd(New Char() {"\"c}) + "\"
+        ddmPath = ddmPath.TrimEnd(New Char() {"\"c, System.IO.Path.DirectorySeparatorChar}) + System.IO.Path.DirectorySeparatorChar
 
         If My.Computer.FileSystem.DirectoryExists(datapath) Then
             Dim diTemp As New System.IO.DirectoryInfo(datapath)
@@ -380,7 +380,7 @@ Partial Public Class DDMTree
         ' DDM.dataPath is removed case-insensitively, because the whole path is upper-cased first.
         nodePath = nodePath.ToUpper.Replace(DDM.dataPath.ToUpper, "")
 
-        Dim nodeNames() As String = nodePath.Split(New Char() {"\"c})
+        Dim nodeNames() As String = nodePath.Split(New Char() {"\"c, System.IO.Path.DirectorySeparatorChar})
         Dim tnc As TreeNodeCollection = Nodes
         Dim count As Long = 0
         Dim limit As Long = nodeNames.Length
@@ -415,7 +415,7 @@ Partial Public Class DDMTree
 
     Public Function getPathFromNode(ByVal tn As TreeNode) As String
         Dim path As String
-        path = ddmPath & tn.FullPath
+        path = ddmPath & tn.FullPath.Replace("\", System.IO.Path.DirectorySeparatorChar)
         Return path
     End Function
 

@@ -68,7 +68,7 @@ Public Class UpdateManager
         Dim files As ObjectModel.ReadOnlyCollection(Of String)
         Dim sLine As String
         Dim fileName As String
-        notesDir = notesDir.TrimEnd("\") & "\SERVPACK\NOTES"
+        notesDir = Path.Combine(notesDir, "SERVPACK", "NOTES")
         Dim lstSort As ListViewItem
         Dim strName As StreamReader
         Try

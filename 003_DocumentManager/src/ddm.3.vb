@@ -225,7 +225,7 @@ Partial Public Class DDM
                 End If
             Next
             Try
-                MkDir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & newName)
+                MkDir(Path.Combine(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), newName))
                 ' The drawer's key and text are both the entered name. Image index 1 marks a
                 ' drawer.
                 TN = DdmTree1.SelectedNode.Nodes.Add(newName, newName, 1, 1)
@@ -251,7 +251,7 @@ Partial Public Class DDM
                 End If
             Next
             Try
-                MkDir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & newName)
+                MkDir(Path.Combine(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), newName))
                 ' Image index 2 marks a folder.
                 TN = DdmTree1.SelectedNode.Nodes.Add(newName, newName, 2, 2)
                 DdmTree1.SelectedNode = TN
@@ -350,7 +350,7 @@ Partial Public Class DDM
                 ' The sibling path is built by cutting the current path at its last backslash. For
                 ' example, "D:\Data\Office\Bills" renamed to "Receipts" checks
                 ' "D:\Data\Office\Receipts".
-                If My.Computer.FileSystem.DirectoryExists(DdmTree1.getPathFromNode(DdmTree1.SelectedNode).Remove(DdmTree1.getPathFromNode(DdmTree1.SelectedNode).LastIndexOf("\")) & "\" & newName) = True Then
+                If My.Computer.FileSystem.DirectoryExists(DdmTree1.getPathFromNode(DdmTree1.SelectedNode).Remove(DdmTree1.getPathFromNode(DdmTree1.SelectedNode).LastIndexOf(Path.DirectorySeparatorChar)) & Path.DirectorySeparatorChar & newName) = True Then
                     MsgBox("A folder with the new name already exists.  Please try again.", MsgBoxStyle.Critical, "Rename Error")
                     Exit Sub
                 Else

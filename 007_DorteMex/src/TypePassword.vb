@@ -154,8 +154,9 @@ Public Class TypePassword
                 End If
             Else
                 MsgBox("An error occured during the PDF password reset.  Error - " & pdfComp.LastErrorCode.ToString, MsgBoxStyle.Critical, "PDF Error")
-                ' Restores the original from the untouched backup after a failed decryption.
-                FileSystem.Kill(fileName)
+                ' Restores the original from the untouched backup after a failed decryption, which
+                ' may have written no output to remove.
+                If My.Computer.FileSystem.FileExists(fileName) Then FileSystem.Kill(fileName)
                 FileSystem.Kill(tempEncr)
                 FileSystem.FileCopy(_tempEncr, fileName)
                 FileSystem.Kill(_tempEncr)

@@ -90,6 +90,8 @@ namespace ServiceStandIn
             {
                 context.Response.StatusCode = 401;
                 context.Response.AddHeader("WWW-Authenticate", "Basic realm=\"" + name + "\"");
+                context.Response.KeepAlive = false;
+                context.Response.ContentLength64 = 0;
                 return;
             }
             catch (Exception ex)

@@ -6,19 +6,20 @@ Imports DorteMex
 
 ''' <summary>
 ''' A tax program's folders as DorteMex finds them (working directory BELRITEC14, ..\cf\Config.14,
-''' BELRITEC14\DBF with name14.ndx, client folders under BELRITEC14\DT) and the service stand-in on
-''' the port of this project's app.config, with one account and no tokens.
+''' BELRITEC14\DBF with name14.ndx, client folders under BELRITEC14\DT) and an account of its own,
+''' with no tokens, at the service stand-in on the port of this project's app.config (one stand-in
+''' for the test run: a client keeps its connections to it).
 ''' </summary>
 Public Class Host
     Implements IDisposable
 
     Public Const Port As Integer = 8741
-    Public Const Login As String = "firm42"
+    Public ReadOnly Acct As Integer = New Random().Next(10000, 99999)
     Public Shared ReadOnly Clients As (Name As String, Ssn As Integer)() = {("ADAMS, ANN", 123456789), ("BAKER, BOB", 222334444)}
     Public ReadOnly Root As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-    Public ReadOnly Data As String
+    Public Shared ReadOnly Data As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "GWAuthorize")).Parent.FullName
     Public ReadOnly Dbf As String
-    Private ReadOnly service As Process
+    Private Shared service As Process
     Private ReadOnly cwd As String = Environment.CurrentDirectory
 
     Public Sub New()
@@ -28,7 +29,7 @@ Public Class Host
         Dim cfg = New String(" "c, 4412).ToCharArray()
         Dim put = Sub(off As Integer, value As String) value.CopyTo(0, cfg, off, value.Length)
         put(0, Path.Combine(prog, "DT") & "/")
-        put(1226, "4242")
+        put(1226, Acct.ToString)
         put(3846, "0")
         put(4239, "pass42")
         put(4410, "..")
@@ -41,10 +42,12 @@ Public Class Host
             Next
         End Using
         Environment.CurrentDirectory = prog
-        Data = Directory.CreateDirectory(Path.Combine(Root, "service", "GWAuthorize")).Parent.FullName
-        File.WriteAllText(Path.Combine(Data, "GWAuthorize", "accounts.txt"), "4242|pass42|" & Login & "|svc42|0" & vbLf)
+        File.AppendAllText(Path.Combine(Data, "GWAuthorize", "accounts.txt"), Acct & "|pass42|" & Login & "|svc" & Acct & "|0" & vbLf)
+        If service IsNot Nothing Then Return
         Dim exe = Path.Combine(Path.GetDirectoryName(GetType(DortemexStatus).Assembly.Location), "ServiceStandIn.exe")
-        service = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & Port & " """ & Data & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        ' The stand-in ends with this test process.
+        Dim watch = "mono '" & exe & "' " & Port & " '" & Data & "' >/dev/null & s=$!; while kill -0 " & Process.GetCurrentProcess().Id & " 2>/dev/null; do sleep 1; done; kill $s"
+        service = Process.Start(New ProcessStartInfo("sh", "-c """ & watch & """") With {.UseShellExecute = False})
         For i = 1 To 100
             Try
                 Using New TcpClient("127.0.0.1", Port)
@@ -117,12 +120,16 @@ Public Class Host
             First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
     End Sub
 
+    Public ReadOnly Property Login As String
+        Get
+            Return "firm" & Acct
+        End Get
+    End Property
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
             f.Dispose()
         Next
         Environment.CurrentDirectory = cwd
-        If Not service.HasExited Then service.Kill()
-        service.WaitForExit()
     End Sub
 End Class

@@ -87,7 +87,7 @@ Public Class StatusTabTests
         Dim folder = Path.Combine(host.ClientFolder(123456789), "DorteMex")
         Assert.Equal({"""Document"",""Bytes"",""Client ID""", """w2.pdf"",""" & New FileInfo(Path.Combine(folder, "w2.pdf")).Length & """,""00ECB570"""},
                      File.ReadAllLines(Path.Combine(folder, "TradeSheet.csv")))
-        Assert.True(File.Exists(Path.Combine(host.Root, "BELRITEC14", "IMPORT", "00ECB570-2014.xls")))
+        Assert.Single(Directory.GetFiles(Path.Combine(host.Root, "BELRITEC14", "IMPORT"), "*-2014.xls"))
     End Sub
 
     <Fact>

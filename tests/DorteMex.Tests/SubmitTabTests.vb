@@ -107,9 +107,9 @@ Public Class SubmitTabTests
         Assert.Equal("POPULATE", line(5))
         Assert.StartsWith("SENT", JobFiles().Single())
         Assert.Empty(f.SavedJobsLVW.Items)
-        Dim stored = XElement.Load(Path.Combine(host.Data, "PrimaryServices", Host.Login, "jobs", "1001", "job.xml"))
+        Dim stored = XElement.Load(Path.Combine(Host.Data, "PrimaryServices", host.Login, "jobs", "1001", "job.xml"))
         Assert.Equal("00ECB570", stored.Element("clientId").Value)
-        Assert.True(File.Exists(Path.Combine(host.Data, "PrimaryServices", Host.Login, "jobs", "1001", "gwtosend.zip")))
+        Assert.True(File.Exists(Path.Combine(Host.Data, "PrimaryServices", host.Login, "jobs", "1001", "gwtosend.zip")))
     End Sub
 
     ' The service refuses a job that costs more tokens than the account has; a second job for the
@@ -126,7 +126,7 @@ Public Class SubmitTabTests
         Assert.Contains("Already Submitted", SubmitJob(host, f))
         Dim lines = File.ReadAllLines(host.GWCfg)
         Assert.Equal({"1001", "1002"}, lines.Select(Function(l) l.Split({"><"}, StringSplitOptions.None)(0)))
-        Dim second = XElement.Load(Path.Combine(host.Data, "PrimaryServices", Host.Login, "jobs", "1002", "job.xml"))
+        Dim second = XElement.Load(Path.Combine(Host.Data, "PrimaryServices", host.Login, "jobs", "1002", "job.xml"))
         Assert.Equal("00ECB570 (1)", second.Element("clientId").Value)
     End Sub
 

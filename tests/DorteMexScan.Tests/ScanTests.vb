@@ -34,8 +34,11 @@ Public Class ScanTests
                                         If d Is dlg Then
                                             If dlg.FileNameCombo.Enabled Then dlg.FileNameCombo.Text = name
                                             If ext IsNot Nothing Then ext.Checked = True
-                                            dlg.OKBTN.PerformClick()
-                                            If dlg.Visible Then dlg.Close()
+                                            ' Clicked after this tick, so the next ticks answer its messages.
+                                            dlg.BeginInvoke(Sub()
+                                                                dlg.OKBTN.PerformClick()
+                                                                If dlg.Visible Then dlg.Close()
+                                                            End Sub)
                                         Else
                                             d.Close()
                                         End If
@@ -117,6 +120,9 @@ Public Class ScanTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' The next program run opens the default source again, simplex.
+        Registry.SetValue(Scanners, "Default Scanner", "")
+        Registry.SetValue(Scanners, "Duplex", "0")
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
             f.Dispose()
         Next

@@ -1,0 +1,62 @@
+Imports System.IO
+
+Public Class ProgramTests
+    Private ReadOnly cab As New Cabinet()
+    Private Const Folder As String = "OFFICE\Policies\2014"
+
+    Private Function Ini() As String
+        Return File.ReadAllText(Path.Combine(cab.Prog, "DMSSetup.INI"))
+    End Function
+
+    ' The command line names a folder to select; on Exit the window's size, state and the folder
+    ' are kept, and the next start without arguments restores them. (Without a window manager
+    ' the window cannot be maximized here, so the state kept is "not maximized".)
+    <Fact>
+    Public Sub ExitKeepsSizeStateAndFolderForTheNextStart()
+        Using p As New Program(cab, Path.Combine(cab.Data, "OFFICE", "Policies", "2014"), "")
+            Program.XDoTool("windowsize " & p.Window & " 900 650")
+            Threading.Thread.Sleep(800)
+            p.ExitByMenu()
+        End Using
+        ' The form's size is the window's with its borders.
+        Dim width = Program.Setting(cab, "Width"), height = Program.Setting(cab, "Height")
+        Assert.Equal(Folder, Program.Setting(cab, "SearchFolder"))
+        Assert.InRange(CInt(width), 900, 920)
+        Assert.InRange(CInt(height), 650, 690)
+        Assert.Contains("Maximized=0", Ini())
+
+        Using p As New Program(cab)
+            p.ExitByMenu()
+        End Using
+        Assert.Equal(Folder, Program.Setting(cab, "SearchFolder"))
+        Assert.Equal(width, Program.Setting(cab, "Width"))
+        Assert.Equal(height, Program.Setting(cab, "Height"))
+    End Sub
+
+    ' A second start hands its folder to the one already running, and ends.
+    <Fact>
+    Public Sub SecondStartHandsItsFolderToTheFirst()
+        Using first As New Program(cab)
+            Using second As New Program(cab, Path.Combine(cab.Data, "OFFICE", "Policies", "2014"), "")
+                Assert.True(second.Proc.WaitForExit(20000), "the second start did not end")
+            End Using
+            Threading.Thread.Sleep(1000)
+            first.ExitByMenu()
+        End Using
+        Assert.Equal(Folder, Program.Setting(cab, "SearchFolder"))
+    End Sub
+
+    ' UPDATE on the command line opens the Update Manager, which lists the release notes.
+    <Fact>
+    Public Sub UpdateArgumentOpensTheUpdateManager()
+        Using p As New Program(cab, "UPDATE")
+            Dim found = ""
+            For i = 1 To 20
+                found = Program.XDoTool("search --onlyvisible --pid " & p.Proc.Id & " --name ""Update Manager""").Trim()
+                If found <> "" Then Exit For
+                Threading.Thread.Sleep(500)
+            Next
+            Assert.NotEqual("", found)
+        End Using
+    End Sub
+End Class
