@@ -50,8 +50,7 @@ Public Class CreateFilePassword
     End Sub
     Public Sub SetOldPassword(ByVal fileName As String, ByVal newpass As String, ByVal remove As Long)
 
-        'NOTE -- the Datafile is always upper case
-        Dim datafile As String = fileName.ToUpper.Replace(System.IO.Path.GetExtension(fileName).ToUpper, ".DAT")
+        Dim datafile As String = fileName.Replace(System.IO.Path.GetExtension(fileName), ".dat")
 
         Dim arrText(0) As String
         Dim encode As System.Text.Encoding = System.Text.Encoding.Default
@@ -83,7 +82,7 @@ Public Class CreateFilePassword
         If My.Computer.FileSystem.FileExists(datafile) Then
             FileOpen(f1, datafile, OpenMode.Input)
             aline = LineInput(f1)
-            If Not aline.StartsWith("") Then
+            If Not aline.StartsWith(Chr(1)) Then
                 'we have previous line here
                 ReDim Preserve arrText(arrText.GetUpperBound(0) + 1)
                 arrText(arrText.GetUpperBound(0)) = aline

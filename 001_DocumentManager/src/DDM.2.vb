@@ -40,6 +40,7 @@ Partial Public Class DDM
         End Get
         Set(ByVal value As String)
             pdataPath = value
+            Global.DorteMex.DortemexStatus.dataPath = value
         End Set
     End Property
 
@@ -270,12 +271,12 @@ Partial Public Class DDM
                 ' MkDir throws if the folder already exists on disk or the path is invalid, and
                 ' the Catch reports it. For example, "C:\Data\Smith" plus "Letters" gives
                 ' "C:\Data\Smith\Letters".
-                MkDir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strName)
+                MkDir(Path.Combine(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), strName))
 
                 ' The node key and text are both the typed name with image index 0, and Tag keeps
                 ' the full disk path.
                 tn = DdmTree1.SelectedNode.Nodes.Add(strName, strName, 0, 0)
-                tn.Tag = DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strName
+                tn.Tag = Path.Combine(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), strName)
                 DdmTree1.SelectedNode = tn
             Catch ex As Exception
                 MsgBox("Unable to create folder: " & ex.Message & ".", MsgBoxStyle.Critical, "Folder Error")
@@ -307,7 +308,7 @@ Partial Public Class DDM
                 ' Builds the sibling path by cutting the selected path at its last backslash and
                 ' appending the new name. For example, renaming "C:\Data\Smith\Letters" to "Mail"
                 ' checks "C:\Data\Smith\Mail".
-                If My.Computer.FileSystem.DirectoryExists(DdmTree1.getPathFromNode(DdmTree1.SelectedNode).Remove(DdmTree1.getPathFromNode(DdmTree1.SelectedNode).LastIndexOf("\")) & "\" & newName) Then
+                If My.Computer.FileSystem.DirectoryExists(Path.Combine(DdmTree1.getPathFromNode(DdmTree1.SelectedNode).Remove(DdmTree1.getPathFromNode(DdmTree1.SelectedNode).LastIndexOf(Path.DirectorySeparatorChar)), newName)) Then
                     MsgBox("A folder with the new name already exists.  Please try again.", MsgBoxStyle.Critical, "Rename Error")
                     Exit Sub        '** end
                 Else

@@ -48,7 +48,7 @@ Partial Public Class DDM
         End If
 
 
-        If My.Computer.FileSystem.FileExists(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strFileName) Then
+        If My.Computer.FileSystem.FileExists(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName) Then
             MsgBox(strFileName & " already exists.", MsgBoxStyle.Exclamation, Me.dialogTitle)
             ' FindItemWithText matches the first item whose text starts with this string.
             item = DdmListView1.FindItemWithText(strFileName.TrimEnd("."c))
@@ -64,7 +64,7 @@ Partial Public Class DDM
                 ' Word is left visible and running so the user can edit the new document.
                 ' Releasing the references below does not close it.
                 oWordApp.Visible = True
-                oWordDoc.SaveAs(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strFileName)
+                oWordDoc.SaveAs(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName)
 
                 ' We don't need them any more
                 oWordApp = Nothing
@@ -94,7 +94,7 @@ Partial Public Class DDM
 
         ' Dir returns an empty string when no file matches, so a non-empty result means the file
         ' exists.
-        If Not Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strFileName) = "" Then
+        If Not Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName) = "" Then
             MsgBox(strFileName & " already exists.", MsgBoxStyle.Exclamation, Me.dialogTitle)
             item = DdmListView1.FindItemWithText(strFileName.TrimEnd("."c))
             item.Selected = True
@@ -105,7 +105,7 @@ Partial Public Class DDM
                 Dim oExcelBook As Microsoft.Office.Interop.Excel.Workbook
                 oExcelBook = oExcelApp.Workbooks.Add()
                 oExcelApp.Visible = True
-                oExcelBook.SaveAs(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strFileName.TrimEnd("."c))
+                oExcelBook.SaveAs(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName.TrimEnd("."c))
                 ' We don't need them any more
                 oExcelApp = Nothing
                 oExcelBook = Nothing
@@ -133,7 +133,7 @@ Partial Public Class DDM
         End If
 
 
-        If Not Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strFileName) = "" Then
+        If Not Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName) = "" Then
             MsgBox(strFileName & " already exists.", MsgBoxStyle.Exclamation, Me.dialogTitle)
             item = DdmListView1.FindItemWithText(strFileName.TrimEnd("."c))
             item.Selected = True
@@ -146,12 +146,17 @@ Partial Public Class DDM
                 i = FreeFile()
 
                 ' Create New Text File on disk
-                FileOpen(CInt(i), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strFileName, OpenMode.Output)
+                FileOpen(CInt(i), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName, OpenMode.Output)
                 FileClose(CInt(i))
 
                 ' The path is quoted so a folder or file name that contains spaces reaches the
-                ' shell as a single argument.
-                Process.Start("""" & DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strFileName & """")
+                ' shell as a single argument. Mono starts no document itself; on Linux the
+                ' desktop's opener (xdg-open) does.
+                If Path.DirectorySeparatorChar = "/"c Then
+                    Process.Start("xdg-open", """" & DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName & """")
+                Else
+                    Process.Start("""" & DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName & """")
+                End If
             Catch ex As Exception
                 MsgBox("Unable to create file: " & ex.Message & ".", MsgBoxStyle.Critical, "File Error")
             End Try
@@ -185,7 +190,7 @@ Partial Public Class DDM
         If saveDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             ' This strips the chosen file name to get its folder. For example, "C:\Docs\a.doc"
             ' becomes "C:\Docs".
-            Dim strDestination As String = saveDlg.FileName.Replace("\" & Path.GetFileName(saveDlg.FileName), "")
+            Dim strDestination As String = saveDlg.FileName.Replace(Path.DirectorySeparatorChar & Path.GetFileName(saveDlg.FileName), "")
 
             For Each item As ListViewItem In DdmListView1.SelectedItems
                 ' Sub-item 5 holds the full path of the file on disk. Every handler here reads the
@@ -200,17 +205,16 @@ Partial Public Class DDM
                 DefaultDir = strSourceFile
 
                 Try
-                    ' AllDialogs shows the shell's progress and overwrite prompts. DoNothing makes
-                    ' a user cancel return quietly instead of throwing.
-                    My.Computer.FileSystem.CopyFile(DefaultDir, saveDlg.FileName, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+                    ' The plain overload: Mono has no shell progress or overwrite prompts.
+                    My.Computer.FileSystem.CopyFile(DefaultDir, saveDlg.FileName)
                     'Begin DAT Files
                     If My.Computer.FileSystem.FileExists(strSourceFile.Replace(Path.GetExtension(strSourceFile), ".dat")) Then
 
-                        My.Computer.FileSystem.CopyFile(strSourceFile.Replace(Path.GetExtension(strSourceFile), ".dat"), strDestination & "\" & Path.GetFileNameWithoutExtension(saveDlg.FileName) & ".dat", FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+                        My.Computer.FileSystem.CopyFile(strSourceFile.Replace(Path.GetExtension(strSourceFile), ".dat"), strDestination & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(saveDlg.FileName) & ".dat")
                         ' Both sides are logged: the source records the export and the new copy
                         ' records where it came from.
-                        Me.AddDatInfo(strSourceFile.Replace(Path.GetExtension(strSourceFile), ".dat"), 0, "Exported to " & strDestination & "\" & Path.GetFileName(strSourceFile))
-                        Me.AddDatInfo(strDestination & "\" & Path.GetFileNameWithoutExtension(saveDlg.FileName) & ".dat", 0, "Imported from " & DefaultDir)
+                        Me.AddDatInfo(strSourceFile.Replace(Path.GetExtension(strSourceFile), ".dat"), 0, "Exported to " & strDestination & Path.DirectorySeparatorChar & Path.GetFileName(strSourceFile))
+                        Me.AddDatInfo(strDestination & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(saveDlg.FileName) & ".dat", 0, "Imported from " & DefaultDir)
                     End If
                     'End DAT Files
                 Catch ex As Exception
@@ -288,7 +292,12 @@ Partial Public Class DDM
         End If
 
         Try
-            Process.Start(strFile)
+            ' Mono starts no document itself; on Linux the desktop's opener (xdg-open) does.
+            If Path.DirectorySeparatorChar = "/"c Then
+                Process.Start("xdg-open", """" & strFile & """")
+            Else
+                Process.Start(strFile)
+            End If
             ' The log path comes from the list's path rather than strFile, so it follows the
             ' listed file even after the DLF lookup.
             Me.AddDatInfo(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), 0, "Document Opened.")
@@ -425,6 +434,7 @@ Partial Public Class DDM
         If Not preferredDropEffect Is Nothing Then
 
             'Read the drop effect bytes from the memory stream
+            preferredDropEffect.Position = 0 ' Mono hands back the writer's own stream, left at its end.
             preferredDropEffect.Read(dropEffectBytes, 0, dropEffectBytes.Length)
         End If
 
@@ -432,7 +442,9 @@ Partial Public Class DDM
         Dim fileList As System.Collections.Specialized.StringCollection
         Dim File As String
 
-        fileList = Clipboard.GetFileDropList
+        ' Mono's GetFileDropList casts the FileDrop String() to a StringCollection and throws: it is read as set.
+        fileList = New System.Collections.Specialized.StringCollection
+        If Clipboard.ContainsFileDropList() Then fileList.AddRange(Clipboard.GetData(DataFormats.FileDrop))
 
         ' fileList is read once before the loop. Clearing the clipboard inside the loop does not
         ' stop the remaining files from being processed.
@@ -444,29 +456,29 @@ Partial Public Class DDM
                 ' Copy
                 Try
 
-                    My.Computer.FileSystem.CopyFile(File, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileName(File), FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.CopyFile(File, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(File))
                     ' Copy DAT File
-                    My.Computer.FileSystem.CopyFile(File.Replace(Path.GetExtension(File), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(File) & ".dat", FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.CopyFile(File.Replace(Path.GetExtension(File), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(File) & ".dat")
 
                 Catch ex As Exception
 
                 End Try
                 ' Log DAT Info
-                Me.AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(File) & ".dat", 0, "Copied from " & File)
+                Me.AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(File) & ".dat", 0, "Copied from " & File)
 
 
             Else
                 'Cut
                 Try
                     ' Move File
-                    My.Computer.FileSystem.MoveFile(File, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileName(File), FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.MoveFile(File, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(File))
                     ' Move DAT File
-                    My.Computer.FileSystem.MoveFile(File.Replace(Path.GetExtension(File), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(File) & ".dat", FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.MoveFile(File.Replace(Path.GetExtension(File), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(File) & ".dat")
 
                 Catch ex As Exception
                 End Try
                 ' Log Dat Info
-                Me.AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(File) & ".dat", 0, "Cut from " & File)
+                Me.AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(File) & ".dat", 0, "Cut from " & File)
                 ' Clearing after a cut stops a second paste from trying to move files that have
                 ' already been moved.
                 Clipboard.Clear()
@@ -491,9 +503,9 @@ Partial Public Class DDM
                 For Each strFile In dlg.FileNames
                     ' Each file keeps its own name in the selected folder. A .dat entry is logged
                     ' for it even if no .dat existed before.
-                    My.Computer.FileSystem.CopyFile(strFile, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileName(strFile), FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.CopyFile(strFile, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(strFile))
                     ' Log DAT Info
-                    Me.AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(strFile) & ".dat", 0, "Imported from " & strFile)
+                    Me.AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(strFile) & ".dat", 0, "Imported from " & strFile)
 
                 Next
 
@@ -542,18 +554,18 @@ Partial Public Class DDM
 
                 ' The new name keeps the original extension and lands in the selected folder. For
                 ' example, "old.doc" renamed to "new" becomes "new.doc".
-                Rename(DdmListView1.SelectedItems(0).SubItems(5).Text, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strNewName & Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text))
+                Rename(DdmListView1.SelectedItems(0).SubItems(5).Text, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strNewName & Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text))
 
                 ' The list has not been refreshed yet, so SelectedItems still holds the old path.
                 ' That lets the old .dat be located and renamed to match.
                 If My.Computer.FileSystem.FileExists(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat")) = True Then
-                    Rename(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strNewName & ".dat")
+                    Rename(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strNewName & ".dat")
 
                 End If
 
                 ' The rename is logged into the renamed .dat, with the old file name as the
                 ' origin.
-                Me.AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strNewName & ".dat", 0, "Document Renamed from " & Path.GetFileName(DdmListView1.SelectedItems(0).SubItems(5).Text))
+                Me.AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strNewName & ".dat", 0, "Document Renamed from " & Path.GetFileName(DdmListView1.SelectedItems(0).SubItems(5).Text))
 
             Catch ex As Exception
                 MsgBox("An error occured trying to perfrom this operation.  " & ex.Message, MsgBoxStyle.Critical, "Rename Document")

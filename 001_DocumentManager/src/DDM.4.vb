@@ -41,9 +41,8 @@ Partial Public Class DDM
             End If
 
             Try
-                ' With DoNothing, cancelling the shell confirmation skips this file without an
-                ' exception, and the loop goes on to the next one.
-                My.Computer.FileSystem.DeleteFile(dmsFileName, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin, Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                ' Mono has neither the Recycle Bin nor the shell's dialog: the file is deleted.
+                My.Computer.FileSystem.DeleteFile(dmsFileName)
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try
@@ -133,7 +132,7 @@ Partial Public Class DDM
 
                 ' Create file name and path
 
-                FileOpen(FileNum, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & linkedFileName, OpenMode.Output) ' Open file.
+                FileOpen(FileNum, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & linkedFileName, OpenMode.Output) ' Open file.
                 ' Writes the extension without its dot, then the full path, with no separator and
                 ' no newline. For example, "pdfC:\Docs\a.pdf". GetDLFName finds where the path
                 ' starts.
@@ -176,7 +175,7 @@ Partial Public Class DDM
         ' Stored as -1 or 0; on load any nonzero value means maximized.
         If Me.WindowState = FormWindowState.Maximized Then fMax = -1
 
-        WritePrivateProfileString("Dimensions", "Maximized", fMax, exeDir.TrimEnd("\") & "\DMSSetup.INI")
+        WritePrivateProfileString("Dimensions", "Maximized", fMax, Path.Combine(exeDir, "DMSSetup.INI"))
 
         ' The saved tree path is restored by selectTreeNodeFromTreePath when the form is shown.
         If IsNothing(DdmTree1.SelectedNode) = False Then Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\Fabrikam Labs\DDM", "SearchFolder", DdmTree1.SelectedNode.FullPath)
@@ -192,8 +191,8 @@ Partial Public Class DDM
 
         ' Each line of the file becomes a status choice, with an empty entry first. The last split
         ' entry is dropped, so the file must end with a newline: "A\r\nB\r\n" gives "", "A", "B".
-        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\DocumentStatus.txt") Then
-            Dim tmpString As String = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\DocumentStatus.txt")
+        If My.Computer.FileSystem.FileExists(Path.Combine(Application.StartupPath, "DocumentStatus.txt")) Then
+            Dim tmpString As String = My.Computer.FileSystem.ReadAllText(Path.Combine(Application.StartupPath, "DocumentStatus.txt"))
             Dim lines() As String = Split(tmpString, vbNewLine)
             ReDim records(lines.GetUpperBound(0))
             records(0) = ""
@@ -220,7 +219,7 @@ Partial Public Class DDM
 
             If Me.Height < 400 Then Me.Height = 400
 
-            GetPrivateProfileString("Dimensions", "Maximized", "0", ProDir, ProDir.MaxCapacity, exeDir & "\DMSSetup.INI")
+            GetPrivateProfileString("Dimensions", "Maximized", "0", ProDir, ProDir.MaxCapacity, Path.Combine(exeDir, "DMSSetup.INI"))
 
             ' Val of "-1" is nonzero and counts as True; "0" or an unreadable value keeps the
             ' normal state.
@@ -250,7 +249,7 @@ Partial Public Class DDM
     Private Sub GLobalerrorhandler(ByVal sender As Object, ByVal args As UnhandledExceptionEventArgs)
         Dim Ex As Exception = CType(args.ExceptionObject, Exception)
         ' Appends the message and any inner exception to drkdms.log in the program folder.
-        Using writer As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(exeDir.TrimEnd("\") & "\drkdms.log", True)
+        Using writer As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(Path.Combine(exeDir, "drkdms.log"), True)
             writer.Write(Ex.Message.ToString())
             If Ex.InnerException IsNot Nothing Then writer.Write(Ex.InnerException.ToString())
             writer.Close()
@@ -269,6 +268,8 @@ Partial Public Class DDM
         ' also fills a menu, so it must run after InitializeComponent.
         Try
             exeDir = Application.StartupPath
+            ' The Scan form (DorteMex.exe) reads the program folder and data path from its DortemexStatus.
+            Global.DorteMex.DortemexStatus.exeDir = exeDir
             ' A licensing failure is only shown, and the form still opens.
             EZTwain.SetVendorKey("YOUR_VENDOR_NAME", 0)
         Catch ex As Exception
@@ -351,7 +352,7 @@ Partial Public Class DDM
     Private Sub CopyToCDToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CopyToCDToolStripMenuItem.Click
         ' The burn folder is made inside the client folder and deleted with its contents
         ' afterwards. A failed delete is only reported.
-        Dim tmpPath As String = DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\DDMTempBurnFolder"
+        Dim tmpPath As String = Path.Combine(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), "DDMTempBurnFolder")
 
         If Not My.Computer.FileSystem.DirectoryExists(tmpPath) Then
             MkDir(tmpPath)
@@ -412,7 +413,12 @@ Partial Public Class DDM
             Case Keys.F9
                 PropertiesToolStripMenuItem.PerformClick()
             Case Keys.F10
-                Process.Start(DdmTree1.getPathFromNode(DdmTree1.SelectedNode))
+                ' Mono opens no folder itself; on Linux the desktop's opener (xdg-open) does.
+                If Path.DirectorySeparatorChar = "/"c Then
+                    Process.Start("xdg-open", """" & DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & """")
+                Else
+                    Process.Start(DdmTree1.getPathFromNode(DdmTree1.SelectedNode))
+                End If
             ' e.Control is -1 when Ctrl is held, leaving Keys.C. Otherwise the case value becomes
             ' 0, which matches no real key, so only Ctrl+C fires.
             Case Keys.C And e.Control
@@ -438,8 +444,8 @@ Partial Public Class DDM
 
         ' Read before the arguments are parsed, so the paths taken from the command line below are
         ' assigned after it.
-        If My.Computer.FileSystem.FileExists("..\cf\Config." & TAXYEAR.Substring(2)) = True Then
-            ReadTaxSetupFile("..\cf\Config." & TAXYEAR.Substring(2))
+        If My.Computer.FileSystem.FileExists(Path.Combine("..", "cf", "Config." & TAXYEAR.Substring(2))) = True Then
+            ReadTaxSetupFile(Path.Combine("..", "cf", "Config." & TAXYEAR.Substring(2)))
         End If
 
         ' Argument positions: 0 SSN, 1 data path, 2 dbf path, 3 preparer, 4 the second value for
@@ -451,10 +457,10 @@ Partial Public Class DDM
                 dataPath = args(1)
                 ' "D:\Data" becomes "D:\Data\". A trailing "#" is removed with its slash:
                 ' "D:\Data#" becomes "D:\Data".
-                dataPath = dataPath.TrimEnd("\") & "\" 'Forces a trailing slash to be there.
+                dataPath = dataPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar 'Forces a trailing slash to be there.
 
                 If dataPath.Contains("#") Then
-                    dataPath = dataPath.TrimEnd("\")
+                    dataPath = dataPath.TrimEnd(Path.DirectorySeparatorChar)
                     dataPath = dataPath.TrimEnd("#")
                 End If
 
@@ -518,8 +524,8 @@ Partial Public Class DDM
             End If
         Else
 
-            If My.Computer.FileSystem.FileExists("..\cf\Config." & TAXYEAR.Substring(2)) = True Then
-                ReadTaxSetupFile("..\cf\Config." & TAXYEAR.Substring(2))
+            If My.Computer.FileSystem.FileExists(Path.Combine("..", "cf", "Config." & TAXYEAR.Substring(2))) = True Then
+                ReadTaxSetupFile(Path.Combine("..", "cf", "Config." & TAXYEAR.Substring(2)))
                 DdmTree1.BuildTree(dataPath, dbfPath)
 
                 If searchCriteria <> Nothing Then
@@ -556,6 +562,9 @@ Partial Public Class DDM
         ' letter: "pdfC:\a.pdf" has the colon at 4 and gives "C:\a.pdf".
         If found > 0 Then
             filename = Mid(txt, found)
+        ElseIf txt.IndexOf("\\") < 0 Then
+            ' A Linux path: the extension runs up to its leading "/".
+            filename = Mid(txt, txt.IndexOf("/") + 1)
         Else
             ' For a UNC path, "pdf\\srv\a.pdf" finds "\\" at 3, and Mid(txt, 4) gives
             ' "\\srv\a.pdf".

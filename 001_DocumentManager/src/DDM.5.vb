@@ -3,11 +3,6 @@ Imports System.IO
 Partial Public Class DDM
     Inherits System.Windows.Forms.Form
 
-    Public Shared Property dataPath As String
-    Public Shared Property preparerName As String
-    Public Shared Property dbfPath As String
-    Public Shared Property portalUserName As String
-
 #Region "GENERAL MODULES"
     Public Sub AddDatInfo(ByVal datFile As String, _
                           ByVal datAction As Long, _
@@ -47,7 +42,7 @@ Partial Public Class DDM
                             dLines(UBound(dLines)) = LineInput(datFileNum)
                         Loop
                         FileClose(datFileNum)
-                        If dLines(dLine).StartsWith("") Then dLine = dLine + 1
+                        If dLines(dLine).StartsWith(Chr(1)) Then dLine = dLine + 1
                         dLines(dLine) = dLines(dLine).Split(",")(0) & _
                                         ", """ & datMSG & """, " & _
                                         dLines(dLine).Split(",")(2)
@@ -67,7 +62,7 @@ Partial Public Class DDM
                             dLines(UBound(dLines)) = LineInput(datFileNum)
                         Loop
                         FileClose(datFileNum)
-                        If dLines(dLine).StartsWith("") Then dLine = dLine + 1
+                        If dLines(dLine).StartsWith(Chr(1)) Then dLine = dLine + 1
                         If UBound(dLines) < dLine Then ReDim Preserve dLines(dLine)
                         If IsNothing(dLines(dLine)) Then
                             dLines(dLine) = """Description"", ""Right click and go to Properties " & _
@@ -116,10 +111,10 @@ Partial Public Class DDM
             propertiesScreen.ShowDialog()
             ReDim statusList(0)
             StatusToolStripMenuItem.DropDownItems.Clear()
-            If My.Computer.FileSystem.FileExists(Application.StartupPath() & _
-                                                 "\DocumentStatus.txt") Then
+            If My.Computer.FileSystem.FileExists(Path.Combine(Application.StartupPath(), _
+                                                 "DocumentStatus.txt")) Then
                 Dim statusFile = My.Computer.FileSystem.ReadAllText( _
-                    Application.StartupPath() & "\DocumentStatus.txt")
+                    Path.Combine(Application.StartupPath(), "DocumentStatus.txt"))
                 Dim newStatusList() As String = Split(statusFile, vbCrLf)
                 ReDim statusList(newStatusList.GetUpperBound(0))
                 statusList(0) = ""
@@ -180,7 +175,7 @@ Partial Public Class DDM
 
         For Each doc As ListViewItem In DdmListView1.SelectedItems()
             FileCopy(doc.SubItems(5).Text, _
-                     makeFolder & "\" & System.IO.Path.GetFileName(doc.SubItems(5).Text))
+                     makeFolder & Path.DirectorySeparatorChar & System.IO.Path.GetFileName(doc.SubItems(5).Text))
         Next
         objTree.AddTree(makeFolder, False)
 
@@ -204,12 +199,13 @@ Partial Public Class DDM
             MsgBox("Unable to find a blank disc to burn to.", _
                    MsgBoxStyle.Exclamation, "Copy To CD")
         End If
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(stream)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(msfImage)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(msfDisc)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(msfDiscRecord)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(msfDiscFormatData)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(dvrObject)
+        ' Without COM, as on Mono, there is nothing to release.
+        If System.Runtime.InteropServices.Marshal.IsComObject(stream) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(stream)
+        If System.Runtime.InteropServices.Marshal.IsComObject(msfImage) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(msfImage)
+        If System.Runtime.InteropServices.Marshal.IsComObject(msfDisc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(msfDisc)
+        If System.Runtime.InteropServices.Marshal.IsComObject(msfDiscRecord) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(msfDiscRecord)
+        If System.Runtime.InteropServices.Marshal.IsComObject(msfDiscFormatData) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(msfDiscFormatData)
+        If System.Runtime.InteropServices.Marshal.IsComObject(dvrObject) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(dvrObject)
         dvrObject = Nothing
         objTree = Nothing
         msfImage = Nothing
@@ -267,8 +263,8 @@ Partial Public Class DDM
         End If
     End Sub
     Private Function CheckPassword(ByVal filename As String) As Long
-        Dim passwordFile As String = filename.ToUpper.Replace( _
-                System.IO.Path.GetExtension(filename).ToUpper, ".DAT")
+        Dim passwordFile As String = filename.Replace( _
+                System.IO.Path.GetExtension(filename), ".dat")
         Dim setPass As Long = -1
         If My.Computer.FileSystem.FileExists(passwordFile) Then
             Dim i As Long = FreeFile()
@@ -283,7 +279,7 @@ Partial Public Class DDM
                 MsgBox("Unable to open " & passwordFile & ".  Error: " & ex.Message, _
                        MsgBoxStyle.Critical, "Access Error")
             End Try
-            If sLine.StartsWith("") Then
+            If sLine.StartsWith(Chr(1)) Then
 
                 Dim getPwd As New EnterFilePassword(filename, sLine)
                 getPwd.ShowDialog()

@@ -23,15 +23,6 @@ Partial Public Class DDM
       XLS = 3
    End Enum
 
-   Public Const LicenseKey As String = "<QUICKPDF-LICENSE-KEY>"
-
-
-   Public Shared Property dataPath As String
-   Public Shared Property dbfPath As String
-   Public Shared Property preparerName As String
-
-   Public Shared Property acctNum As String
-   Public Shared Property BBSPass As String
    Private Function PDFMergeFiles(ByVal firstPDF As String, ByVal secondPDF As String) As Integer
       Dim outFirst As String
       Dim outSecond As String
@@ -40,7 +31,7 @@ Partial Public Class DDM
 
       Dim swap As Integer = 0
 
-      Dim PDFEncryptGuid As New DebenuPDFLibraryDLL1011.PDFLibrary(Application.StartupPath.TrimEnd("\") & "\QuickPDF10.dll")
+      Dim PDFEncryptGuid As New DebenuPDFLibraryDLL1011.PDFLibrary(Path.Combine(Application.StartupPath, "QuickPDF10.dll"))
       Dim License As Long = PDFEncryptGuid.UnlockKey(LicenseKey)
 
       ' Returns 0 when either file is encrypted or the merge fails, 1 when the files were merged
@@ -301,7 +292,7 @@ Partial Public Class DDM
 
       ' The first 256 characters hold the data path. If any later offset lies past the end of the
       ' text, Substring throws ArgumentOutOfRangeException.
-      pdataPath = TSText.Substring(0, 256).Trim
+      pdataPath = TSText.Substring(0, 256).Trim.Replace("\"c, Path.DirectorySeparatorChar)
       If pdataPath.Contains("#") Then
          ' Trailing backslashes are trimmed first, so a '#' before them is also removed. For
          ' example, "C:\DATA#\" becomes "C:\DATA".
@@ -314,13 +305,13 @@ Partial Public Class DDM
       ' Characters 1224-1225 hold a drive, followed by the last two digits of TAXYEAR. For
       ' example, "C:" gives "C:\BELRITEC14\DBF\". A blank drive gives a leading "\", which the next
       ' line roots.
-      pdbfPath = TSText.Substring(1224, 2).Trim & "\BELRITEC" & TAXYEAR.Substring(2) & "\DBF\"
+      pdbfPath = (TSText.Substring(1224, 2).Trim & "\BELRITEC" & TAXYEAR.Substring(2) & "\DBF\").Replace("\"c, Path.DirectorySeparatorChar)
       If pdbfPath.StartsWith("\") Then pdbfPath = Path.GetPathRoot(exeDir).TrimEnd("\") & pdbfPath
 
       ' CBool accepts "True", "False" or a number here. A blank or any other character throws
       ' InvalidCastException.
       pIntOrExt = CBool(TSText.Substring(3846, 1).Trim)
-      pExtPath = TSText.Substring(3847, 66).Trim
+      pExtPath = TSText.Substring(3847, 66).Trim.Replace("\"c, Path.DirectorySeparatorChar)
       If pExtPath.StartsWith("\") Then pExtPath = Path.GetPathRoot(exeDir).TrimEnd("\") & pExtPath
 
       ' Characters 1226-1235 hold the account number. They sit directly after the two-character

@@ -161,10 +161,10 @@ Public Class DDMListView
 
                     If e.Effect = DragDropEffects.Move Then
                         ' The target is the tree's selected folder, not currentFolder.
-                        My.Computer.FileSystem.MoveFile(filename, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & "\" & System.IO.Path.GetFileName(filename))
+                        My.Computer.FileSystem.MoveFile(filename, System.IO.Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), System.IO.Path.GetFileName(filename)))
 
                     Else
-                        My.Computer.FileSystem.CopyFile(filename, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & "\" & System.IO.Path.GetFileName(filename))
+                        My.Computer.FileSystem.CopyFile(filename, System.IO.Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), System.IO.Path.GetFileName(filename)))
 
                     End If
 
@@ -252,7 +252,7 @@ Public Class DDMListView
     Private Sub MoveDragItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveDragItem.Click
         For Each filename As String In draggedFiles
             Try
-                My.Computer.FileSystem.MoveFile(filename, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & "\" & System.IO.Path.GetFileName(filename))
+                My.Computer.FileSystem.MoveFile(filename, System.IO.Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), System.IO.Path.GetFileName(filename)))
 
             Catch ex As Exception
                 MsgBox("An error occured trying to copy " & filename & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")
@@ -267,7 +267,7 @@ Public Class DDMListView
     Private Sub CopyDragItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyDragItem.Click
         For Each filename As String In draggedFiles
             Try
-                My.Computer.FileSystem.CopyFile(filename, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & "\" & System.IO.Path.GetFileName(filename))
+                My.Computer.FileSystem.CopyFile(filename, System.IO.Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), System.IO.Path.GetFileName(filename)))
 
             Catch ex As Exception
                 MsgBox("An error occured trying to copy " & filename & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")

@@ -182,7 +182,7 @@ Public Class DDMTree
             ddmPath = ddmPath.TrimEnd("#")
         End If
         ' "2014".Substring(2) is "14", so a dbfPath of C:\TAX gives C:\TAX\name14.ndx.
-        Dim ddmNDXPath = dbfPath & "\name" & "2014".Substring(2) & ".ndx"
+        Dim ddmNDXPath = Path.Combine(dbfPath, "name" & "2014".Substring(2) & ".ndx")
         If My.Computer.FileSystem.FileExists(ddmNDXPath) Then
             Dim ddmNDX As FileStream = Nothing
             Dim clientNode As TreeNode
@@ -217,7 +217,7 @@ Public Class DDMTree
                     ' Padding to nine digits keeps the bucket folder and the display suffix stable
                     ' for short IDs. ID 12345 becomes "000012345", so the folder is
                     ' ddmPath\5\<EncSSN>\documents and the node text ends in " (2345)".
-                    clientPath = ddmPath.TrimEnd("\") & "\" & SSN.ToString("000000000").Last & "\" & EncSSN & "\documents"
+                    clientPath = Path.Combine(ddmPath, SSN.ToString("000000000").Last, EncSSN, "documents")
                     clientNode = New TreeNode(clientLastName.Trim & " (" & SSN.ToString("000000000").Substring(5) & ")")
                     clientNode.Tag = clientPath
                     ' The root's Name holds the encrypted ID, which lets selectTreeNodeFromSSN,
@@ -238,9 +238,9 @@ Public Class DDMTree
         'Buid General
         Sorted = False
         Dim generalPathName As String = ddmPath
-        ' This upper-cases the whole path and swaps the "DT\" segment, so C:\APP\DT\ becomes
+        ' This swaps the "DT\" segment whatever its case, so C:\APP\DT\ becomes
         ' C:\APP\DDM\GENERAL.
-        generalPathName = generalPathName.ToUpper.Replace("DT\", "DDM\GENERAL")
+        generalPathName = System.Text.RegularExpressions.Regex.Replace(generalPathName, "DT" & Path.DirectorySeparatorChar, "DDM" & Path.DirectorySeparatorChar & "GENERAL", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         If My.Computer.FileSystem.DirectoryExists(generalPathName) Then
             Dim generalNode As New TreeNode("General")
             generalNode.Tag = generalPathName
@@ -458,7 +458,7 @@ foundNode:
                 ' line up with Level. Root Tag "C:\D\9\E\documents" and path
                 ' "C:\D\9\E\documents\2013\W2" give {"", "2013", "W2"}: the level-1 child must be
                 ' "2013" and the level-2 child "W2".
-                Dim PathArray() As String = nodePath.Replace(tn.Tag.ToString, "").Split("\")
+                Dim PathArray() As String = nodePath.Replace(tn.Tag.ToString, "").Split(Path.DirectorySeparatorChar)
                 Dim nc As TreeNodeCollection
                 nc = tn.Nodes
                 Dim iCount As Long = 0
@@ -509,7 +509,7 @@ foundNode:
             ' moved.
             If sourceNode.Level > 0 Then
                 Try
-                    My.Computer.FileSystem.MoveDirectory(getPathFromNode(sourceNode), getPathFromNode(TargetNode) & "\" & sourceNode.Text, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.ThrowException)
+                    My.Computer.FileSystem.MoveDirectory(getPathFromNode(sourceNode), Path.Combine(getPathFromNode(TargetNode), sourceNode.Text))
                 Catch ex As Exception
                     MsgBox("An error occured trying to move " & sourceNode.Text & " to " & TargetNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
                     Exit Sub
@@ -517,7 +517,7 @@ foundNode:
 
                 ' The Tag is updated before Clone so the copy placed under the target carries the
                 ' new path.
-                sourceNode.Tag = getPathFromNode(TargetNode) & "\" & sourceNode.Text
+                sourceNode.Tag = Path.Combine(getPathFromNode(TargetNode), sourceNode.Text)
                 TargetNode.Nodes.Add(sourceNode.Clone)
                 TargetNode.Expand()
                 sourceNode.Remove()
@@ -530,7 +530,7 @@ foundNode:
             ' holds the file's full path.
             For Each lvi As ListViewItem In DDM.DdmListView1.SelectedItems
                 Try
-                    My.Computer.FileSystem.MoveFile(lvi.SubItems(5).Text, getPathFromNode(TargetNode) & "\" & System.IO.Path.GetFileName(lvi.SubItems(5).Text))
+                    My.Computer.FileSystem.MoveFile(lvi.SubItems(5).Text, Path.Combine(getPathFromNode(TargetNode), System.IO.Path.GetFileName(lvi.SubItems(5).Text)))
                 Catch ex As Exception
                     MsgBox("An error occured trying to move " & lvi.Text & " to " & TargetNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
                 End Try
@@ -550,9 +550,9 @@ foundNode:
                     Try
                         ' Files move only when the drop effect is Move; any other effect copies.
                         If e.Effect = DragDropEffects.Move Then
-                            My.Computer.FileSystem.MoveFile(item, getPathFromNode(TargetNode) & "\" & System.IO.Path.GetFileName(item))
+                            My.Computer.FileSystem.MoveFile(item, Path.Combine(getPathFromNode(TargetNode), System.IO.Path.GetFileName(item)))
                         Else
-                            My.Computer.FileSystem.CopyFile(item, getPathFromNode(TargetNode) & "\" & System.IO.Path.GetFileName(item))
+                            My.Computer.FileSystem.CopyFile(item, Path.Combine(getPathFromNode(TargetNode), System.IO.Path.GetFileName(item)))
                         End If
                     Catch ex As Exception
                         MsgBox("An error occured trying to copy " & item & " to " & TargetNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
@@ -649,7 +649,7 @@ foundNode:
         Dim TargetNode As TreeNode = DragDropContext1.destinationNode
         For Each screenShot As String In DragDropContext1.files
             Try
-                My.Computer.FileSystem.MoveFile(screenShot, getPathFromNode(DragDropContext1.destinationNode) & "\" & System.IO.Path.GetFileName(screenShot))
+                My.Computer.FileSystem.MoveFile(screenShot, Path.Combine(getPathFromNode(DragDropContext1.destinationNode), System.IO.Path.GetFileName(screenShot)))
             Catch ex As Exception
                 MsgBox("An error occured trying to copy " & screenShot & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
             End Try
@@ -665,7 +665,7 @@ foundNode:
         Dim TargetNode As TreeNode = DragDropContext1.destinationNode
         For Each screenShot As String In DragDropContext1.files
             Try
-                My.Computer.FileSystem.CopyFile(screenShot, getPathFromNode(DragDropContext1.destinationNode) & "\" & System.IO.Path.GetFileName(screenShot))
+                My.Computer.FileSystem.CopyFile(screenShot, Path.Combine(getPathFromNode(DragDropContext1.destinationNode), System.IO.Path.GetFileName(screenShot)))
             Catch ex As Exception
                 MsgBox("An error occured trying to copy " & screenShot & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
             End Try
@@ -811,7 +811,7 @@ foundNode:
         ' Unlike BuildTree, IDNum is not zero-padded, so it must already have nine characters.
         ' Substring(5, 4) needs at least nine, and the last character picks the bucket folder.
         ' "000012345" gives bucket 5 and suffix "2345".
-        clientPath = ddmPath.TrimEnd("\") & "\" & IDNum.ToString.Last & "\" & EncSSN & "\documents"
+        clientPath = Path.Combine(ddmPath, IDNum.ToString.Last, EncSSN, "documents")
 
         Dim clientNode As New TreeNode(folderName.Trim & " (" & IDNum.Substring(5, 4) & ")")
         If My.Computer.FileSystem.DirectoryExists(clientPath) Then
@@ -829,9 +829,9 @@ foundNode:
         If Not My.Computer.FileSystem.DirectoryExists(e.Node.Tag) Then
             ' A missing folder is created along with its two parent levels. Tag
             ' "C:\D\9\E\documents" gives fullPath "C:\D\9\E" and fileNamePath "C:\D\9".
-            Dim offset As Long = e.Node.Tag.LastIndexOf("\")
+            Dim offset As Long = e.Node.Tag.LastIndexOf(Path.DirectorySeparatorChar)
             Dim fullPath As String = e.Node.Tag.Substring(0, offset)
-            offset = fullPath.LastIndexOf("\")
+            offset = fullPath.LastIndexOf(Path.DirectorySeparatorChar)
             Dim fileNamePath As String = fullPath.Substring(0, offset)
             Try
                 If Not My.Computer.FileSystem.DirectoryExists(fileNamePath) Then

@@ -11,8 +11,8 @@ Public Class DisplayProperties
 
         ' Add any initialization after the InitializeComponent() call.
 
-        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\DocumentStatus.txt") Then
-            Dim legalStatus As String = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\DocumentStatus.txt")
+        If My.Computer.FileSystem.FileExists(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt")) Then
+            Dim legalStatus As String = My.Computer.FileSystem.ReadAllText(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt"))
             Dim legalstatusArray() As String = Split(legalStatus, vbCrLf)
             Dim items(legalstatusArray.GetUpperBound(0)) As String
             items(0) = ""
@@ -73,12 +73,14 @@ Public Class DisplayProperties
         If StatusCombo.Items.Contains(StatusCombo.Text) = False Then
             Dim indexPosn As Integer = StatusCombo.Items.Add(StatusCombo.Text)
             StatusCombo.SelectedIndex = indexPosn
-            If My.Computer.FileSystem.FileExists(Application.StartupPath & "\DocumentStatus.txt") Then
-                Dim legalFile As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(Application.StartupPath & "\DocumentStatus.txt", True)
+            If My.Computer.FileSystem.FileExists(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt")) Then
+                Dim legalFile As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt"), True)
+                legalFile.NewLine = vbCrLf ' the readers split on vbCrLf; Mono's default is vbLf
                 legalFile.WriteLine(StatusCombo.Text) ' adding the text
                 legalFile.Close()
             Else
-                Dim legalFile As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(Application.StartupPath & "\DocumentStatus.txt", True)
+                Dim legalFile As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt"), True)
+                legalFile.NewLine = vbCrLf ' the readers split on vbCrLf; Mono's default is vbLf
                 legalFile.WriteLine(StatusCombo.Text) ' adding the text
                 legalFile.Close()
             End If
@@ -93,7 +95,7 @@ Public Class DisplayProperties
         'First Close the file
         FileClose(CInt(filenum))
         ' in this round replace the earlier legal with the current one.
-        If descriptionJustSaved(CInt(lineCounter)).StartsWith("") Then
+        If descriptionJustSaved(CInt(lineCounter)).StartsWith(Chr(1)) Then
             lineCounter = lineCounter + 1
         End If
         If lineCounter > descriptionJustSaved.GetUpperBound(0) Then ReDim Preserve descriptionJustSaved(CInt(lineCounter))

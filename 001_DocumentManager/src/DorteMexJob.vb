@@ -215,11 +215,11 @@ Public Class DorteMexJob
         End If
 
 
-        Dim theClient As DorteMexAuthorizeServiceClient
+        Dim theClient As GWAuthorize.DorteMexAuthorizeServiceClient
         Dim encustring As String
         Dim theResult As GWAuthorize.WsOutput
         Try
-            theClient = New DorteMexAuthorizeServiceClient
+            theClient = New GWAuthorize.DorteMexAuthorizeServiceClient
             encustring = DorteMexBatch.Encode(pwString)
             theResult = theClient.GetGWAuthData(CInt(Val(encString)), encustring, "XML")
         Catch ex As Exception
@@ -270,11 +270,11 @@ Public Class DorteMexJob
 
     Private Sub GetTokens()
 
-        Dim theClient As New DorteMex.PrimaryServicesClient
+        Dim theClient As New DorteMex.DorteMex.PrimaryServicesClient
         theClient.ClientCredentials.UserName.UserName = login
         theClient.ClientCredentials.UserName.Password = pw
 
-        Dim theResult As DorteMex.tokenInventoryRsp
+        Dim theResult As DorteMex.DorteMex.tokenInventoryRsp
         Try
             theResult = theClient.getTokenInfo
         Catch ex As Exception
@@ -286,7 +286,7 @@ Public Class DorteMexJob
             MsgBox(theResult.errorDetails)
         End If
 
-        Dim theInventory As DorteMex.tokenInventory = theResult.tokenInventory
+        Dim theInventory As DorteMex.DorteMex.tokenInventory = theResult.tokenInventory
         TokensAvailableLBL.Text = theInventory.balance.ToString
         TokensBoughtLBL.Text = theInventory.bought.ToString
         ' Tokens on hold for pending jobs count as used. Example: spent 5 and on hold 2 shows 7.

@@ -255,7 +255,7 @@ Class DortemexStatus
 
         'If there is a saved job already 
         If SavedJobsLVW.Items.Find(gw.encSSN, False).Count > 0 Then
-            SavedJobsLVW.Items.Remove(SavedJobsLVW.Items.Find(gw.encSSN, False).Item(0))
+            SavedJobsLVW.Items.Remove(SavedJobsLVW.Items.Find(gw.encSSN, False)(0))
         End If
 
         'Add the client name from SSN
@@ -798,25 +798,25 @@ Class DortemexStatus
         'Thhis sub will create a GWCFG file from what it can remember and save time if the user loses the file
         Dim z As MsgBoxResult = MsgBox("This will rebuild your DorteMex database.  Are you sure you want to continue?", MsgBoxStyle.MsgBoxSetForeground + MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Rebuild")
         If z = MsgBoxResult.No Then Exit Sub
-        Dim pc As New DorteMex.PrimaryServicesClient
+        Dim pc As New DorteMex.DorteMex.PrimaryServicesClient
         pc.ClientCredentials.UserName.UserName = login
         pc.ClientCredentials.UserName.Password = pw
 
-        Dim listcriteria As New DorteMex.jobQueryCriteria
+        Dim listcriteria As New DorteMex.DorteMex.jobQueryCriteria
 
-        Dim jobstatusrsp As DorteMex.jobStatusQueryRsp = pc.getJobStatus(listcriteria)
+        Dim jobstatusrsp As DorteMex.DorteMex.jobStatusQueryRsp = pc.getJobStatus(listcriteria)
         If jobstatusrsp.error Then
 
             MsgBox("Error code: " & jobstatusrsp.errorCode.ToString & " Error Summary: " & jobstatusrsp.errorSummary.ToString & " Error Detail: " & jobstatusrsp.errorDetails.ToString)
         Else
-            Dim ar As DorteMex.job() = jobstatusrsp.jobs
+            Dim ar As DorteMex.DorteMex.job() = jobstatusrsp.jobs
             Dim ssn As String
             MsgBox("Returned " & jobstatusrsp.jobs.Count.ToString & " jobs.")
             ' The array has one slot per job. For example, 3 jobs give indices 0 to 2.
             Dim GWArray(ar.GetUpperBound(0)) As String
             Dim X As Long = 0
             Dim t1 As String
-            For Each j As DorteMex.job In ar
+            For Each j As DorteMex.DorteMex.job In ar
                 ssn = GWDownload.decryptSSN(j.clientId)
                 t1 = ssn.Substring(0, 1) & "\" & j.clientId & "\documents\DorteMex"
                 ' The trailing "><" leaves an empty seventh field (index 6), which the download
@@ -840,23 +840,23 @@ Class DortemexStatus
     ''' </summary>
     Private Sub CheckGWStatus(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Dim jobupdated As Boolean = False
-        Dim pc As New DorteMex.PrimaryServicesClient
+        Dim pc As New DorteMex.DorteMex.PrimaryServicesClient
         pc.ClientCredentials.UserName.UserName = login
         pc.ClientCredentials.UserName.Password = pw
         Dim Jobname As String
         For Each jobitm As String In e.Argument
 
-            Dim listcriteria As New DorteMex.jobQueryCriteria
+            Dim listcriteria As New DorteMex.DorteMex.jobQueryCriteria
             Jobname = jobitm.Split("|"c)(1)
             listcriteria.jobId = jobitm.Split("|"c)(0)
-            Dim jobstatusrsp As DorteMex.jobStatusQueryRsp = pc.getJobStatus(listcriteria)
+            Dim jobstatusrsp As DorteMex.DorteMex.jobStatusQueryRsp = pc.getJobStatus(listcriteria)
             If jobstatusrsp.error Then
                 MsgBox("Error code: " & jobstatusrsp.errorCode.ToString & " Summary: " & jobstatusrsp.errorSummary.ToString & " Detail: " & listcriteria.jobId & " " & Jobname & " " & jobstatusrsp.errorDetails.ToString)
             Else
-                Dim ar As DorteMex.job() = jobstatusrsp.jobs
-                For Each job As DorteMex.job In ar
-                    If job.status <> DorteMex.jobStatusType.Submitted Then
-                        If job.status = DorteMex.jobStatusType.Failed Then
+                Dim ar As DorteMex.DorteMex.job() = jobstatusrsp.jobs
+                For Each job As DorteMex.DorteMex.job In ar
+                    If job.status <> DorteMex.DorteMex.jobStatusType.Submitted Then
+                        If job.status = DorteMex.DorteMex.jobStatusType.Failed Then
                             MsgBox("There was a problem with the document submitted for " & job.clientName & ". They will need to be rescanned and sent again.  No tokens were used for this job.", MsgBoxStyle.Critical, "Job Failed")
                         End If
                         'Update the GW file here.
@@ -1094,11 +1094,11 @@ Class DortemexStatus
 #Region "Tokens & Jobs Screen"
 
     Private Sub GetTokens()
-        Dim pc As New DorteMex.PrimaryServicesClient()
+        Dim pc As New DorteMex.DorteMex.PrimaryServicesClient()
         pc.ClientCredentials.UserName.UserName = login
         pc.ClientCredentials.UserName.Password = pw
 
-        Dim tokenInventoryRsp As DorteMex.tokenInventoryRsp
+        Dim tokenInventoryRsp As DorteMex.DorteMex.tokenInventoryRsp
         Try
             tokenInventoryRsp = pc.getTokenInfo()
         Catch ex As Exception
@@ -1107,7 +1107,7 @@ Class DortemexStatus
         End Try
 
         If tokenInventoryRsp.error = True Then MsgBox(tokenInventoryRsp.errorDetails)
-        Dim ti As DorteMex.tokenInventory = tokenInventoryRsp.tokenInventory
+        Dim ti As DorteMex.DorteMex.tokenInventory = tokenInventoryRsp.tokenInventory
         Me.TokensAvailableLBL.Text = ti.balance.ToString
         TokensLeftLBL.Text = ti.balance.ToString
         Me.TokensTotalLBL.Text = ti.bought.ToString

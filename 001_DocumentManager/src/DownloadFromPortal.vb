@@ -98,9 +98,9 @@ Public Class DownloadFromPortal
         Select Case calledBy
             Case DDM.PortalCalledBy.DownloadClient
                 services = "Authenticate,DomainName,ClientList,PublicFolders,PrivateFolders,ClientDownloadFiles,PortalData"
-            Case DDM.PortalCalledBy.DownloadNonClientPublic
+            Case DDM.PortalCalledBy.DownloadPublic
                 services = "Authenticate,DomainName,PublicFolders,NonClientDownloadFiles,PortalData"
-            Case DDM.PortalCalledBy.DownloadNonClientPrivate
+            Case DDM.PortalCalledBy.DownloadPrivate
                 services = "Authenticate,DomainName,PrivateFolders,NonClientDownloadFiles,PortalData"
         End Select
 
@@ -164,12 +164,12 @@ Public Class DownloadFromPortal
                     MsgBox("There are no files available to download for this client.", MsgBoxStyle.Critical, "No Files Available")
                     state = 2
 
-                Case DDM.PortalCalledBy.DownloadNonClientPublic
+                Case DDM.PortalCalledBy.DownloadPublic
                     If suggestPath <> "\NONCLIENT\" Then
                         MsgBox("There are no files available to download the selected folder.", MsgBoxStyle.Critical, "No Files Available")
                     End If
                     state = 3
-                Case DDM.PortalCalledBy.DownloadNonClientPrivate
+                Case DDM.PortalCalledBy.DownloadPrivate
                     If suggestPath <> "\NONCLIENT\" Then
                         MsgBox("There are no files available to download the selected folder.", MsgBoxStyle.Critical, "No Files Available")
                     End If
@@ -190,11 +190,11 @@ Public Class DownloadFromPortal
                 If sResult = "\CHANGE\" Then
                     ' change destination folder
                     Select Case calledBy
-                        Case DDM.PortalCalledBy.DownloadNonClientPublic
+                        Case DDM.PortalCalledBy.DownloadPublic
                             Dim pf As New PortalDownloadFolders(ir.PublicFolderList)
                             pf.ShowDialog()
                             sResult = pf.sResult
-                        Case DDM.PortalCalledBy.DownloadNonClientPrivate
+                        Case DDM.PortalCalledBy.DownloadPrivate
                             Dim pf As New PortalDownloadFolders(ir.PrivateFolderList)
                             pf.ShowDialog()
                             sResult = pf.sResult

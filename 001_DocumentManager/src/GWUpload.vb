@@ -43,13 +43,13 @@ Public Class GWUpload
        
     End Sub
     Private Sub UploadGWJobs(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BKWorker.DoWork
-        Dim ro As DocumentManager.DorteMex.job
-        Dim ps As New DocumentManager.DorteMex.PrimaryServicesClient
-        Dim preferences As DocumentManager.DorteMex.preferenceTemplate
-        Dim docs() As DocumentManager.DorteMex.originalDocument
-        Dim results As DocumentManager.DorteMex.submitJobRsp
+        Dim ro As DorteMex.DorteMex.job
+        Dim ps As New DorteMex.DorteMex.PrimaryServicesClient
+        Dim preferences As DorteMex.DorteMex.preferenceTemplate
+        Dim docs() As DorteMex.DorteMex.originalDocument
+        Dim results As DorteMex.DorteMex.submitJobRsp
         Dim documentbytes() As Byte
-        Dim doc As DorteMex.originalDocument
+        Dim doc As DorteMex.DorteMex.originalDocument
         Dim cancel As MsgBoxResult
         ps.ClientCredentials.UserName.UserName = login
         ps.ClientCredentials.UserName.Password = pw
@@ -63,7 +63,7 @@ Public Class GWUpload
                 Exit Sub
             End If
             'Make the job (rest of it)
-            ro = New DorteMex.job
+            ro = New DorteMex.DorteMex.job
             ro.clientId = job.encSSN
             ro.clientName = job.clientName
             ro.firmName = "Fabrikam"
@@ -87,14 +87,14 @@ Public Class GWUpload
             ' outside the Try, so it ends DoWork and arrives as e.Error.
             documentbytes = File.ReadAllBytes(job.ZipFile)
             'Make the doc
-            doc = New DocumentManager.DorteMex.originalDocument
+            doc = New DorteMex.DorteMex.originalDocument
             doc.id = Path.GetFileName(job.ZipFile)
             doc.document = documentbytes
             doc.clientId = ro.clientId
             docs(0) = doc
             'Make the preferences
             Try
-                preferences = New DorteMex.preferenceTemplate
+                preferences = New DorteMex.DorteMex.preferenceTemplate
                 If job.emailAddress <> "" Then
                     preferences.emailFlag = True
                     preferences.email = job.emailAddress
@@ -137,7 +137,7 @@ Public Class GWUpload
                     Dim aWriter As StreamWriter
                     ' The trailing backslash is trimmed so the path has exactly one separator.
                     ' Each line is appended, never rewritten.
-                    aWriter = My.Computer.FileSystem.OpenTextFileWriter(dbfPath.TrimEnd("\"c) & "\GW.CFG", True)
+                    aWriter = My.Computer.FileSystem.OpenTextFileWriter(DDM.dbfPath.TrimEnd("\"c) & "\GW.CFG", True)
                     ' Fields are joined by "><" with a trailing "><": id, download folder, status,
                     ' time, download state, job type. Any reader splits on that order.
                     aWriter.WriteLine(results.job.id.ToString & "><" & job.downloadFolder & _

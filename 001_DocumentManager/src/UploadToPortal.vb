@@ -145,7 +145,7 @@ Public Class UploadToPortal
             Return "\DONTCALL\"
         End If
 
-        Dim empty As String = PXML.FolderList
+        Dim empty As String() = PXML.FolderList
         Dim retValue As Long
         If empty IsNot Nothing Then
             retValue = 1

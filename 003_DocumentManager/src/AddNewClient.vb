@@ -51,12 +51,14 @@ Public Class AddNewClient
 
         Dim DDM As String = DocumentManager.DDM.dataPath
 
-        Dim sBaseFolder As String = DDM.TrimEnd("\") & "\Clients"
+        Dim sBaseFolder As String = IO.Path.Combine(DDM, "Clients")
+        ' Windows finds the cabinet in any case; Linux only in the case it has on disk.
+        If IO.Directory.Exists(DDM) Then sBaseFolder = If(IO.Directory.GetDirectories(DDM).FirstOrDefault(Function(d) IO.Path.GetFileName(d).ToUpper = "CLIENTS"), sBaseFolder)
 
         ' If the Clients folder is missing, nothing is created and addPath stays unset.
         If My.Computer.FileSystem.DirectoryExists(sBaseFolder) Then
             'Does the letter folder (A, B...Z) exist?
-            sBaseFolder = sBaseFolder & "\" & letterFolder
+            sBaseFolder = IO.Path.Combine(sBaseFolder, letterFolder)
             If Not My.Computer.FileSystem.DirectoryExists(sBaseFolder) Then
                 Try
                     MkDir(sBaseFolder)
@@ -66,7 +68,7 @@ Public Class AddNewClient
             End If
 
             ' Does Client Name Folder Exist
-            sBaseFolder = sBaseFolder & "\" & clientFolderName
+            sBaseFolder = IO.Path.Combine(sBaseFolder, clientFolderName)
             If Not My.Computer.FileSystem.DirectoryExists(sBaseFolder) Then
                 Try
                     MkDir(sBaseFolder)
@@ -77,11 +79,11 @@ Public Class AddNewClient
             End If
             ' addPath is set only once the client folder exists, and has no trailing backslash.
             addPath = sBaseFolder
-            sBaseFolder = sBaseFolder & "\"
+            sBaseFolder = sBaseFolder & IO.Path.DirectorySeparatorChar
 
             'If DDMFLDRS doesn't exist, create one
-            If Not My.Computer.FileSystem.FileExists(DDM.TrimEnd("\") & "\DDMFLDRS.CFG") Then
-                With My.Computer.FileSystem.OpenTextFileWriter(DDM.TrimEnd("\") & "\DDMFLDRS.CFG", False, Encoding.ASCII)
+            If Not My.Computer.FileSystem.FileExists(IO.Path.Combine(DDM, "DDMFLDRS.CFG")) Then
+                With My.Computer.FileSystem.OpenTextFileWriter(IO.Path.Combine(DDM, "DDMFLDRS.CFG"), False, Encoding.ASCII)
                     .WriteLine("DDMROOTCLIENTNAMEDDM")
                     .WriteLine("DDMROOTCLIENTNAMEDDM\Tax")
                     .WriteLine("DDMROOTCLIENTNAMEDDM\Tax\<CURYEAR>")
@@ -94,7 +96,7 @@ Public Class AddNewClient
             ' "DDMROOTCLIENTNAMEDDM\Tax" maps to "<client folder>\Tax".
             Dim sreplaceroop As String = "DDMROOTCLIENTNAMEDDM\"
 
-            Dim sFoldersFile As String = My.Computer.FileSystem.ReadAllText(DDM.TrimEnd("\") & "\DDMFLDRS.CFG")
+            Dim sFoldersFile As String = My.Computer.FileSystem.ReadAllText(IO.Path.Combine(DDM, "DDMFLDRS.CFG"))
             Dim saFolders() As String = Split(sFoldersFile, vbCrLf, , vbBinaryCompare)
             ' Index 0 is skipped because the first template line is the client folder itself,
             ' which was created above.
@@ -105,7 +107,7 @@ Public Class AddNewClient
                 Try
                     ' A failure on one line is ignored so the remaining subfolders are still
                     ' attempted.
-                    MkDir(sSubFolder.Replace(sreplaceroop, sBaseFolder))
+                    MkDir(sSubFolder.Replace(sreplaceroop, sBaseFolder).Replace("\", IO.Path.DirectorySeparatorChar))
                 Catch ex As Exception
 
                 End Try

@@ -45,9 +45,10 @@ Public Class CreateFilePassword
         Dim sInBuffer As String
         Dim myIN(0) As String
         'make the data file name for sFile
-        sFile = fileName.ToUpper.Replace(IO.Path.GetExtension(fileName).ToUpper, ".DAT")
+        sFile = fileName.Replace(IO.Path.GetExtension(fileName), ".dat")
 
-        enc = System.Text.Encoding.Default
+        ' ANSI, as Encoding.Default is on Windows (on Mono it is UTF-8, which loses the coded bytes over 127).
+        enc = System.Text.Encoding.GetEncoding(1252)
         sTemp = Space(8)
         Mid(sTemp, 1, 8) = newpass
         'Make sure the first 256 characters of the file is not readable by a text editor
@@ -69,7 +70,7 @@ Public Class CreateFilePassword
         If My.Computer.FileSystem.FileExists(sFile) Then
             FileOpen(FileNumber, sFile, OpenMode.Input)
             sInBuffer = LineInput(FileNumber)
-            If Not sInBuffer.StartsWith("") Then
+            If Not sInBuffer.StartsWith(Chr(1)) Then
                 ReDim Preserve myIN(0 To UBound(myIN) + 1)
                 myIN(UBound(myIN)) = sInBuffer
             End If
@@ -80,7 +81,7 @@ Public Class CreateFilePassword
         End If
         FileOpen(FileNumber, sFile, OpenMode.Output, OpenAccess.Write, OpenShare.LockWrite)
         For i = remove To UBound(myIN)
-            Print(FileNumber, myIN(i))
+            PrintLine(FileNumber, myIN(i))
         Next
         FileClose(FileNumber)
     End Sub

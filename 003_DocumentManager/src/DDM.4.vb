@@ -29,7 +29,7 @@ Partial Public Class DDM
 
             ' Strips "\name" from the chosen target to get its folder, e.g. "C:\Out\a.pdf" gives
             ' "C:\Out". The .dat copy and the history lines use this folder.
-            Dim fpath As String = sfile.FileName.Replace("\" & System.IO.Path.GetFileName(sfile.FileName), "")
+            Dim fpath As String = sfile.FileName.Replace(Path.DirectorySeparatorChar & System.IO.Path.GetFileName(sfile.FileName), "")
 
             For Each lvi As ListViewItem In DdmListView1.SelectedItems
                 ' Column 5 holds the document's full path. Every file action in this form reads it
@@ -43,21 +43,17 @@ Partial Public Class DDM
 
                 Try
                     'perform the copy on the document.
-                    My.Computer.FileSystem.CopyFile(Location, sfile.FileName,
-                                                    Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
-                                                    Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.CopyFile(Location, sfile.FileName)
 
                     'copy the dat file if it exists
                     If My.Computer.FileSystem.FileExists(ddmPath.Replace(Path.GetExtension(ddmPath), ".dat")) Then
                         My.Computer.FileSystem.CopyFile(ddmPath.Replace(Path.GetExtension(ddmPath), ".dat"),
-                                                        fpath & "\" & Path.GetFileNameWithoutExtension(sfile.FileName) & ".dat",
-                                                        Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
-                                                        Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                                                        fpath & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(sfile.FileName) & ".dat")
                         ' The export is logged in the source's history and the import in the
                         ' copy's history. Both happen only when a source .dat exists.
-                        AddDatInfo(ddmPath.Replace(Path.GetExtension(ddmPath), ".dat"), 0, "Exported to " & fpath & "\" & Path.GetFileName(ddmPath))
+                        AddDatInfo(ddmPath.Replace(Path.GetExtension(ddmPath), ".dat"), 0, "Exported to " & fpath & Path.DirectorySeparatorChar & Path.GetFileName(ddmPath))
                         'Add info to new dat file.
-                        AddDatInfo(fpath & "\" & Path.GetFileNameWithoutExtension(sfile.FileName) & ".dat", 0, "Imported from " & Location)
+                        AddDatInfo(fpath & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(sfile.FileName) & ".dat", 0, "Imported from " & Location)
                     End If
                 Catch ex As Exception
                     MsgBox("An error occured trying to copy the file may already exist in that location.", MsgBoxStyle.Exclamation, "Copy To Location")
@@ -111,7 +107,12 @@ Partial Public Class DDM
         ' The history line is added only if the start succeeds. It goes to the .dat beside the
         ' list entry, e.g. "x.pdf.DLF" becomes "x.pdf.dat".
         Try
-            System.Diagnostics.Process.Start(ddmPath)
+            ' Mono starts no document itself; on Linux the desktop's opener (xdg-open) does.
+            If Path.DirectorySeparatorChar = "/"c Then
+                System.Diagnostics.Process.Start("xdg-open", """" & ddmPath & """")
+            Else
+                System.Diagnostics.Process.Start(ddmPath)
+            End If
             'Add Doc Opened.
             AddDatInfo(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), 0, "Document Opened.")
 
@@ -218,10 +219,13 @@ Partial Public Class DDM
         If obj IsNot Nothing Then
             ' Late-bound read of the stream placed by Cut or Copy. Only the first of the four
             ' bytes is looked at.
+            obj.Position = 0 ' Mono hands back the writer's own stream, left at its end.
             obj.Read(moveEffect, 0, moveEffect.Length)
         End If
 
-        Dim fileDropList As System.Collections.Specialized.StringCollection = Clipboard.GetFileDropList()
+        ' Mono's GetFileDropList casts the FileDrop String() to a StringCollection and throws: it is read as set.
+        Dim fileDropList As New System.Collections.Specialized.StringCollection
+        If Clipboard.ContainsFileDropList() Then fileDropList.AddRange(Clipboard.GetData(DataFormats.FileDrop))
         For Each filePath As String In fileDropList
             ' Any value other than 2 is treated as a copy. This includes a clipboard with no drop
             ' effect at all, where moveEffect stays all zeros.
@@ -229,38 +233,30 @@ Partial Public Class DDM
                 ' copy
                 Try
                     'perform the copy on the document.
-                    My.Computer.FileSystem.CopyFile(filePath, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileName(filePath),
-                                                    Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
-                                                    Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.CopyFile(filePath, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(filePath))
 
                     'copy the dat file if it exists
-                    My.Computer.FileSystem.CopyFile(filePath.Replace(Path.GetExtension(filePath), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(filePath) & ".dat",
-                                                    Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
-                                                    Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.CopyFile(filePath.Replace(Path.GetExtension(filePath), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(filePath) & ".dat")
 
                 Catch
                     'Catch for overwrite
                 End Try
 
                 'Add info to new dat file.
-                AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(filePath) & ".dat", 0, "Copied from " & filePath)
+                AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(filePath) & ".dat", 0, "Copied from " & filePath)
             Else
                 ' move
                 Try
-                    My.Computer.FileSystem.MoveFile(filePath, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileName(filePath),
-                                                    Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
-                                                    Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.MoveFile(filePath, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(filePath))
 
-                    My.Computer.FileSystem.MoveFile(filePath.Replace(Path.GetExtension(filePath), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(filePath) & ".dat",
-                                                    Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
-                                                    Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.MoveFile(filePath.Replace(Path.GetExtension(filePath), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(filePath) & ".dat")
 
                 Catch
                     'Catch for overwrite
                 End Try
 
                 'Add info to new dat file.
-                AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(filePath) & ".dat", 0, "Cut from " & filePath)
+                AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(filePath) & ".dat", 0, "Cut from " & filePath)
                 ' The drop list was read before the loop, so clearing here does not stop the other
                 ' files from moving. It stops the same cut from being pasted a second time.
                 Clipboard.Clear()
@@ -279,11 +275,9 @@ Partial Public Class DDM
             If ofile.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 For Each fname As String In ofile.FileNames
                     'Copy file(s)
-                    My.Computer.FileSystem.CopyFile(fname, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileName(fname),
-                                                    Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
-                                                    Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                    My.Computer.FileSystem.CopyFile(fname, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(fname))
                     'Add info to new dat file.
-                    AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & Path.GetFileNameWithoutExtension(fname) & ".dat", 0, "Imported from " & fname)
+                    AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(fname) & ".dat", 0, "Imported from " & fname)
                 Next
             End If
         End Using
@@ -325,14 +319,14 @@ Partial Public Class DDM
                 ' The original extension is kept and the file lands in the selected tree folder,
                 ' e.g. "C:\D\a.doc" renamed "Memo" becomes "C:\D\Memo.doc". The .dat is found
                 ' below from the old path, which the list still holds.
-                Rename(DdmListView1.SelectedItems(0).SubItems(5).Text, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strResponse & System.IO.Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text))
+                Rename(DdmListView1.SelectedItems(0).SubItems(5).Text, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strResponse & System.IO.Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text))
                 'Rename the dat if it exists.
                 If My.Computer.FileSystem.FileExists(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat")) Then
-                    Rename(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strResponse & ".dat")
+                    Rename(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strResponse & ".dat")
                 End If
 
                 'Add renamed info to dat file.
-                AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & strResponse & ".dat", 0, "Document Renamed from " & Path.GetFileName(DdmListView1.SelectedItems(0).SubItems(5).Text))
+                AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strResponse & ".dat", 0, "Document Renamed from " & Path.GetFileName(DdmListView1.SelectedItems(0).SubItems(5).Text))
 
             Catch ex As Exception
                 MsgBox("An error occured trying to perfrom this operation.  " & ex.Message, vbCritical, "Rename Document")
@@ -362,11 +356,8 @@ Partial Public Class DDM
             End If
 
             Try
-                ' Files go to the Recycle Bin. A cancel in the shell dialog is ignored rather than
-                ' raised.
-                My.Computer.FileSystem.DeleteFile(ddmPath, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
-                                    Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin,
-                                    Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                ' Mono has neither the Recycle Bin nor the shell's dialog: the file is deleted.
+                My.Computer.FileSystem.DeleteFile(ddmPath)
 
             Catch ex As Exception
                 MsgBox(ex.Message)
@@ -447,7 +438,7 @@ Partial Public Class DDM
                 Dim dfname As String = System.IO.Path.GetFileName(fname) & ".DLF"
                 Dim f As Long = FreeFile()
                 ' OpenMode.Output overwrites an existing link of the same name.
-                FileOpen(f, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & dfname, OpenMode.Output)
+                FileOpen(f, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & dfname, OpenMode.Output)
                 ' Content is the extension without its dot followed by the full path, e.g.
                 ' "pdfC:\Scans\a.pdf". Print adds no line break.
                 Print(f, Path.GetExtension(fname).TrimStart(".") & fname)
@@ -535,6 +526,9 @@ Partial Public Class DDM
 
         ' Always ends in exactly one backslash, so callers can append names directly.
         pdataPath = pdataPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
+        ' The Scan form (DorteMex.exe) reads the program folder and data path from its DortemexStatus.
+        Global.DorteMex.DortemexStatus.exeDir = exeDir
+        Global.DorteMex.DortemexStatus.dataPath = pdataPath
         DataPathStatusBar.Text = pdataPath.ToUpper
         If My.Computer.FileSystem.FileExists(Path.Combine(Application.StartupPath, "DocumentStatus.txt")) Then
             Dim bufferText As String = My.Computer.FileSystem.ReadAllText(Path.Combine(Application.StartupPath, "DocumentStatus.txt"))

@@ -122,7 +122,7 @@ Partial Public Class DDM
     End Sub
 
     Private Sub CopyToCDToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CopyToCDToolStripMenuItem.Click
-        Dim TempFolderPath = DdmTree1.getPathFromNode(DdmTree1.SelectedNode) + "\DDMTempBurnFolder"
+        Dim TempFolderPath = Path.Combine(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), "DDMTempBurnFolder")
         If My.Computer.FileSystem.DirectoryExists(TempFolderPath) = False Then MkDir(TempFolderPath)
         BurnFilesToCD(TempFolderPath)
         Try
@@ -301,6 +301,9 @@ Partial Public Class DDM
         found = linedata.IndexOf(":")
         If found > 0 Then
             filename = Mid(linedata, found)
+        ElseIf linedata.IndexOf("\\") < 0 Then
+            ' A Linux path: the extension runs up to its leading "/".
+            filename = Mid(linedata, linedata.IndexOf("/") + 1)
         Else
             found = linedata.IndexOf("\\")
             filename = Mid(linedata, found + 1)
@@ -329,7 +332,7 @@ Partial Public Class DDM
                     datLines(UBound(datLines)) = LineInput(ff)
                 Loop
                 FileClose(ff)
-                If datLines(lineIndex).StartsWith("") Then
+                If datLines(lineIndex).StartsWith(Chr(1)) Then
                     lineIndex += 1
                 End If
                 datLines(lineIndex) = datLines(lineIndex).Split(",")(0) & ", """ & datMSG & """, " & datLines(lineIndex).Split(",")(2)
@@ -347,7 +350,7 @@ Partial Public Class DDM
                     datLines(UBound(datLines)) = LineInput(ff)
                 Loop
                 FileClose(ff)
-                If datLines(lineIndex).StartsWith("") Then
+                If datLines(lineIndex).StartsWith(Chr(1)) Then
                     lineIndex += 1
                 End If
                 If UBound(datLines) < lineIndex Then
@@ -391,8 +394,8 @@ Partial Public Class DDM
             ReDim statusList(0)
             StatusToolStripMenuItem.DropDownItems.Clear()
             Dim statusLines() As String
-            If My.Computer.FileSystem.FileExists(Application.StartupPath + "\DocumentStatus.txt") Then
-                statusText = My.Computer.FileSystem.ReadAllText(Application.StartupPath + "\DocumentStatus.txt")
+            If My.Computer.FileSystem.FileExists(Path.Combine(Application.StartupPath, "DocumentStatus.txt")) Then
+                statusText = My.Computer.FileSystem.ReadAllText(Path.Combine(Application.StartupPath, "DocumentStatus.txt"))
                 statusLines = Split(statusText, vbCrLf)
                 ReDim statusList(statusLines.GetUpperBound(0))
                 statusList(0) = ""

@@ -41,7 +41,8 @@ Partial Public Class DDM
 
         Dim rootGuid As Guid = New Guid("2C941FC5-975B-59BE-A960-9A2A262853A5")
 
-        Dim fsi As MsftFileSystemImage = CType(Activator.CreateInstance(System.Type.GetTypeFromCLSID(rootGuid)), MsftFileSystemImage)
+        ' No COM activation by CLSID on Mono (it aborts): the interop class that carries rootGuid.
+        Dim fsi As MsftFileSystemImage = CType(New MsftFileSystemImageClass(), MsftFileSystemImage)
         data = New MsftDiscFormat2DataClass()
         Dim strUniqueRecorderID As String = ""
         Dim intCount As Integer = 0
@@ -60,7 +61,7 @@ Partial Public Class DDM
         fsi.ChooseImageDefaults(recorder)
 
         For Each item As ListViewItem In DdmListView1.SelectedItems
-            FileCopy(item.SubItems(5).Text, makeFolder & "\" & System.IO.Path.GetFileName(item.SubItems(5).Text))
+            FileCopy(item.SubItems(5).Text, System.IO.Path.Combine(makeFolder, System.IO.Path.GetFileName(item.SubItems(5).Text)))
         Next
 
         rootItem.AddTree(makeFolder, False)
@@ -90,13 +91,14 @@ Partial Public Class DDM
         ' reference. By definition, the ref count for each of these variables
         ' will go to zero. Once the CLR has run the garbage collector, the 
         ' Runtime Callable Wrapper (RCW) for each COM class will release the 
-        ' last COM reference keeping the underlying COM object alive.
-        Marshal.ReleaseComObject(rwFileSys)
-        Marshal.ReleaseComObject(fsi)
-        Marshal.ReleaseComObject(master)
-        Marshal.ReleaseComObject(recorder)
-        Marshal.ReleaseComObject(data)
-        Marshal.ReleaseComObject(resultImage)
+        ' last COM reference keeping the underlying COM object alive. (Without COM, as on Mono,
+        ' there is none to release.)
+        If Marshal.IsComObject(rwFileSys) Then Marshal.ReleaseComObject(rwFileSys)
+        If Marshal.IsComObject(fsi) Then Marshal.ReleaseComObject(fsi)
+        If Marshal.IsComObject(master) Then Marshal.ReleaseComObject(master)
+        If Marshal.IsComObject(recorder) Then Marshal.ReleaseComObject(recorder)
+        If Marshal.IsComObject(data) Then Marshal.ReleaseComObject(data)
+        If Marshal.IsComObject(resultImage) Then Marshal.ReleaseComObject(resultImage)
         resultImage = Nothing
         rootItem = Nothing
         fsi = Nothing
@@ -152,7 +154,7 @@ Partial Public Class DDM
 
     ' checks to see if the file has a password or not
     Private Function CheckPassword(ByVal filename As String) As Long
-        Dim DATFile As String = filename.ToUpper.Replace(System.IO.Path.GetExtension(filename).ToUpper, ".DAT")
+        Dim DATFile As String = filename.Replace(System.IO.Path.GetExtension(filename), ".dat")
 
         Dim initResult As Long = -1
         If My.Computer.FileSystem.FileExists(DATFile) Then
@@ -167,7 +169,7 @@ Partial Public Class DDM
                 MsgBox("Unable to open " & DATFile & ".  Error: " & ex.Message, MsgBoxStyle.Critical, "Access Error")
             End Try
 
-            If PasswordLine.StartsWith("") Then
+            If PasswordLine.StartsWith(Chr(1)) Then
                 ' password protected
                 Dim passwdDLG As New EnterFilePassword(filename, PasswordLine)
                 passwdDLG.ShowDialog()
@@ -280,7 +282,7 @@ Partial Public Class DDM
         If dlg.DialogResult = DialogResult.OK Then
             'refresh the tree
             DdmTree1.BuildTree(dataPath)
-            DdmTree1.selectTreeNodeFromPath(dlg.addPath.Replace(dataPath.TrimEnd("\") & "\", ""))
+            DdmTree1.selectTreeNodeFromPath(dlg.addPath.Replace(dataPath.TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar, ""))
         End If
     End Sub
 
@@ -563,6 +565,11 @@ Partial Public Class DDM
     End Sub
 
     Private Sub PrintingReturnsToDDMToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintingReturnsToDDMToolStripMenuItem.Click
-        Process.Start("https://vimeo.com/80366139")
+        ' Mono hands no address to a browser itself; on Linux the desktop's opener (xdg-open) does.
+        If System.IO.Path.DirectorySeparatorChar = "/"c Then
+            Process.Start("xdg-open", "https://vimeo.com/80366139")
+        Else
+            Process.Start("https://vimeo.com/80366139")
+        End If
     End Sub
 End Class

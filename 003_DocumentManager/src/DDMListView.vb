@@ -192,21 +192,23 @@ Public Class DDMListView
                     ' For a right-button drop, the files are kept and the menu decides.
                     ' rightButton is cleared by the menu handlers or by the menu closing, not
                     ' here.
-                    Dim strCollection As System.Collections.Specialized.StringCollection = data.GetFileDropList()
+                    ' Mono's GetFileDropList casts the FileDrop String() to a StringCollection and throws: it is read as set.
+                    Dim strCollection As New System.Collections.Specialized.StringCollection
+                    strCollection.AddRange(data.GetData(DataFormats.FileDrop))
                     DragDropMenu.Show(e.X, e.Y)
                     draggedFiles = strCollection
                     Exit Sub
                 Else
-                    For Each strItem As String In data.GetFileDropList()
+                    For Each strItem As String In data.GetData(DataFormats.FileDrop)
                         Try
                             ' Only an effect of exactly Move moves. Any other effect copies.
                             If (e.Effect = DragDropEffects.Move) Then
                                 ' The target is the selected node's folder plus the file name.
                                 ' Each file is tried separately, so one failure is reported
                                 ' without stopping the rest.
-                                My.Computer.FileSystem.MoveFile(strItem, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & "\" & System.IO.Path.GetFileName(strItem))
+                                My.Computer.FileSystem.MoveFile(strItem, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(strItem))
                             Else
-                                My.Computer.FileSystem.CopyFile(strItem, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & "\" & System.IO.Path.GetFileName(strItem))
+                                My.Computer.FileSystem.CopyFile(strItem, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(strItem))
                             End If
                         Catch ex As Exception
                             MsgBox("An error occured trying to copy " + strItem + " to " + DDM.DdmTree1.SelectedNode.Text + ".  " + ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")
@@ -317,7 +319,7 @@ Public Class DDMListView
         '           dropped.
         For Each strItem As String In draggedFiles
             Try
-                My.Computer.FileSystem.MoveFile(strItem, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & "\" & System.IO.Path.GetFileName(strItem))
+                My.Computer.FileSystem.MoveFile(strItem, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(strItem))
             Catch ex As Exception
                 MsgBox("An error occured trying to copy " + strItem + " to " + DDM.DdmTree1.SelectedNode.Text + ".  " + ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")
             End Try
@@ -337,7 +339,7 @@ Public Class DDMListView
         '           dropped.
         For Each strItem As String In draggedFiles
             Try
-                My.Computer.FileSystem.CopyFile(strItem, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & "\" & System.IO.Path.GetFileName(strItem))
+                My.Computer.FileSystem.CopyFile(strItem, DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(strItem))
             Catch ex As Exception
                 MsgBox("An error occured trying to copy " + strItem + " to " + DDM.DdmTree1.SelectedNode.Text + ".  " + ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")
 

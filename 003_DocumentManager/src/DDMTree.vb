@@ -431,7 +431,7 @@ Partial Public Class DDMTree
             Try
                 ' The folder is moved on disk first. The tree changes only if the move succeeds,
                 ' by adding a clone under the destination and then removing the original.
-                My.Computer.FileSystem.MoveDirectory(getPathFromNode(nodeToCopy), getPathFromNode(destinationNode) + "\" + nodeToCopy.Text, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.ThrowException)
+                My.Computer.FileSystem.MoveDirectory(getPathFromNode(nodeToCopy), getPathFromNode(destinationNode) + System.IO.Path.DirectorySeparatorChar + nodeToCopy.Text)
             Catch ex As Exception
                 MsgBox("An error occured trying to move " & nodeToCopy.Text & " to " & destinationNode.Text & ".  " & ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")
                 Exit Sub
@@ -445,7 +445,7 @@ Partial Public Class DDMTree
             If destinationNode.Level > 1 Then
                 For Each item As ListViewItem In DDM.DdmListView1.SelectedItems()
                     Try
-                        My.Computer.FileSystem.MoveFile(item.SubItems(5).Text, getPathFromNode(destinationNode) + "\" + System.IO.Path.GetFileName(item.SubItems(5).Text))
+                        My.Computer.FileSystem.MoveFile(item.SubItems(5).Text, getPathFromNode(destinationNode) + System.IO.Path.DirectorySeparatorChar + System.IO.Path.GetFileName(item.SubItems(5).Text))
                     Catch ex As Exception
                         MsgBox("An error occured trying to move " & item.Text & " to " & destinationNode.Text & ".  " & ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")
                     End Try
@@ -462,18 +462,20 @@ Partial Public Class DDMTree
                 ' or copy the files and restore the highlight.
                 If rightButton = True Then
 
-                    Dim fileList As System.Collections.Specialized.StringCollection = dataObj.GetFileDropList()
+                    ' Mono's GetFileDropList casts the FileDrop String() to a StringCollection and throws: it is read as set.
+                    Dim fileList As New System.Collections.Specialized.StringCollection
+                    fileList.AddRange(dataObj.GetData(DataFormats.FileDrop))
                     DragDropContext1.files = fileList
                     DragDropContext1.destinationNode = destinationNode
                     DragDropContext1.Show(e.X, e.Y)
                     Exit Sub
                 Else
-                    For Each filePath As String In dataObj.GetFileDropList()
+                    For Each filePath As String In dataObj.GetData(DataFormats.FileDrop)
                         Try
                             If e.Effect = DragDropEffects.Move Then
-                                My.Computer.FileSystem.MoveFile(filePath, getPathFromNode(destinationNode) + "\" + System.IO.Path.GetFileName(filePath))
+                                My.Computer.FileSystem.MoveFile(filePath, getPathFromNode(destinationNode) + System.IO.Path.DirectorySeparatorChar + System.IO.Path.GetFileName(filePath))
                             Else
-                                My.Computer.FileSystem.CopyFile(filePath, getPathFromNode(destinationNode) + "\" + System.IO.Path.GetFileName(filePath))
+                                My.Computer.FileSystem.CopyFile(filePath, getPathFromNode(destinationNode) + System.IO.Path.DirectorySeparatorChar + System.IO.Path.GetFileName(filePath))
                             End If
                         Catch ex As Exception
                             MsgBox("An error occured trying to copy " & filePath & " to " & destinationNode.Text & ".  " & ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")
@@ -583,7 +585,7 @@ Partial Public Class DDMTree
         Dim destinationNode As TreeNode = DragDropContext1.destinationNode
         For Each filePath As String In DragDropContext1.files
             Try
-                My.Computer.FileSystem.MoveFile(filePath, getPathFromNode(DragDropContext1.destinationNode) + "\" + System.IO.Path.GetFileName(filePath))
+                My.Computer.FileSystem.MoveFile(filePath, getPathFromNode(DragDropContext1.destinationNode) + System.IO.Path.DirectorySeparatorChar + System.IO.Path.GetFileName(filePath))
             Catch ex As Exception
                 MsgBox("An error occured trying to copy " & filePath & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")
             End Try
@@ -599,7 +601,7 @@ Partial Public Class DDMTree
         Dim destinationNode As TreeNode = DragDropContext1.destinationNode
         For Each filePath As String In DragDropContext1.files
             Try
-                My.Computer.FileSystem.CopyFile(filePath, getPathFromNode(DragDropContext1.destinationNode) + "\" + System.IO.Path.GetFileName(filePath))
+                My.Computer.FileSystem.CopyFile(filePath, getPathFromNode(DragDropContext1.destinationNode) + System.IO.Path.DirectorySeparatorChar + System.IO.Path.GetFileName(filePath))
             Catch ex As Exception
                 MsgBox("An error occured trying to copy " & filePath & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.Critical, "Drag and Drop Error")
             End Try

@@ -4,8 +4,8 @@ Public Class DisplayProperties
         ' This call is required by the designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
-        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\DocumentStatus.txt") Then
-            Dim StatusText As String = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\DocumentStatus.txt")
+        If My.Computer.FileSystem.FileExists(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt")) Then
+            Dim StatusText As String = My.Computer.FileSystem.ReadAllText(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt"))
             Dim statusAr() As String = Split(StatusText, vbCrLf)
             Dim statusAll() As String
             ReDim statusAll(statusAr.GetUpperBound(0))
@@ -69,14 +69,16 @@ Public Class DisplayProperties
             StatusCombo.SelectedIndex = StatusCombo.Items.Add(StatusCombo.Text)
 
             ' save to DocumentStatus.txt
-            If My.Computer.FileSystem.FileExists(Application.StartupPath & "\DocumentStatus.txt") Then
+            If My.Computer.FileSystem.FileExists(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt")) Then
                 Dim file As System.IO.StreamWriter
-                file = My.Computer.FileSystem.OpenTextFileWriter(Application.StartupPath & "\DocumentStatus.txt", True)
+                file = My.Computer.FileSystem.OpenTextFileWriter(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt"), True)
+                file.NewLine = vbCrLf ' the readers split on vbCrLf; Mono's default is vbLf
                 file.WriteLine(StatusCombo.Text)  ' write a line of text to the file
                 file.Close()
             Else
                 Dim file As System.IO.StreamWriter
-                file = My.Computer.FileSystem.OpenTextFileWriter(Application.StartupPath & "\DocumentStatus.txt", True)
+                file = My.Computer.FileSystem.OpenTextFileWriter(System.IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt"), True)
+                file.NewLine = vbCrLf ' the readers split on vbCrLf; Mono's default is vbLf
                 file.WriteLine(StatusCombo.Text)  ' write a line of text to the file
                 file.Close()
             End If
@@ -90,7 +92,7 @@ Public Class DisplayProperties
         Loop
         Dim n As Integer
         FileClose(filenum)
-        If loadstring(cnt).StartsWith("") Then
+        If loadstring(cnt).StartsWith(Chr(1)) Then
             cnt = cnt + 1
         End If
         If cnt > loadstring.GetUpperBound(0) Then

@@ -34,7 +34,7 @@ Public Class EnterFilePassword
         Return lResult
     End Function
     Public Function decryptLine(passed As String) As String
-        Dim encodingAscii As System.Text.Encoding = System.Text.Encoding.Default
+        Dim encodingAscii As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252) ' the writer's ANSI (CreateFilePassword)
         Dim result As Byte() = encodingAscii.GetBytes(Mid(passed, 9, 8))
 
         Dim intArray(0 To 8) As Long

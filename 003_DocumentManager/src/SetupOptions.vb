@@ -88,8 +88,8 @@ Public Class SetupOptions
 
         BackgroundWorker1.RunWorkerAsync()
 
-        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\common.txt") = True Then
-            Dim commoncontents As String = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\common.txt")
+        If My.Computer.FileSystem.FileExists(IO.Path.Combine(Application.StartupPath, "common.txt")) = True Then
+            Dim commoncontents As String = My.Computer.FileSystem.ReadAllText(IO.Path.Combine(Application.StartupPath, "common.txt"))
             Dim tempcommonlist() As String = Split(commoncontents, vbNewLine)
             tempcommonlist(0) = ""
             For Each LineData In tempcommonlist
@@ -100,8 +100,8 @@ Public Class SetupOptions
             Next
         End If
 
-        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\DocumentStatus.txt") = True Then
-            Dim statuscontents As String = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\DocumentStatus.txt")
+        If My.Computer.FileSystem.FileExists(IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt")) = True Then
+            Dim statuscontents As String = My.Computer.FileSystem.ReadAllText(IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt"))
             Dim tempstatuslist() As String = Split(statuscontents, vbNewLine)
             For Each LineData In tempstatuslist
                 If LineData.Trim = "" Then
@@ -182,7 +182,7 @@ Public Class SetupOptions
         If My.Computer.FileSystem.DirectoryExists(newpath) Then
             If OriginalDataPath.ToUpper <> DataPathTXT.Text.ToUpper Then
                 dpchanged = -1
-                WritePrivateProfileString("Belritec Document Manager", "Data Path", DataPathTXT.Text.TrimEnd("\") & "\", DDM.exeDir & "\DMSSetup.INI")
+                WritePrivateProfileString("Belritec Document Manager", "Data Path", DataPathTXT.Text.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, DDM.exeDir & "\DMSSetup.INI")
             End If
             If ScannerUICHK.Checked = True Then ScannerUI = 1 Else ScannerUI = 0
             WritePrivateProfileString("Belritec Document Manager", "Scan Interface", ScannerUI.ToString(), DDM.exeDir & "\DMSSetup.INI")
@@ -210,7 +210,8 @@ Public Class SetupOptions
             Dim SStatus() As String
             Dim LineData As String
             CStatus = Split(CommonTXT.Text, ";")
-            SFile = My.Computer.FileSystem.OpenTextFileWriter(Application.StartupPath & "\common.txt", False)
+            SFile = My.Computer.FileSystem.OpenTextFileWriter(IO.Path.Combine(Application.StartupPath, "common.txt"), False)
+            SFile.NewLine = vbCrLf ' the readers split on vbCrLf (vbNewLine); Mono's default is vbLf
             SFile.WriteLine("Add Common Document Names on separate lines then Save+Close this file.")
             For Each LineData In CStatus
                 If LineData.Trim = "" Then
@@ -220,7 +221,8 @@ Public Class SetupOptions
             Next
             SFile.Close()
             SStatus = Split(StatusTXT.Text, ";")
-            SFile = My.Computer.FileSystem.OpenTextFileWriter(Application.StartupPath & "\DocumentStatus.txt", False)
+            SFile = My.Computer.FileSystem.OpenTextFileWriter(IO.Path.Combine(Application.StartupPath, "DocumentStatus.txt"), False)
+            SFile.NewLine = vbCrLf
             For Each LineData In SStatus
                 If LineData.Trim = "" Then
                 Else

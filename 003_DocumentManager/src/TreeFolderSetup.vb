@@ -51,7 +51,8 @@ Public Class TreeFolderSetup
                 childNode = childNode.NextNode
             Loop
         Next
-        File.WriteAllLines(DDM.dataPath.TrimEnd("\") & "\DDMFLDRS.CFG", nodePath)
+        ' CrLf lines, as on Windows: AddNewClient splits the file on vbCrLf.
+        File.WriteAllText(Path.Combine(DDM.dataPath, "DDMFLDRS.CFG"), String.Join(vbCrLf, nodePath) & vbCrLf)
     End Sub
 
     Private Sub LoadTree()
@@ -60,8 +61,8 @@ Public Class TreeFolderSetup
         Dim parentNode As TreeNode
         Dim rootText As String
         Dim line As String, nodeText As String, childNode As TreeNode
-        If My.Computer.FileSystem.FileExists(DDM.dataPath.TrimEnd("\") & "\" & "DDMFLDRS.CFG") Then
-            nodeLines = File.ReadAllLines(DDM.dataPath.TrimEnd("\") & "\" & "DDMFLDRS.CFG")
+        If My.Computer.FileSystem.FileExists(Path.Combine(DDM.dataPath, "DDMFLDRS.CFG")) Then
+            nodeLines = File.ReadAllLines(Path.Combine(DDM.dataPath, "DDMFLDRS.CFG"))
             rootText = "DDMROOTCLIENTNAMEDDM"
             childNode = CustTree.Nodes.Add("Sample, Joe (6789)", "Sample, Joe (6789)", 2, 2)
             parentNode = childNode

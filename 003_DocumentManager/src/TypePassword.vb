@@ -76,7 +76,7 @@ Public Class TypePassword
         Try
             Dim appGuid As New Guid("00024500-0000-0000-C000-000000000046")
 
-            xlsApp = Activator.CreateInstance(Type.GetTypeFromCLSID(appGuid))
+            xlsApp = New Excel.Application() ' no COM activation by CLSID on Mono (it aborts): the interop class
 
             ' A workbook without a password opens whatever password is passed, so only a protected
             ' file fails here, with error 1004. Any other error also leaves retval at 0.
@@ -96,7 +96,7 @@ Public Class TypePassword
         Try
             Dim appGuid As New Guid("000209FF-0000-0000-C000-000000000046")
 
-            app = Activator.CreateInstance(Type.GetTypeFromCLSID(appGuid))
+            app = New Word.Application() ' no COM activation by CLSID on Mono (it aborts): the interop class
             ' This is the same probe for Word, where only a protected document fails, with error
             ' 5408.
             objdoc = app.Documents.Open(fileToProtect, , True, , "$*(Nopass")
@@ -262,7 +262,7 @@ Public Class TypePassword
             Dim appGuid As New Guid("000209FF-0000-0000-C000-000000000046")
             'Early binding for Word1997-2016
             Dim word As Word.Application
-            word = Activator.CreateInstance(Type.GetTypeFromCLSID(appGuid))
+            word = New Word.Application() ' no COM activation by CLSID on Mono (it aborts): the interop class
 
             Dim objdoc As Word.Document = Nothing
             Try
@@ -330,7 +330,7 @@ Public Class TypePassword
             Dim appGuid As New Guid("00024500-0000-0000-C000-000000000046")
             'Early binding for Excel1997-2016
             Dim xls As Excel.Application
-            xls = Activator.CreateInstance(Type.GetTypeFromCLSID(appGuid))
+            xls = New Excel.Application() ' no COM activation by CLSID on Mono (it aborts): the interop class
 
             Dim wb As Excel.Workbook = Nothing
             Try

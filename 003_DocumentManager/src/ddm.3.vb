@@ -401,9 +401,9 @@ Partial Public Class DDM
         ' "memo.doc" is kept.
         If Not newFile.ToUpper.EndsWith(".DOC") Then newFile = newFile & ".DOC"
 
-        If My.Computer.FileSystem.FileExists(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & newFile) Then
+        If My.Computer.FileSystem.FileExists(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & newFile) Then
             MsgBox(newFile & " already exists.", MsgBoxStyle.Exclamation, dialogTitle)
-            Dim LVI As ListViewItem = DdmListView1.FindItemWithText(newFile.TrimEnd("."))
+            Dim LVI As ListViewItem = DdmListView1.FindItemWithText(Path.GetFileNameWithoutExtension(newFile))
             LVI.Selected = True
             DdmListView1.Select()
             Exit Sub
@@ -416,7 +416,7 @@ Partial Public Class DDM
                 ' Word is made visible and left running with the new document open for the user to
                 ' edit.
                 oWord.Visible = True
-                oDoc.SaveAs(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & newFile)
+                oDoc.SaveAs(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & newFile)
                 oWord = Nothing
                 oDoc = Nothing
             Catch ex As FileNotFoundException
@@ -434,9 +434,9 @@ Partial Public Class DDM
         If Not newFile.ToUpper.EndsWith(".XLSX") Then newFile = newFile & ".XLSX"
 
         ' Dir returns an empty string when no ordinary file matches the name.
-        If Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & newFile, vbNormal) <> "" Then
+        If Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & newFile, vbNormal) <> "" Then
             MsgBox(newFile & " already exists.", MsgBoxStyle.Exclamation, dialogTitle)
-            Dim LVI As ListViewItem = DdmListView1.FindItemWithText(newFile.TrimEnd("."))
+            Dim LVI As ListViewItem = DdmListView1.FindItemWithText(Path.GetFileNameWithoutExtension(newFile))
             LVI.Selected = True
             DdmListView1.Select()
             Exit Sub
@@ -450,7 +450,7 @@ Partial Public Class DDM
                 'makes the Excel application visible
                 oExcel.Visible = True
                 ' Excel stays open with the saved workbook for the user to edit.
-                oBook.SaveAs(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & newFile.TrimEnd("."))
+                oBook.SaveAs(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & newFile.TrimEnd("."))
 
                 oExcel = Nothing
                 oBook = Nothing
@@ -469,9 +469,9 @@ Partial Public Class DDM
         If newFile = "" Then Exit Sub
         If Not newFile.ToUpper.EndsWith(".TXT") Then newFile = newFile & ".TXT"
 
-        If Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & newFile, vbNormal) <> "" Then
+        If Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & newFile, vbNormal) <> "" Then
             MsgBox(newFile & " already exists.", MsgBoxStyle.Exclamation, dialogTitle)
-            Dim LVI As ListViewItem = DdmListView1.FindItemWithText(newFile.TrimEnd("."))
+            Dim LVI As ListViewItem = DdmListView1.FindItemWithText(Path.GetFileNameWithoutExtension(newFile))
             LVI.Selected = True
             DdmListView1.Select()
             Exit Sub
@@ -480,10 +480,15 @@ Partial Public Class DDM
                 ' FreeFile supplies an unused file number. Opening for Output creates an empty
                 ' file. It is closed before being launched so the associated program can open it.
                 oTextFile = FreeFile()
-                FileOpen(oTextFile, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & newFile, OpenMode.Output)
+                FileOpen(oTextFile, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & newFile, OpenMode.Output)
                 FileClose(oTextFile)
-                ' Opens the new file in the program associated with its extension.
-                Process.Start("""" & DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & "\" & newFile & """")
+                ' Opens the new file in the program associated with its extension (on Linux
+                ' through xdg-open).
+                If Path.DirectorySeparatorChar = "/"c Then
+                    Process.Start("xdg-open", """" & DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & newFile & """")
+                Else
+                    Process.Start("""" & DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & newFile & """")
+                End If
 
             Catch ex As Exception
                 MsgBox("Unable to create file: " & ex.Message & ".", MsgBoxStyle.Critical, "File Error")

@@ -90,7 +90,6 @@ namespace ServiceStandIn
             {
                 context.Response.StatusCode = 401;
                 context.Response.AddHeader("WWW-Authenticate", "Basic realm=\"" + name + "\"");
-                context.Response.KeepAlive = false;
                 context.Response.ContentLength64 = 0;
                 return;
             }

@@ -45,17 +45,24 @@ Public Class Host
         File.AppendAllText(Path.Combine(Data, "GWAuthorize", "accounts.txt"), Acct & "|pass42|" & Login & "|svc" & Acct & "|0" & vbLf)
         If service IsNot Nothing Then Return
         Dim exe = Path.Combine(Path.GetDirectoryName(GetType(DortemexStatus).Assembly.Location), "ServiceStandIn.exe")
-        ' The stand-in ends with this test process.
-        Dim watch = "mono '" & exe & "' " & Port & " '" & Data & "' >/dev/null & s=$!; while kill -0 " & Process.GetCurrentProcess().Id & " 2>/dev/null; do sleep 1; done; kill $s"
+        ' A stand-in of an earlier test run ends with its process: wait for the port, then start
+        ' this run's, which ends with this test process.
+        WaitForPort(False)
+        Dim watch = "mono '" & exe & "' " & Port & " '" & Data & "' >'" & Data & "/standin.log' 2>&1 & s=$!; while kill -0 " & Process.GetCurrentProcess().Id & " 2>/dev/null; do sleep 1; done; kill $s"
         service = Process.Start(New ProcessStartInfo("sh", "-c """ & watch & """") With {.UseShellExecute = False})
-        For i = 1 To 100
+        WaitForPort(True)
+    End Sub
+
+    Private Shared Sub WaitForPort(open As Boolean)
+        For i = 1 To 150
             Try
                 Using New TcpClient("127.0.0.1", Port)
                 End Using
-                Exit For
+                If open Then Return
             Catch ex As SocketException
-                Threading.Thread.Sleep(100)
+                If Not open Then Return
             End Try
+            Threading.Thread.Sleep(100)
         Next
     End Sub
 
