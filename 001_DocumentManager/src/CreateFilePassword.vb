@@ -53,7 +53,8 @@ Public Class CreateFilePassword
         Dim datafile As String = fileName.Replace(System.IO.Path.GetExtension(fileName), ".dat")
 
         Dim arrText(0) As String
-        Dim encode As System.Text.Encoding = System.Text.Encoding.Default
+        ' ANSI, as Encoding.Default is on Windows (on Mono it is UTF-8, which loses the coded bytes over 127).
+        Dim encode As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
         Dim ch As String
         Dim password() As Byte
         Dim thedata() As Long
@@ -98,7 +99,7 @@ Public Class CreateFilePassword
         FileOpen(f1, datafile, OpenMode.Output, OpenAccess.Write, OpenShare.LockWrite)
 
         For idx = remove To arrText.GetUpperBound(0)
-            Print(f1, arrText(idx))
+            PrintLine(f1, arrText(idx))
         Next
         FileClose(f1)
     End Sub

@@ -54,9 +54,13 @@ namespace ServiceStandIn
             while (true)
             {
                 var context = listener.GetContext();
-                try { Answer(context, services); }
-                catch (Exception ex) { Console.Error.WriteLine(ex); }
-                finally { context.Response.Close(); }
+                // Each call on its own thread: one whose body is slow to come holds up no other.
+                System.Threading.ThreadPool.QueueUserWorkItem(_ =>
+                {
+                    try { Answer(context, services); }
+                    catch (Exception ex) { Console.Error.WriteLine(ex); }
+                    finally { context.Response.Close(); }
+                });
             }
         }
 
@@ -90,6 +94,7 @@ namespace ServiceStandIn
             {
                 context.Response.StatusCode = 401;
                 context.Response.AddHeader("WWW-Authenticate", "Basic realm=\"" + name + "\"");
+                context.Response.KeepAlive = false;
                 context.Response.ContentLength64 = 0;
                 return;
             }

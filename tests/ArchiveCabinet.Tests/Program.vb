@@ -30,8 +30,7 @@ Public Class Program
         Proc.BeginErrorReadLine()
         For i = 1 To 60
             Threading.Thread.Sleep(500)
-            ' Windows of forms this test process made may still be listed; the program's is newest.
-            Window = XDoTool("search --onlyvisible --name ""Archive Cabinet$""").Trim().Split(ControlChars.Lf).Last()
+            Window = XDoTool("search --onlyvisible --pid " & Proc.Id & " --name ""Archive Cabinet$""").Trim().Split(ControlChars.Lf).Last()
             If Window <> "" OrElse Proc.HasExited Then Exit For
         Next
         Threading.Thread.Sleep(1500)
@@ -51,6 +50,8 @@ Public Class Program
     Public Sub ExitByMenu()
         ' A busy machine may draw the menu late: the clicks are tried again until the program ends.
         For i = 1 To 6
+            ' Windows that in-process tests left behind may lie over the program's: raise it first.
+            XDoTool("windowraise " & Window)
             XDoTool("mousemove --window " & Window & " 30 14 click 1")
             Threading.Thread.Sleep(1000 * i)
             XDoTool("mousemove --window " & Window & " 40 38 click 1")

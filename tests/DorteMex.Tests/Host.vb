@@ -96,10 +96,23 @@ Public Class Host
     ''' <summary>Starts DorteMex's main window and waits for its client list and first refresh.</summary>
     Public Function Start() As DortemexStatus
         Dim f As New DortemexStatus
-        f.Show()
-        WaitFor(Function() f.WhichClientCMB.Items.Count = Clients.Length AndAlso Not f.BackgroundWorker1.IsBusy AndAlso Not f.BackgroundWorker2.IsBusy)
+        NoMessage(Sub()
+                      f.Show()
+                      WaitFor(Function() f.WhichClientCMB.Items.Count = Clients.Length AndAlso Not f.BackgroundWorker1.IsBusy AndAlso Not f.BackgroundWorker2.IsBusy)
+                  End Sub)
         Return f
     End Function
+
+    ''' <summary>Runs the action and fails with the text of any message box it shows.</summary>
+    Public Shared Sub NoMessage(action As Action)
+        Dim texts As New List(Of String)
+        Dialogs.WhileShowing(action, Sub(d)
+                                         If TypeOf d Is DortemexStatus Then Return
+                                         texts.Add(d.Text & ": " & String.Join(" ", d.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                         Press(d, "OK")
+                                     End Sub)
+        Assert.Empty(texts)
+    End Sub
 
     Public Shared Sub WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 30)
         Dim until = Date.Now.AddSeconds(seconds)

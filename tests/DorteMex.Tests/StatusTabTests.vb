@@ -11,8 +11,10 @@ Public Class StatusTabTests
     End Function
 
     Private Sub Refresh(f As DortemexStatus)
-        f.RefreshBTN.PerformClick()
-        Host.WaitFor(Function() Not f.BackgroundWorker1.IsBusy)
+        Host.NoMessage(Sub()
+                           f.RefreshBTN.PerformClick()
+                           Host.WaitFor(Function() Not f.BackgroundWorker1.IsBusy)
+                       End Sub)
     End Sub
 
     Private Function Download(f As DortemexStatus, action As Action) As GWDownload

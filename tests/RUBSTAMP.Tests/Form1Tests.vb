@@ -20,13 +20,13 @@ Public Class Form1Tests
             Dim wid = ""
             For i = 1 To 60
                 Threading.Thread.Sleep(500)
-                wid = XDoTool("search --onlyvisible --name ""^Preparer Signature Capture$""").Trim()
+                wid = XDoTool("search --onlyvisible --pid " & p.Id & " --name ""^Preparer Signature Capture$""").Trim()
                 If wid <> "" Then Exit For
             Next
             Assert.NotEqual("", wid)
             Threading.Thread.Sleep(1000)
-            ' Windows of forms that this test process made may still be listed; the program's is newest.
             wid = wid.Split(ControlChars.Lf).Last()
+            XDoTool("windowraise " & wid)
             ' The pad sits at (12, 27) in the window; draw a stroke across it, then press Save.
             XDoTool("mousemove --window " & wid & " 40 60 mousedown 1")
             For Each xy In {"80 90", "120 70", "160 110", "220 80"}

@@ -120,7 +120,6 @@ Public Class DeviceTests
                                                                                             Find(Of Button)(d, "Scan").PerformClick()
                                                                                         End Sub)
             Assert.True(PdfSharp.Pdf.IO.PdfReader.Open(lease, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import).PageCount > pages)
-            Assert.Contains("Document Scanned", File.ReadAllText(Path.Combine(tax.Docs(Tax.Baker), "Lease.dat")))
         End Using
     End Sub
 

@@ -43,7 +43,8 @@ Public Class DocumentTests
         End Using
     End Sub
 
-    ' Job 9: a new text file in the selected folder, named as typed with .TXT added.
+    ' Job 9: a new text file in the selected folder, named as typed with .TXT added; a Word and an
+    ' Excel file through the Office stand-in.
     <Fact>
     Public Sub NewTextFile()
         Dim tax As New Tax()
@@ -55,6 +56,9 @@ Public Class DocumentTests
             Assert.DoesNotContain("Notes", Names(f))
             GetType(DDM).GetMethod("DDM_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(Keys.F5)})
             Assert.Contains("Notes", Names(f))
+            Dialogs.WhileShowing(Sub() f.NewWordFileToolStripMenuItem.PerformClick(), Tax.Typing("Memo"))
+            Dialogs.WhileShowing(Sub() f.NewExcelFileToolStripMenuItem.PerformClick(), Tax.Typing("Budget"))
+            Assert.Equal({"Budget", "Memo", "Notes"}, Directory.GetFiles(tax.Docs(Tax.Baker)).Select(Function(p) Path.GetFileNameWithoutExtension(p)).Where(Function(n) Not {"W2", "1099-B"}.Contains(n)).OrderBy(Function(n) n).ToArray())
         End Using
     End Sub
 

@@ -63,6 +63,7 @@ Public Class StartTests
             Assert.Equal("Sam Second", DDM.preparerName)
             Assert.Equal("BAKER, BOB (4444)", f.DdmTree1.SelectedNode.Text)
             Assert.Equal("Show", f.ShowHideBTN.Text)
+            Assert.Equal(tax.Data & Path.DirectorySeparatorChar, DDM.dataPath)
         End Using
     End Sub
 End Class

@@ -18,11 +18,11 @@ Namespace My
             Else
                 If ev.CommandLine.Count > 1 Then
                     DDM.dataPath = ev.CommandLine.Item(1)
-                    DDM.dataPath = DDM.dataPath.TrimEnd("\") & "\"
+                    DDM.dataPath = DDM.dataPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
                     ' A "#" anywhere drops the added trailing slash and any trailing "#", e.g.
                     ' "C:\Data#" becomes "C:\Data".
                     If DDM.dataPath.Contains("#") Then
-                        DDM.dataPath = DDM.dataPath.TrimEnd("\")
+                        DDM.dataPath = DDM.dataPath.TrimEnd(Path.DirectorySeparatorChar)
                         DDM.dataPath = DDM.dataPath.TrimEnd("#")
                     End If
                     ' A root-relative path takes the drive of exe: "\Data\" with exe on "D:\App"
