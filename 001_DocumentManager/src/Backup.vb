@@ -62,10 +62,10 @@ Public Class Backup
         Dim siniSB As New StringBuilder(512)
         Dim defaultData As String
 
-        defaultData = Path.GetPathRoot(Application.StartupPath) + "DDMBackup\"
+        defaultData = Path.GetPathRoot(Application.StartupPath) + "DDMBackup" + Path.DirectorySeparatorChar
         ' The fallback is "DDMBackup\" at the root of the drive the application runs from, for
         ' example "C:\DDMBackup\".
-        GetPrivateProfileString("Belritec Document Manager", "BackupLocation", defaultData, siniSB, siniSB.MaxCapacity, DDM.exeDir + "\DMSSetup.INI")
+        GetPrivateProfileString("Belritec Document Manager", "BackupLocation", defaultData, siniSB, siniSB.MaxCapacity, Path.Combine(DDM.exeDir, "DMSSetup.INI"))
 
         ' A key that is present but blank also falls back to the default.
         If siniSB.ToString.Trim = "" Then
@@ -86,7 +86,7 @@ Public Class Backup
         Else
             ' The location is saved only through this button, or Esc, which is the form's
             ' CancelButton. Closing the window another way does not write it.
-            WritePrivateProfileString("Belritec Document Manager", "BackupLocation", LocationLBL.Text, DDM.exeDir + "\DMSSetup.INI")
+            WritePrivateProfileString("Belritec Document Manager", "BackupLocation", LocationLBL.Text, Path.Combine(DDM.exeDir, "DMSSetup.INI"))
             Me.Close()
         End If
 
@@ -140,8 +140,8 @@ Public Class Backup
         Dim restorePath As String = LocationLBL.Text
         If My.Computer.FileSystem.DirectoryExists(restorePath) Then
             For Each currentPath In My.Computer.FileSystem.GetDirectories(restorePath)
-                If My.Computer.FileSystem.FileExists(currentPath + "\BKUPINFO.BAK") Then
-                    fileContents = My.Computer.FileSystem.ReadAllText(currentPath + "\BKUPINFO.BAK")
+                If My.Computer.FileSystem.FileExists(Path.Combine(currentPath, "BKUPINFO.BAK")) Then
+                    fileContents = My.Computer.FileSystem.ReadAllText(Path.Combine(currentPath, "BKUPINFO.BAK"))
                     backupNumber = Split(fileContents, vbNewLine)(0)
                     backupdate = Split(fileContents, vbNewLine)(1)
                     backupSize = Split(fileContents, vbNewLine)(2)
@@ -190,7 +190,7 @@ Public Class Backup
             Dim t As New Threading.Thread(AddressOf calcSize)
             EstimatedSizeLBL.Text = "Calculating..."
             ' Set the path before starting the thread, because calcSize reads it when it starts.
-            curSizepath = DDM.dataPath.TrimEnd("\") + "\" + FolderNameLBL.Text
+            curSizepath = Path.Combine(DDM.dataPath, FolderNameLBL.Text.Replace("\"c, Path.DirectorySeparatorChar))
             t.Start()
         End If
     End Sub
@@ -294,18 +294,18 @@ Public Class Backup
             Dim backupname As String = BackupNameTXT.Text
             Dim extendnum As Long = 0
             ' Pick an unused folder name: NAME, then NAME-01, NAME-02, and so on.
-            Do While My.Computer.FileSystem.DirectoryExists(LocationLBL.Text.TrimEnd("\") + "\" + backupname)
+            Do While My.Computer.FileSystem.DirectoryExists(Path.Combine(LocationLBL.Text, backupname))
                 extendnum = extendnum + 1
                 backupname = BackupNameTXT.Text + "-" + extendnum.ToString("00")
             Loop
             BackupNameTXT.Text = backupname
 
 
-            If My.Computer.FileSystem.DirectoryExists(LocationLBL.Text.TrimEnd("\") + "\" + BackupNameTXT.Text) = False Then
+            If My.Computer.FileSystem.DirectoryExists(Path.Combine(LocationLBL.Text, BackupNameTXT.Text)) = False Then
                 Try
-                    MkDir(LocationLBL.Text.TrimEnd("\") + "\" + BackupNameTXT.Text)
+                    MkDir(Path.Combine(LocationLBL.Text, BackupNameTXT.Text))
                 Catch ex As Exception
-                    MsgBox("An error occured while trying to create " + LocationLBL.Text.TrimEnd("\") + "\" + BackupNameTXT.Text + ".  " + ex.Message + ".  Backup Failed.", MsgBoxStyle.Critical, "Backup Failed")
+                    MsgBox("An error occured while trying to create " + Path.Combine(LocationLBL.Text, BackupNameTXT.Text) + ".  " + ex.Message + ".  Backup Failed.", MsgBoxStyle.Critical, "Backup Failed")
                     Exit Sub
                 End Try
             End If
@@ -332,14 +332,14 @@ Public Class Backup
             End If
             basepath = LocationLBL.Text
             restoreItem = Split(RestoreCMB.GetItemText(RestoreCMB.SelectedItem), "|")(0).Trim
-            basepath = basepath.TrimEnd("\") + "\" + restoreItem
-            If My.Computer.FileSystem.FileExists(basepath + "\BKUPINFO.BAK") Then
+            basepath = Path.Combine(basepath, restoreItem)
+            If My.Computer.FileSystem.FileExists(Path.Combine(basepath, "BKUPINFO.BAK")) Then
                 Dim bkinfo As String
                 ' This local shadows the field, so restoring leaves the backup selection's
                 ' nodepath untouched.
                 Dim nodepath As String
 
-                bkinfo = My.Computer.FileSystem.ReadAllText(basepath + "\BKUPINFO.BAK", Encoding.ASCII)
+                bkinfo = My.Computer.FileSystem.ReadAllText(Path.Combine(basepath, "BKUPINFO.BAK"), Encoding.ASCII)
                 nodepath = Split(bkinfo, vbNewLine)(0)
                 ' EF BB BF is the UTF-8 byte order mark. It is removed if it survives at the start
                 ' of the first line, so the path matches folder names.
@@ -407,12 +407,12 @@ Public Class Backup
         copiedFiles = 0
 
         sourcePath = DDM.dataPath
-        sourcePath = sourcePath.TrimEnd("\") + "\" + nodepath
-        sourcePath = sourcePath.TrimEnd("\")
+        sourcePath = Path.Combine(sourcePath, nodepath.Replace("\"c, Path.DirectorySeparatorChar))
+        sourcePath = sourcePath.TrimEnd("\"c, Path.DirectorySeparatorChar)
 
         originalSource = sourcePath
         estimatedsize = EstimatedSizeLBL.Text
-        destPath = LocationLBL.Text.TrimEnd("\") + "\" + BackupNameTXT.Text
+        destPath = Path.Combine(LocationLBL.Text, BackupNameTXT.Text)
         srcFolders(numberofFolders) = sourcePath
         BackgroundWorker1.ReportProgress(999)
 
@@ -435,9 +435,9 @@ Public Class Backup
                 ' The backup root itself was already created in StartBTN_Click, so only deeper
                 ' folders are made here.
                 If Not currentPath = originalSource Then
-                    ' Both sides are upper-cased so the prefix match ignores case. As a result,
-                    ' created folders and copied files get upper-case names under the backup.
-                    currentPath = currentPath.ToUpper.Replace(originalSource.ToUpper, destPath.ToUpper)
+                    ' The source prefix gives way to the backup's; the names keep their case (a
+                    ' case-sensitive file system would otherwise restore them as other folders).
+                    currentPath = destPath + currentPath.Substring(originalSource.Length)
                     MkDir(currentPath)
                 End If
             End If
@@ -484,7 +484,7 @@ Public Class Backup
         For Each currentFolder In srcFolders
             ' Files lying directly in the data root are not copied; only its subfolders are. This
             ' applies to a full backup.
-            If currentFolder.ToUpper.TrimEnd("\") = DDM.dataPath.ToUpper.TrimEnd("\") Then
+            If currentFolder.ToUpper.TrimEnd("\"c, Path.DirectorySeparatorChar) = DDM.dataPath.ToUpper.TrimEnd("\"c, Path.DirectorySeparatorChar) Then
                 Continue For
             End If
             If BackgroundWorker1.CancellationPending = True Then
@@ -500,7 +500,7 @@ Public Class Backup
             currentFolderCount += 1
 
             For Each currentFile In FileIO.FileSystem.GetFiles(currentFolder)
-                My.Computer.FileSystem.CopyFile(currentFile, currentFile.ToUpper.Replace(originalSource.ToUpper, destPath.ToUpper))
+                My.Computer.FileSystem.CopyFile(currentFile, destPath + currentFile.Substring(originalSource.Length))
             Next
 
         Next
@@ -508,7 +508,8 @@ Public Class Backup
         ' BKUPINFO.BAK line layout: node path (empty for a full backup), timestamp, estimated
         ' size. GetRestoreItems and StartBTN_Click read it by line index. "hh" gives a 12-hour
         ' hour with no AM/PM marker.
-        bkinfoFile = FileIO.FileSystem.OpenTextFileWriter(destPath + "\BKUPINFO.BAK", False, Encoding.ASCII)
+        bkinfoFile = FileIO.FileSystem.OpenTextFileWriter(Path.Combine(destPath, "BKUPINFO.BAK"), False, Encoding.ASCII)
+        bkinfoFile.NewLine = vbNewLine ' the readers split on vbNewLine; Mono's WriteLine ends a line with LF alone
         bkinfoFile.WriteLine(nodepath)
         bkinfoFile.WriteLine(Date.Now.ToString("MM-dd-yyy-hh:mm:ss"))
         If EstimatedSizeLBL.Text <> "Calculating..." Then
@@ -575,7 +576,7 @@ Public Class Backup
         currentFolder = ""
         threshold = 0
 
-        result.basePath = LocationLBL.Text.TrimEnd("\") + "\" + Split(e.Argument, "|")(1).Trim
+        result.basePath = Path.Combine(LocationLBL.Text, Split(e.Argument, "|")(1).Trim)
         result.backupPath = Split(e.Argument, "|")(0).Trim.TrimEnd("\")
         BackgroundWorker2.ReportProgress(999)
 
@@ -583,16 +584,16 @@ Public Class Backup
         ' level that is missing.
         If Not My.Computer.FileSystem.DirectoryExists(result.backupPath) Then
             Dim pathCheck As String
-            pathCheck = DDM.dataPath.TrimEnd("\")
+            pathCheck = DDM.dataPath
             For Each nextpath In Split(result.backupPath, "\")
-                pathCheck = pathCheck + "\" + nextpath
+                pathCheck = Path.Combine(pathCheck, nextpath)
                 If Not My.Computer.FileSystem.DirectoryExists(pathCheck) Then
                     MkDir(pathCheck)
                 End If
             Next
         End If
 
-        result.backupPath = DDM.dataPath.TrimEnd("\") + "\" + result.backupPath
+        result.backupPath = Path.Combine(DDM.dataPath, result.backupPath.Replace("\"c, Path.DirectorySeparatorChar)).TrimEnd(Path.DirectorySeparatorChar)
 
         srcFolders(numberofFolders) = result.basePath
 
@@ -607,9 +608,9 @@ Public Class Backup
 
             If My.Computer.FileSystem.DirectoryExists(srcFolders(numberofFolders)) Then
                 destSource = srcFolders(numberofFolders)
-                If Not My.Computer.FileSystem.DirectoryExists(destSource.ToUpper.Replace(result.basePath.ToUpper, result.backupPath.ToUpper)) Then
+                If Not My.Computer.FileSystem.DirectoryExists(result.backupPath + destSource.Substring(result.basePath.Length)) Then
                     destFolders += 1
-                    MkDir(destSource.ToUpper.Replace(result.basePath.ToUpper, result.backupPath.ToUpper))
+                    MkDir(result.backupPath + destSource.Substring(result.basePath.Length))
                 End If
             End If
             For Each currentFolder In My.Computer.FileSystem.GetDirectories(srcFolders(numberofFolders), FileIO.SearchOption.SearchTopLevelOnly, "*")
@@ -691,10 +692,10 @@ Public Class Backup
             Next
         Next
         ' Remove BKUP file
-        If My.Computer.FileSystem.FileExists(result.backupPath.TrimEnd("\") + "\BKUPINFO.BAK") Then
+        If My.Computer.FileSystem.FileExists(Path.Combine(result.backupPath, "BKUPINFO.BAK")) Then
             Try
                 ' The marker file copied with the backup is removed from the restored root.
-                Kill(result.backupPath.TrimEnd("\") + "\BKUPINFO.BAK")
+                Kill(Path.Combine(result.backupPath, "BKUPINFO.BAK"))
             Catch ex1 As Exception
                 ' ignore error on kill
             End Try

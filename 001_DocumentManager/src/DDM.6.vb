@@ -272,11 +272,13 @@ Partial Public Class DDM
       Else
          ' With no stored login, the plain login page opens. Otherwise the user name is passed in
          ' the query string.
+         ' Mono hands no address to a browser itself; on Linux the desktop's opener (xdg-open) does.
+         Dim opener As String = If(Path.DirectorySeparatorChar = "/"c, "xdg-open", Nothing)
          If portalLogin = "" Then
-            Process.Start("http://" & expXML.DomainName.Trim & ".secureFilePro.com/portal/login.aspx")
+            If opener Is Nothing Then Process.Start("http://" & expXML.DomainName.Trim & ".secureFilePro.com/portal/login.aspx") Else Process.Start(opener, "http://" & expXML.DomainName.Trim & ".secureFilePro.com/portal/login.aspx")
 
          Else
-            Process.Start("https://" & expXML.DomainName.Trim & ".secureFilePro.com/portal/login.aspx?un=" & portalLogin)
+            If opener Is Nothing Then Process.Start("https://" & expXML.DomainName.Trim & ".secureFilePro.com/portal/login.aspx?un=" & portalLogin) Else Process.Start(opener, "https://" & expXML.DomainName.Trim & ".secureFilePro.com/portal/login.aspx?un=" & portalLogin)
          End If
 
       End If
@@ -351,9 +353,12 @@ Partial Public Class DDM
       Dim cmdLine As String
       ' Six quoted arguments are built, with an empty string first. The client folder is derived
       ' from the node selected in the tree.
-      cmdLine = """"" """ & dataPath & """ """ & dbfPath & """ """ & preparerName & """ """ _
+      ' A path's trailing "\" would escape its closing quote (Mono refuses the line: "Unfinished quote"):
+      ' doubled, it reads as one "\".
+      cmdLine = """"" """ & dataPath & If(dataPath.EndsWith("\"), "\", "") & """ """ & dbfPath & If(dbfPath.EndsWith("\"), "\", "") & """ """ & preparerName & """ """ _
                 & DdmTree1.GetClientFolderFromPath(DdmTree1.getPathFromNode(DdmTree1.SelectedNode)) & """ ""GW"""
-      Process.Start(exeDir.TrimEnd("\") & "\DorteMex.exe", cmdLine)
+      ' Path.Combine: Mono takes "out\DorteMex.exe" for a file of the folder above, where DorteMex's assemblies are not.
+      Process.Start(Path.Combine(exeDir, "DorteMex.exe"), cmdLine)
 
 
    End Sub
@@ -385,11 +390,16 @@ Partial Public Class DDM
 
       Dim PDFPath As String = DdmListView1.SelectedItems.Item(0).SubItems(5).Text
 
-      ' The PDF path is passed followed by "||".
-      Process.Start(Application.StartupPath.TrimEnd("\") & "\WelraRio.exe", PDFPath & "||")
+      ' The PDF path is passed in quotes, followed by "||".
+      Process.Start(Path.Combine(Application.StartupPath, "WelraRio.exe"), """" & PDFPath & "||""")
    End Sub
 
    Private Sub PrintingReturnsToDDMToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles PrintingReturnsToDDMToolStripMenuItem.Click
-      Process.Start("https://vimeo.com/80366139")
+      ' Mono hands no address to a browser itself; on Linux the desktop's opener (xdg-open) does.
+      If Path.DirectorySeparatorChar = "/"c Then
+         Process.Start("xdg-open", "https://vimeo.com/80366139")
+      Else
+         Process.Start("https://vimeo.com/80366139")
+      End If
    End Sub
 End Class

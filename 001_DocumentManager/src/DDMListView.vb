@@ -148,7 +148,9 @@ Public Class DDMListView
             Dim FileDrop As New DataObject(DataFormats.FileDrop, e.Data.GetData(DataFormats.FileDrop))
 
             If rightButton Then
-                Dim fileList As System.Collections.Specialized.StringCollection = FileDrop.GetFileDropList()
+                ' Mono's GetFileDropList casts the FileDrop String() to a StringCollection and throws: it is read as set.
+                Dim fileList As New System.Collections.Specialized.StringCollection
+                fileList.AddRange(FileDrop.GetData(DataFormats.FileDrop))
                 ' DragEventArgs gives screen coordinates, which is what this Show overload takes.
                 DragDropMenu.Show(e.X, e.Y)
                 ' The list waits here for CopyDragItem, MoveDragItem or CancelDragItem.
@@ -156,7 +158,7 @@ Public Class DDMListView
                 Exit Sub
             End If
             'Loop through the array and add the files to the list.
-            For Each filename As String In FileDrop.GetFileDropList()
+            For Each filename As String In FileDrop.GetData(DataFormats.FileDrop)
                 Try
 
                     If e.Effect = DragDropEffects.Move Then

@@ -540,13 +540,15 @@ foundNode:
             ' A right-button drop only opens the Copy/Move/Cancel menu. The menu handlers do the
             ' work and reset the highlight and rightButton.
             If rightButton Then
-                Dim droppedFiles As Specialized.StringCollection = d.GetFileDropList
+                ' Mono's GetFileDropList casts the FileDrop String() to a StringCollection and throws: it is read as set.
+                Dim droppedFiles As New Specialized.StringCollection
+                droppedFiles.AddRange(d.GetData(DataFormats.FileDrop))
                 DragDropContext1.files = droppedFiles
                 DragDropContext1.destinationNode = TargetNode
                 DragDropContext1.Show(e.X, e.Y)
                 Exit Sub
             Else
-                For Each item In d.GetFileDropList()
+                For Each item As String In d.GetData(DataFormats.FileDrop)
                     Try
                         ' Files move only when the drop effect is Move; any other effect copies.
                         If e.Effect = DragDropEffects.Move Then
@@ -640,8 +642,8 @@ foundNode:
 
     Private Sub CancelDragItem_Click(sender As Object, e As System.EventArgs) Handles CancelDragMenuItem.Click
         Dim TargetNode As TreeNode = DragDropContext1.destinationNode
-        TargetNode.BackColor = TargetNode.Parent.BackColor
-        TargetNode.ForeColor = TargetNode.Parent.ForeColor
+        TargetNode.BackColor = If(TargetNode.Parent Is Nothing, BackColor, TargetNode.Parent.BackColor) ' a client's root has no parent
+        TargetNode.ForeColor = If(TargetNode.Parent Is Nothing, ForeColor, TargetNode.Parent.ForeColor)
         DragDropContext1.files = Nothing
         rightButton = False
     End Sub
@@ -654,8 +656,8 @@ foundNode:
                 MsgBox("An error occured trying to copy " & screenShot & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
             End Try
         Next
-        TargetNode.BackColor = TargetNode.Parent.BackColor
-        TargetNode.ForeColor = TargetNode.Parent.ForeColor
+        TargetNode.BackColor = If(TargetNode.Parent Is Nothing, BackColor, TargetNode.Parent.BackColor) ' a client's root has no parent
+        TargetNode.ForeColor = If(TargetNode.Parent Is Nothing, ForeColor, TargetNode.Parent.ForeColor)
         DragDropContext1.files = Nothing
         rightButton = False
         DDM.DdmListView1.ShowFiles(getPathFromNode(SelectedNode))
@@ -670,8 +672,8 @@ foundNode:
                 MsgBox("An error occured trying to copy " & screenShot & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
             End Try
         Next
-        TargetNode.BackColor = TargetNode.Parent.BackColor
-        TargetNode.ForeColor = TargetNode.Parent.ForeColor
+        TargetNode.BackColor = If(TargetNode.Parent Is Nothing, BackColor, TargetNode.Parent.BackColor) ' a client's root has no parent
+        TargetNode.ForeColor = If(TargetNode.Parent Is Nothing, ForeColor, TargetNode.Parent.ForeColor)
         DragDropContext1.files = Nothing
         rightButton = False
         DDM.DdmListView1.ShowFiles(getPathFromNode(SelectedNode))
@@ -693,8 +695,8 @@ foundNode:
         ' resets the pending drop here.
         If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then
             Dim destinationNode As TreeNode = DragDropContext1.destinationNode
-            destinationNode.BackColor = destinationNode.Parent.BackColor
-            destinationNode.ForeColor = destinationNode.Parent.ForeColor
+            destinationNode.BackColor = If(destinationNode.Parent Is Nothing, BackColor, destinationNode.Parent.BackColor)
+            destinationNode.ForeColor = If(destinationNode.Parent Is Nothing, ForeColor, destinationNode.Parent.ForeColor)
             DragDropContext1.files = Nothing
             rightButton = False
         End If

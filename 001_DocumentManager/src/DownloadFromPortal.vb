@@ -261,13 +261,13 @@ Public Class DownloadFromPortal
             Dim sfx As Integer = 0
             Dim newName As String = fName
             ' Files are written into the folder of the tree node selected now.
-            Do While My.Computer.FileSystem.FileExists(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode).TrimEnd("\") & "\" & newName)
+            Do While My.Computer.FileSystem.FileExists(IO.Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), newName))
                 ' Duplicate names get a counter before the extension that starts at zero, so if
                 ' "report.pdf" exists the file is tried as "report(0).pdf", then "report(1).pdf".
                 newName = fName.Replace(IO.Path.GetExtension(fName), "(" & sfx.ToString & ")" & IO.Path.GetExtension(fName))
                 sfx += 1
             Loop
-            IO.File.WriteAllBytes(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode).TrimEnd("\") & "\" & newName, fileBytes)
+            IO.File.WriteAllBytes(IO.Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), newName), fileBytes)
             downloadResult = New UploadData(result, fName, p, 1)
         Next
         DDM.busyMutex.Close()

@@ -49,17 +49,17 @@ Public Class PortalClientList
             Try
                 ' Kill throws when no file matches the pattern, so an already-empty folder is
                 ' ignored here.
-                Kill(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode).TrimEnd("\") & "\*.ddmpsp")
+                Kill(IO.Path.Combine(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode), "*.ddmpsp"))
             Catch ex As Exception
             End Try
         Else
             'different client then angle type, delete portal.ddmpsp file in old folder.ddmp and
             'create new one in new folder.ddmp with p1 portal name
             Try
-                Kill(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode).TrimEnd("\") & "\*.ddmpsp")
+                Kill(IO.Path.Combine(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode), "*.ddmpsp"))
             Catch ex As Exception
             End Try
-            Dim str As String = DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode).TrimEnd("\") & "\" & p1 & ".ddmpsp"
+            Dim str As String = IO.Path.Combine(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode), p1 & ".ddmpsp")
 
             ' Only the file name carries the portal name. The "buffer" content is never read here.
             Using sw As New IO.StreamWriter(str)

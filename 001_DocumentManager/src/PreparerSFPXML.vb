@@ -10,13 +10,14 @@ Imports System.Xml.Linq
 Public Class PreparerSFPXML
     Dim sfpFile As String
     Dim filePath As String = "SCODES.DAT"
-    Public Const FileKey As String = "<FILE_KEY>"
+    ' The key SFP.exe (013 DDMPreparer.cs) reads SCODES.DAT with: both must use the same one.
+    Public Const FileKey As String = "KEYPLACE"
     Dim xDoc As New XDocument
     Dim DDMPrepList As List(Of SFPPreparer)
 
     Public Sub New()
-        If My.Computer.FileSystem.FileExists(DDM.exeDir.TrimEnd("\") & "\" & filePath) Then
-            Dim SCodesFile As New FileStream(DDM.exeDir.TrimEnd("\") & "\" & filePath, FileMode.Open)
+        If My.Computer.FileSystem.FileExists(Path.Combine(DDM.exeDir, filePath)) Then
+            Dim SCodesFile As New FileStream(Path.Combine(DDM.exeDir, filePath), FileMode.Open)
             Dim ms As MemoryStream = New MemoryStream
             IMAPI2.Interop.FileEncryption.DecryptMemoryStream(SCodesFile, ms, FileKey)
             SCodesFile.Close()
@@ -109,7 +110,7 @@ Public Class PreparerSFPXML
 
         Dim ms As New MemoryStream(System.Text.Encoding.Default.GetBytes(xml.ToString()))
 
-        IMAPI2.Interop.FileEncryption.EncryptMemoryStream(ms, DDM.exeDir.TrimEnd("\") & "\" & filePath, FileKey)
+        IMAPI2.Interop.FileEncryption.EncryptMemoryStream(ms, Path.Combine(DDM.exeDir, filePath), FileKey)
 
     End Sub
     

@@ -249,7 +249,7 @@ Public Class UploadToPortal
             End If
             Dim uploadRetVal As String = UploadFile(fileBytes, selectedFileName, domainName, uploadPath, username, pwd, cFolder, sndEmail)
             If uploadRetVal = "OK" Then
-                DDM.AddDatInfo(selectedFullFile.ToUpper.Replace(IO.Path.GetExtension(selectedFullFile).ToUpper, ".DAT"), 0, "Uploaded to Portal")
+                DDM.AddDatInfo(selectedFullFile.Replace(IO.Path.GetExtension(selectedFullFile), ".dat"), 0, "Uploaded to Portal")
             End If
             If IsNothing(UD) Then
                 UD = New UploadData(uploadRetVal, selectedFileName, uploadPath, 1)

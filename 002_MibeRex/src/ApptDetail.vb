@@ -41,20 +41,20 @@ Public Class ApptDetail
     ''' passedString is passed by reference as an ANSI BSTR. On return it holds the pipe-delimited
     ''' data that LoadDemoData splits; len is the length of the ID sent.
     ''' </summary>
-    <DllImport("..\ft\EXTSCHED.dll", EntryPoint:="READDEMO", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function READDEMO(<MarshalAs(UnmanagedType.AnsiBStr)> ByRef passedString As String, ByVal len As Integer) As Int32
+    <DllImport("..\ft\EXTSCHED.dll", EntryPoint:="READDEMO", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function READDEMO(<MarshalAs(UnmanagedType.BStr)> ByRef passedString As String, ByVal len As Integer) As Int32
     End Function
 
     'Function to read zip code data
-    <DllImport("..\FT\EXTSCHED.DLL", EntryPoint:="ZIPSEARCH", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function ZIPSEARCH(<MarshalAs(UnmanagedType.AnsiBStr)> ByRef passedString As String) As Int64
+    <DllImport("..\FT\EXTSCHED.DLL", EntryPoint:="ZIPSEARCH", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function ZIPSEARCH(<MarshalAs(UnmanagedType.BStr)> ByRef passedString As String) As Int64
     End Function
     'Function to get the email text from ft
-    <DllImport("..\FT\EXTSCHED.DLL", EntryPoint:="GETEMAILLETTER", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function GETEMAILLETTER(<MarshalAs(UnmanagedType.AnsiBStr)> ByRef passedString As String) As Int64
+    <DllImport("..\FT\EXTSCHED.DLL", EntryPoint:="GETEMAILLETTER", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function GETEMAILLETTER(<MarshalAs(UnmanagedType.BStr)> ByRef passedString As String) As Int64
     End Function
     ''' <summary>
     ''' username is passed by reference, so the call can replace it. Callers send the replaced value
     ''' only when the result is 1.
     ''' </summary>
-    <DllImport("..\FT\EXTSCHED.DLL", EntryPoint:="GETPASSWORD", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function GETPASSWORD(<MarshalAs(UnmanagedType.AnsiBStr)> ByRef username As String) As Integer
+    <DllImport("..\FT\EXTSCHED.DLL", EntryPoint:="GETPASSWORD", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function GETPASSWORD(<MarshalAs(UnmanagedType.BStr)> ByRef username As String) As Integer
     End Function
 
     ''' <summary>

@@ -91,7 +91,7 @@ Public Class EmailControl
                     .HttpClientInitializer = credential,
                     .ApplicationName = "MibeRex"
                 })
-                service.Users.Messages.Send(msg, credential.UderId).Execute()
+                service.Users.Messages.Send(msg, credential.UserId).Execute()
                 service.Dispose()
                 ' Leaves the Try so the SMTP send below does not also run.
                 Exit Try

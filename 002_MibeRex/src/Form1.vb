@@ -45,8 +45,8 @@ Partial Public Class Form1
 
     Private Declare Function SetFocus Lib "user32.dll" (ByVal hwnd As IntPtr) As IntPtr
     Private Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As IntPtr
-    Private Declare Function EXTSCHED Lib "..\FT\EXTSCHED.DLL" (<MarshalAs(UnmanagedType.AnsiBStr)> ByRef passedString As String) As Integer
-    Private Declare Function GETPASSWORD Lib "..\FT\EXTSCHED.DLL" (<MarshalAs(UnmanagedType.AnsiBStr)> ByRef username As String) As Integer
+    Private Declare Function EXTSCHED Lib "..\FT\EXTSCHED.DLL" (<MarshalAs(UnmanagedType.BStr)> ByRef passedString As String) As Integer
+    Private Declare Function GETPASSWORD Lib "..\FT\EXTSCHED.DLL" (<MarshalAs(UnmanagedType.BStr)> ByRef username As String) As Integer
 
     Public Sub StartupNextInstance(ByVal e As Global.Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs)
         Dim s As String = ""
@@ -226,7 +226,7 @@ Partial Public Class Form1
         'check how many days exist
         If Calendar1.prepListFull.Count >= Calendar1.prepsInView Then
             HScrollBar1.Maximum = Calendar1.prepListFull.Count
-            HScrollBar1.Minimum = Calendar1.prepsInView
+            SetHScrollMinimum(Calendar1.prepsInView)
             HScrollBar1.LargeChange = 1
             HScrollBar1.SmallChange = 1
             Calendar1.scrollStart = 0
@@ -302,7 +302,7 @@ Partial Public Class Form1
 
             'setup preparer names across top.
             HScrollBar1.Maximum = Calendar1.prepListFull.Count
-            HScrollBar1.Minimum = Calendar1.prepsInView
+            SetHScrollMinimum(Calendar1.prepsInView)
             HScrollBar1.LargeChange = 1
             HScrollBar1.SmallChange = 1
             Calendar1.scrollStart = 0
@@ -552,6 +552,7 @@ Partial Public Class Form1
         Dim appList(0) As Appointment
         appList(0) = items(recordNumber).GetAppointment
         Dim engine As New FileHelperEngine(Of Appointment)
+        engine.NewLineForWrite = vbCrLf   ' records are CRLF-ended (fixed width) on every system
         Dim result As String
 
         'turns object list into a record string
@@ -678,6 +679,8 @@ Partial Public Class Form1
             iAmSaving = True
 
             engine = New FileHelperEngine(Of Appointment)
+            engine.NewLineForWrite = vbCrLf
+            engine.Encoding = System.Text.Encoding.ASCII   ' as WriteRecord writes them: no byte-order mark
             engine.ErrorManager.ErrorMode = FileHelpers.ErrorMode.SaveAndContinue
 
             'datafile name
@@ -707,11 +710,11 @@ Partial Public Class Form1
                 Dim x As New System.Windows.Forms.Calendar.CalendarItem(Calendar1, succRec)
 
                 'clean up bad data.
-                If (x.recurrenceGUID(0) = ChrW(0)) Then
+                If (x.recurrenceGUID <> "" AndAlso x.recurrenceGUID(0) = ChrW(0)) Then   ' a blank field reads as ""
                     x.recurrenceGUID = ""
                 End If
 
-                If (x.groupGUID(0) = ChrW(0)) Then
+                If (x.groupGUID <> "" AndAlso x.groupGUID(0) = ChrW(0)) Then   ' a blank field reads as ""
                     x.groupGUID = ""
                 End If
 
@@ -799,7 +802,7 @@ Partial Public Class Form1
         End If
 
         'Setup Schedule Path
-        schedDir = mystring.Substring(1224, 2).Trim & "\BELRITEC14\SCHEDULE\"
+        schedDir = mystring.Substring(1224, 2).Trim & System.IO.Path.DirectorySeparatorChar & System.IO.Path.Combine("BELRITEC14", "SCHEDULE") & System.IO.Path.DirectorySeparatorChar
         If schedDir.StartsWith("\") Then
             schedDir = System.IO.Path.GetPathRoot(exeDir).TrimEnd("\"c) & schedDir
         End If
@@ -849,7 +852,9 @@ Partial Public Class Form1
             loggedUser = login
 
             'Gather script info in setup from FT.EXE
-            Dim taxsetupPath As String = exeDir.ToUpper.Replace("DDM", "") & "cf\Config.14"
+            Dim taxsetupPath As String = System.IO.Path.Combine(Replace(exeDir, "DDM", "", Compare:=CompareMethod.Text), "cf", "Config.14")
+            ' Where the scheduler is not in the tax program's folder, the tax program's own (as below).
+            If Not My.Computer.FileSystem.FileExists(taxsetupPath) Then taxsetupPath = System.IO.Path.Combine("..", "cf", "Config.14")
             If My.Computer.FileSystem.FileExists(taxsetupPath) Then
                 ReadTaxSetupFile(taxsetupPath)
             Else
@@ -873,7 +878,7 @@ Partial Public Class Form1
 
 
             'Setup
-            If Not My.Computer.FileSystem.FileExists(schedDir.ToUpper.Replace("SCHEDULE", "CF") & "\TAXPREP") Then
+            If Not My.Computer.FileSystem.FileExists(System.IO.Path.Combine(Replace(schedDir, "SCHEDULE", "CF", Compare:=CompareMethod.Text), "TAXPREP")) Then
                 MsgBox("The Belritec Tax Software has not yet been setup.  Please open the Belritec Tax Software and add preparers under Setup>Preparers.", MsgBoxStyle.Critical, "Files Missing")
                 Me.Close()
 
@@ -936,15 +941,15 @@ Partial Public Class Form1
                 End If
 
                 'Recheck if the config.dat was opened during the opening sequence
-                If (My.Computer.FileSystem.FileExists("..\cf\Config.14")) Then
-                    ReadTaxSetupFile("..\cf\Config.14")
+                If (My.Computer.FileSystem.FileExists(System.IO.Path.Combine("..", "cf", "Config.14"))) Then
+                    ReadTaxSetupFile(System.IO.Path.Combine("..", "cf", "Config.14"))
                 End If
 
                 'Set file import covers and folder location
-                ItemsFile = New IO.FileInfo(schedDir.TrimEnd("\"c) & "\appts.sch")
+                ItemsFile = New IO.FileInfo(System.IO.Path.Combine(schedDir, "appts.sch"))
 
                 'Watch the appointment file for changes
-                FileSystemWatcher1.Path = schedDir.TrimEnd("\"c)
+                FileSystemWatcher1.Path = ItemsFile.DirectoryName
                 FileSystemWatcher1.Filter = "appts.sch"
                 iAmSaving = False
 
@@ -1160,6 +1165,7 @@ Partial Public Class Form1
         Dim apptForm As ApptDetail
         Dim startPos As System.Drawing.Point
         Dim sPrep As String
+        If IsDisposed Then Return   ' closed in Load (Mono still raises Shown then)
         ReadSettings()
         Select Case settings.WhichCalendar
             Case 0 To 3
@@ -1460,7 +1466,7 @@ Partial Public Class Form1
                 calendarHighlightsObj.setHighLightsDefaultsOff(highlightRanges)
 
                 'set data to highlight
-                calendarHighlightsObj.sFileName = ItemsFile.DirectoryName & "\" & sprep & ".dsh"
+                calendarHighlightsObj.sFileName = System.IO.Path.Combine(ItemsFile.DirectoryName, sprep & ".dsh")
                 calendarHighlightsObj.isPreparerView = False
 
                 'set highlights on screen
@@ -1480,7 +1486,7 @@ Partial Public Class Form1
                     calendarHighlightsObj.setHighLightsDefaultsOff(highlightRanges)
 
                     'set data to highlight
-                    calendarHighlightsObj.sFileName = ItemsFile.DirectoryName & "\" & sprep & ".dsh"
+                    calendarHighlightsObj.sFileName = System.IO.Path.Combine(ItemsFile.DirectoryName, sprep & ".dsh")
                     calendarHighlightsObj.isPreparerView = False
 
                     'set highlights on screen
@@ -1713,7 +1719,7 @@ Partial Public Class Form1
         'Setup week view
         If Calendar1.PreparerMode = Windows.Forms.Calendar.Calendar.CalendarPreparerMode.FullPreparerList Then
             Dim tempDate As Date
-            HScrollBar1.Minimum = Calendar1.prepsInView
+            SetHScrollMinimum(Calendar1.prepsInView)
 
             Calendar1.scrollStart = 0
             Calendar1.scrollEnd = Calendar1.prepsInView - 1
@@ -1748,7 +1754,7 @@ Partial Public Class Form1
             Calendar1.prepListFull = PrepsLB.CheckedItems.Cast(Of String)().ToArray()
 
             HScrollBar1.Maximum = Calendar1.prepListFull.Count
-            HScrollBar1.Minimum = Calendar1.prepsInView
+            SetHScrollMinimum(Calendar1.prepsInView)
 
             Calendar1.scrollStart = 0
             Calendar1.scrollEnd = Calendar1.prepsInView - 1

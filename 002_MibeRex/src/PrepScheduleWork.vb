@@ -481,7 +481,7 @@ Public Class PrepScheduleWork
 
         If isPreparerView Then
             For Each d As CalendarDay In mainWindow.Calendar1.Days
-                sFileName = mainWindow.ItemsFile.DirectoryName & "\" & d.HeaderName & ".dsh"
+                sFileName = System.IO.Path.Combine(mainWindow.ItemsFile.DirectoryName, d.HeaderName & ".dsh")
                 ' A literal is passed for bReturnStat, so the incomplete-schedule flag is
                 ' discarded here.
                 Dim ret As Boolean = ReadPrepScheduleSettings(schedSettings, sFileName, False, False)

@@ -41,7 +41,7 @@ Public Class PullAppts
         'check if appt is already in mainWindow.items
 
 
-        Dim ptPullArgs As New System.Windows.Forms.Calendar.PushPullArgs
+        Dim ptPullArgs As New PushPullArgs
         Dim params(0) As String
         ' Direction 2 is the pull code. The same value is passed to DorriRen.exe below.
         ptPullArgs.direction = 2
@@ -54,11 +54,11 @@ Public Class PullAppts
         ' Only appointments from now to one year ahead are requested.
         reqCompItem.StartDate = Now()
         reqCompItem.EndDate = Now.AddYears(1)
-        Dim ptPullItems As New System.Windows.Forms.Calendar.PushPull(ptPullArgs, reqCompItem)
+        Dim ptPullItems As New PushPull(ptPullArgs, reqCompItem)
         Dim apptsToImport As IList(Of PushPull)
         Select Case ptPullArgs.product
             Case MibeRexExportImportProduct.GoogleCalendar
-                apptsToImport = ptPullItems.GetGoogleAppts()
+                apptsToImport = CObj(ptPullItems).GetGoogleAppts()  ' bound at run time: 009's PushPull has no Google yet (012 holds it)
             Case MibeRexExportImportProduct.OutlookCalendar
                 apptsToImport = ptPullItems.getOutlookAppts()
             Case MibeRexExportImportProduct.OutlookDotCom
@@ -79,7 +79,7 @@ Public Class PullAppts
                 Dim cmdLine As Process
                 ' The helper does the whole Outlook.com pull itself. The dialog blocks until it
                 ' exits, then closes without listing anything.
-                cmdLine = Process.Start(mainWindow.exeDir.TrimEnd("\") & "\DorriRen.exe", mainWindow.loggedUser & " 2")
+                cmdLine = Process.Start(System.IO.Path.Combine(mainWindow.exeDir, "DorriRen.exe"), mainWindow.loggedUser & " 2")
                 If Not IsNothing(cmdLine) Then
                     cmdLine.WaitForExit()
                 Else

@@ -83,12 +83,12 @@ Public Class PushAppts
 
                 Dim pp = New PushPull(args, ci)
 
-                Select Case pp.product
+                Select Case pp.otherProduct
 
                     Case 1
 
                         SendingLBL.Text = "Sending appointments to Google"
-                        result = pp.SendAppt2Google()
+                        result = CObj(pp).SendAppt2Google()  ' bound at run time: 009's PushPull has no Google yet (012 holds it)
                         ' Later records reuse the calendar id this send returned, because args is
                         ' shared across the loop, so the initial "ASKWHICH" only reaches the first
                         ' Google send.
@@ -125,7 +125,7 @@ Public Class PushAppts
                         End If
 
                         ' launch executable
-                        Dim oProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(mainWindow.exeDir.TrimEnd("\"c) & "\DorriRen.exe", mainWindow.loggedUser & " 1")
+                        Dim oProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(System.IO.Path.Combine(mainWindow.exeDir, "DorriRen.exe"), mainWindow.loggedUser & " 1")
 
 
                         If Not IsNothing(oProcess) Then
@@ -216,12 +216,12 @@ Public Class PushAppts
 
         Dim pp = New PushPull(args, ci)
 
-        Select Case pp.product
+        Select Case pp.otherProduct
 
             Case 1
 
                 SendingLBL.Text = "Sending appointments to Google"
-                result = pp.SendAppt2Google()
+                result = CObj(pp).SendAppt2Google()  ' bound at run time: 009's PushPull has no Google yet (012 holds it)
                 args.googleCalendarId = pp.googleCalendarId
 
             Case 2
@@ -254,7 +254,7 @@ Public Class PushAppts
                 End If
 
                 ' launch executable
-                Dim oProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(mainWindow.exeDir.TrimEnd("\"c) & "\DorriRen.exe", mainWindow.loggedUser & " 1 " & ci.recordNumber.ToString)
+                Dim oProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(System.IO.Path.Combine(mainWindow.exeDir, "DorriRen.exe"), mainWindow.loggedUser & " 1 " & ci.recordNumber.ToString)
 
                 ' Its arguments are the user, the push direction 1 and the record number, and the
                 ' item is not marked exported by this form.

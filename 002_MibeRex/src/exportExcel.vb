@@ -249,7 +249,12 @@ Module exportExcel
             Else
                 Try
                     CreateExcelFile.CreateXMLDocument(dsTable, sPasswordHtmlFile, mainForm1.ItemsFile.DirectoryName & "\", sHeader.ToString())
-                    Process.Start(sPasswordHtmlFile)
+                    ' Mono opens no document itself; on Linux the desktop's opener (xdg-open) does.
+                    If Path.DirectorySeparatorChar = "/"c Then
+                        Process.Start("xdg-open", """" & sPasswordHtmlFile & """")
+                    Else
+                        Process.Start(sPasswordHtmlFile)
+                    End If
                     ' Gives the process launched above time to open the page before the Finally
                     ' block deletes it.
                     System.Threading.Thread.Sleep(2500)

@@ -475,10 +475,12 @@ Partial Public Class DDM
             Dim dlg2 As New BadAccountMessage(AccountNumber.ToString)
             dlg2.ShowDialog()
         Else
+            ' Mono hands no address to a browser itself; on Linux the desktop's opener (xdg-open) does.
+            Dim opener As String = If(System.IO.Path.DirectorySeparatorChar = "/"c, "xdg-open", Nothing)
             If portalLogin = "" Then
-                Process.Start("http://" & objXMLPortal.DomainName.Trim & ".fileportal.example/portal/login.aspx")
+                If opener Is Nothing Then Process.Start("http://" & objXMLPortal.DomainName.Trim & ".fileportal.example/portal/login.aspx") Else Process.Start(opener, "http://" & objXMLPortal.DomainName.Trim & ".fileportal.example/portal/login.aspx")
             Else
-                Process.Start("https://" & objXMLPortal.DomainName.Trim & ".fileportal.example/portal/login.aspx?un=" & UrlEncode(portalLogin))
+                If opener Is Nothing Then Process.Start("https://" & objXMLPortal.DomainName.Trim & ".fileportal.example/portal/login.aspx?un=" & UrlEncode(portalLogin)) Else Process.Start(opener, "https://" & objXMLPortal.DomainName.Trim & ".fileportal.example/portal/login.aspx?un=" & UrlEncode(portalLogin))
             End If
 
         End If
@@ -550,7 +552,7 @@ Partial Public Class DDM
 
         ' run the sign application
         Dim filename As String = DdmListView1.SelectedItems(0).SubItems(5).Text
-        Process.Start(Application.StartupPath.TrimEnd("\") & "\WelraRio.exe", filename & "||")
+        Process.Start(System.IO.Path.Combine(Application.StartupPath, "WelraRio.exe"), """" & filename & "||""")
     End Sub
 
     Private Sub CloseAllBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseAllBTN.Click

@@ -684,7 +684,7 @@ Partial Public Class DDMTree
             i = i + 1
         Loop While i < 3
 
-        path = ddmPath.TrimEnd(New Char() {"\"c}) + "\" + newPath
+        path = System.IO.Path.Combine(ddmPath, newPath.Replace("\", System.IO.Path.DirectorySeparatorChar))
         GetClientFoldersPathFromNode = path
     End Function
 End Class

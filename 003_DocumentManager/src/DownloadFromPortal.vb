@@ -40,8 +40,13 @@ Public Class DownloadFromPortal
             Exit Sub
         End If
 
-        username = UserNameTXT.Text
-        pwd = PasswordTXT.Text
+        ' Blank boxes keep the login already made (Load's saved one or an earlier one).
+        If UserNameTXT.Text <> "" Then
+            username = UserNameTXT.Text
+        ElseIf username = "" Then
+            username = DDM.portalUserName
+        End If
+        If PasswordTXT.Text <> "" Then pwd = PasswordTXT.Text
 
         'save the suggested folder for the portal.
         If calledBy = DDM.PortalCalledBy.DownloadClient Then
@@ -154,7 +159,7 @@ Public Class DownloadFromPortal
 
         Else
 
-            Dim sfpp = New SFPPreparer(DDM.preparerName, username, pwd)
+            Dim sfpp = New SFPPreparer(DDM.preparerName, username, pwd, acctNumber.ToString())
             Dim lfps As New PreparerSFPXML
             ' Credentials are saved for the preparer only when login, name and password are all
             ' non-empty.
@@ -275,7 +280,7 @@ Public Class DownloadFromPortal
         ' A missing key or settings file leaves the buffer empty, which yields 0 and the
         ' account-number message.
         GetPrivateProfileString("PatchManager", "ACCT", test,
-        sBuf, sBuf.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        sBuf, sBuf.MaxCapacity, Path.Combine(DDM.exeDir, "PtchMgr12.INI"))
 
         If sBuf.ToString.Trim = "" Then
             tNum = 0
@@ -313,12 +318,12 @@ Public Class DownloadFromPortal
             ' An existing name gets a counter before the extension: report.pdf, then
             ' report(0).pdf, report(1).pdf, until a free name is found, so no file in the folder
             ' is overwritten.
-            Do While My.Computer.FileSystem.FileExists(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode).TrimEnd("\"c) & "\" & adjName)
+            Do While My.Computer.FileSystem.FileExists(Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), adjName))
                 adjName = isOK.Replace(Path.GetExtension(isOK), "(" & vCpy.ToString & ")" & Path.GetExtension(isOK))
                 vCpy = vCpy + 1
             Loop
 
-            File.WriteAllBytes(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode).TrimEnd("\"c) & "\" & adjName, fileBuffer)
+            File.WriteAllBytes(Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), adjName), fileBuffer)
             ' Only the last file's status is returned, so the success message reflects that file
             ' alone.
             dlUpload = New UploadData(retStatus, isOK, tFilePath, DlFileValues.DOWNLOAD_FILES)

@@ -46,18 +46,18 @@ Public Class PortalClientList
             Try
                 Dim sPath As String = DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode)
                 ' Failures such as no matching file are ignored.
-                Kill(sPath.TrimEnd("\"c) & "\*.ddmpsp")
+                Kill(IO.Path.Combine(sPath, "*.ddmpsp"))
             Catch ex As Exception : End Try
         Else
             'not the same client...
             Try
                 Dim sPath As String = DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode)
-                Kill(sPath.TrimEnd("\"c) & "\*.ddmpsp")
+                Kill(IO.Path.Combine(sPath, "*.ddmpsp"))
             Catch ex As Exception : End Try
 
             ' The file name carries the link and its content is filler. For example,
             ' "C:\Clients\Acme\" and "Acme" give "C:\Clients\Acme\Acme.ddmpsp".
-            Dim sFN As String = DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode).TrimEnd("\"c) & "\" & p1 & ".ddmpsp"
+            Dim sFN As String = IO.Path.Combine(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode), p1 & ".ddmpsp")
             Using sw As New IO.StreamWriter(sFN)
                 sw.Write("buffer")
             End Using

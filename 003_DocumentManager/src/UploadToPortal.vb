@@ -44,7 +44,8 @@ Public Class UploadToPortal
             username = DDM.portalUserName
         End If
 
-        pwd = PasswordTXT.Text
+        ' A blank box keeps the password of the login already made (Load's or an earlier one).
+        If PasswordTXT.Text <> "" Then pwd = PasswordTXT.Text
 
         Dim calledPath As String = ""
 
@@ -146,7 +147,7 @@ Public Class UploadToPortal
 
         'Save the login information to a file for a "save password" feature
         Dim preparerXML As New PreparerSFPXML
-        Dim preparer = New SFPPreparer(DDM.preparerName, username, pwd)
+        Dim preparer = New SFPPreparer(DDM.preparerName, username, pwd, acctNumber.ToString())
 
         If preparer.login <> "" And preparer.name <> "" And preparer.pwd <> "" Then
             preparerXML.AddSFPPreparer(preparer)
@@ -305,7 +306,7 @@ Public Class UploadToPortal
         Dim acct As Integer
         acctstring = ""
 
-        GetPrivateProfileString("PatchManager", "ACCT", acctstring, account, account.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "ACCT", acctstring, account, account.MaxCapacity, IO.Path.Combine(DDM.exeDir, "PtchMgr12.INI"))
         If account.ToString().Trim() = "" Then
             acct = 0
         Else
@@ -341,7 +342,7 @@ Public Class UploadToPortal
             uploadString = portUpload.UploadFile(fileData, fileName, domainName, uploadPath, username, pwd, cFolder, sndEmail, "UPLOAD_KEY_PLACEHOLDER")
 
             If uploadString = "OK" Then
-                DDM.AddDatInfo(filePath.ToUpper.Replace(IO.Path.GetExtension(filePath).ToUpper, ".DAT"), 0, "Uploaded to Portal")
+                DDM.AddDatInfo(filePath.Replace(IO.Path.GetExtension(filePath), ".dat"), 0, "Uploaded to Portal")
             End If
 
             If IsNothing(uploadInfo) Then

@@ -72,7 +72,8 @@ Public Class DorteMexBatch
         'v5.1 changed to Wrapped Password for all passwords we receive from Support
         Dim wcl As New GWAuthorize.DorteMexAuthorizeServiceClient
         Dim authPw As String = Encode(drakepassword)
-        wsret = wcl.GetGWAuthData(CInt(Val(accountNumber)), authPw, "XML")
+        ' On a pool thread: see DortemexStatus.GetTokens.
+        wsret = Threading.Tasks.Task.Run(Function() wcl.GetGWAuthData(CInt(Val(accountNumber)), authPw, "XML")).Result
       Catch ex As Exception
         MsgBox("An error occured.  Unable to connect to DorteMex Authorization server.  Please check your netowrk connection and any security software that may be preventing communication.", MsgBoxStyle.Exclamation, "Login Error")
         Exit Sub
@@ -324,7 +325,7 @@ Public Class DorteMexBatch
 
     Dim ret As DorteMex.tokenInventoryRsp
     Try
-      ret = cli.getTokenInfo()
+      ret = Threading.Tasks.Task.Run(Function() cli.getTokenInfo()).Result
     Catch ex As Exception
       MsgBox("Unable to connect to DorteMex server.", MsgBoxStyle.Critical, "Connection Error")
       Exit Sub

@@ -508,7 +508,8 @@ returnOutofGetClientFolderFromPath:
         port.ClientCredentials.UserName.Password = pw
         ' Empty criteria ask the service with its defaults.
         Dim qCrit As New DorteMex.jobQueryCriteria
-        Dim status = port.getJobStatus(qCrit)
+        ' On a pool thread: see GetTokens.
+        Dim status = Threading.Tasks.Task.Run(Function() port.getJobStatus(qCrit)).Result
         If status.error Then
             MsgBox("Error code: " + status.errorCode.ToString() + " Error Summary: " + status.errorSummary.ToString() + " Error Detail: " + status.errorDetails.ToString())
         Else

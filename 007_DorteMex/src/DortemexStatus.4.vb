@@ -278,7 +278,9 @@ Partial Public Class DortemexStatus
         Try
 
 
-            gwToks = pcGW.getTokenInfo
+            ' Under Mono a WCF call made on the form's thread can post part of its work back to
+            ' that thread, which waits for the call: it would hang. It runs on a pool thread.
+            gwToks = Threading.Tasks.Task.Run(Function() pcGW.getTokenInfo).Result
         Catch ex As Exception
             MsgBox("Unable to connect to DorteMex server.", MsgBoxStyle.Critical, "Connection Error")
             Exit Sub

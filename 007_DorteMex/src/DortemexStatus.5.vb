@@ -132,7 +132,12 @@ Partial Public Class DortemexStatus
         If FilestosubmitLBX.SelectedItems.Count = 1 Then
 
             Try
-                Process.Start(FilestosubmitLBX.SelectedItem)
+                ' Mono starts no document itself; on Linux the desktop's opener (xdg-open) does.
+                If Path.DirectorySeparatorChar = "/"c Then
+                    Process.Start("xdg-open", """" & FilestosubmitLBX.SelectedItem & """")
+                Else
+                    Process.Start(FilestosubmitLBX.SelectedItem)
+                End If
             Catch ex As Exception
 
             End Try
@@ -267,7 +272,12 @@ Partial Public Class DortemexStatus
     End Sub
 
     Private Sub VideoBTN_Click(sender As Object, e As EventArgs) Handles VideoBTN.Click
-        Process.Start("https://vimeo.com/87804983")
+        ' Mono hands no address to a browser itself; on Linux the desktop's opener (xdg-open) does.
+        If Path.DirectorySeparatorChar = "/"c Then
+            Process.Start("xdg-open", "https://vimeo.com/87804983")
+        Else
+            Process.Start("https://vimeo.com/87804983")
+        End If
     End Sub
 
     Private Sub OrgLiteRDO_CheckedChanged(sender As Object, e As EventArgs) Handles OrgLiteRDO.CheckedChanged

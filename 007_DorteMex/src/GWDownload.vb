@@ -185,7 +185,12 @@ Public Class GWDownload
                     End If
                     'Show file if returned:
                     If xlsFileDiag <> "" Then
-                        System.Diagnostics.Process.Start(Path.Combine(target_dir, xlsFileDiag))
+                        ' Mono starts no document itself; on Linux the desktop's opener (xdg-open) does.
+                        If Path.DirectorySeparatorChar = "/"c Then
+                            System.Diagnostics.Process.Start("xdg-open", """" & Path.Combine(target_dir, xlsFileDiag) & """")
+                        Else
+                            System.Diagnostics.Process.Start(Path.Combine(target_dir, xlsFileDiag))
+                        End If
                     End If
                     Try
                         Kill(gwr_doc)

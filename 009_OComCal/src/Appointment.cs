@@ -155,7 +155,7 @@ public class Appointment
             else
             {
                 fromClean = from.ToString();
-                fromClean = fromClean.Replace(Environment.NewLine.ToString(), "");
+                fromClean = fromClean.Replace("\r", "").Replace("\n", "");
             }
             return fromClean;
         }

@@ -218,6 +218,7 @@ Public Class PreparerTimeSlots
     Public DetailDate As DateTime
 
     Public Occupied As Boolean
+    Public Preparer As String
 
 End Class
 
@@ -228,6 +229,9 @@ Public Class PreparerExistingAppts
 
 End Class
 
+' The scheduler (002) compiles this file for the records above and has its own, fuller TimeSlots
+' and PrepTablePosition (it defines MIBEREX).
+#If Not MIBEREX Then
 Public Class TimeSlots
     Public SlotTime As DateTime
     Public Row As Short
@@ -293,3 +297,4 @@ Public Class PrepTablePosition
     Public Column As Short
 
 End Class
+#End If

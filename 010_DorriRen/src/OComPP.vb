@@ -23,6 +23,7 @@ Public Class OComPP
     Public Sub SaveRecord(recordNumber As Short)
         Dim fhl As Appointment() = {items(recordNumber).GetAppointment}
         Dim engineL As New FileHelperEngine(Of Appointment)()
+        engineL.NewLineForWrite = vbCrLf   ' records are CRLF-ended (fixed width) on every system
         Dim fileStringL As String = engineL.WriteString(fhl)
         'attempt to write appointment 20 times in over 2 seconds
         For i As Long = 0 To 20
@@ -97,7 +98,7 @@ Public Class OComPP
             If engine.ErrorManager.HasErrors Then
                 'look for errors
 
-                For Each err In engine.ErrorManager.Errors
+                For Each err As ErrorInfo In engine.ErrorManager.Errors
                     Dim errMsg As New StringBuilder()
                     errMsg.Append("There was an error reading record number ")
                     errMsg.Append(err.LineNumber.ToString & " This appointment will need to be re-entered.  ")
@@ -136,7 +137,7 @@ Public Class OComPP
             ' "C:\data".
             pdataPath = System.IO.Path.GetPathRoot(exeDir).TrimEnd("\"c) & pdataPath
         End If
-        schedDir = sdf.Substring(1224, 2).Trim & "\BELRITEC14\SCHEDULE\"
+        schedDir = (sdf.Substring(1224, 2).Trim & "\BELRITEC14\SCHEDULE\").Replace("\"c, Path.DirectorySeparatorChar)
         If schedDir.StartsWith("\") Then
             schedDir = System.IO.Path.GetPathRoot(exeDir).TrimEnd("\"c) & schedDir
         End If
@@ -172,10 +173,10 @@ Public Class OComPP
         End If
         ' schedDir is set only here, so ItemsFile needs this config file. The path is relative to
         ' the working directory.
-        If My.Computer.FileSystem.FileExists("..\cf\Config.14") Then
-            ReadTaxSetupFile("..\cf\Config.14")
+        If My.Computer.FileSystem.FileExists(Path.Combine("..", "cf", "Config.14")) Then
+            ReadTaxSetupFile(Path.Combine("..", "cf", "Config.14"))
         End If
-        ItemsFile = New FileInfo(schedDir.TrimEnd("\"c) & "\appts.sch")
+        ItemsFile = New FileInfo(Path.Combine(schedDir, "appts.sch"))
         iAmSaving = False
         LoadSCH()  'load appoints
 

@@ -26,6 +26,15 @@ Public Class SchedulerSettings
     Public ExportProducts As String
     Public GoogleCalendar As String
     Public GoogleCalendarURL As String
+    ' Read by the scheduler (002): the external calendar for push/pull and the e-mail setup
+    ' (optional, so a settings file written before them still reads).
+    <FieldOptional> Public ExportCal As Long
+    <FieldOptional> Public EmailServer As String
+    <FieldOptional> Public EmailPort As Long
+    <FieldOptional> Public EmailUserName As String
+    <FieldOptional> Public EmailPassword As String
+    <FieldOptional> Public EmailFromName As String
+    <FieldOptional> Public EmailUseSMTP As Boolean
 
     Private Class ColorConvert
         Inherits ConverterBase

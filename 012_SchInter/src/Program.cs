@@ -76,13 +76,12 @@ namespace SchInter
             {
                 //grab drive information
                 applicationDriveLetter = Path.GetPathRoot(Assembly.GetExecutingAssembly().Location);
-                // Only the drive letter is kept. Every output path is built as that letter plus
-                // ":\\belritec13\\schedule\\".
-                applicationDriveLetter = applicationDriveLetter.Substring(0, 1);
+                // The root of the program's drive is kept. Every output path is that root plus
+                // belritec13\schedule\.
                 Console.WriteLine("applicationDriveLetter = " + applicationDriveLetter);
 
                 //check and assign 
-                if (theargs.Length > 10)
+                if (theargs.Length > 11)
                 {
                     direction = Convert.ToInt32(theargs[0]);
                     otherProduct = Convert.ToInt32(theargs[1]);
@@ -104,7 +103,7 @@ namespace SchInter
                 {
                     // A failure while reading the arguments goes to the .CAL file, prefixed with
                     // "*ERROR: ".
-                    using (StreamWriter x = new StreamWriter(applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".CAL"))
+                    using (StreamWriter x = new StreamWriter(Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".CAL")))
                     {
                         x.Write("*ERROR: " + er.Message.ToString());
                     }//~using
@@ -236,7 +235,7 @@ namespace SchInter
                 }//~for each
 
                 //file write
-                using (StreamWriter swResults = new StreamWriter(applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".DWN"))
+                using (StreamWriter swResults = new StreamWriter(Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".DWN")))
                 {
                     swResults.Write(sb);
                 }//using
@@ -247,7 +246,7 @@ namespace SchInter
                 {
                     // On failure the same .DWN file holds only "*ERROR: " and the message, so the
                     // host can tell an error from an empty result.
-                    using (StreamWriter x = new StreamWriter(applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".DWN"))
+                    using (StreamWriter x = new StreamWriter(Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".DWN")))
                     {
                         x.Write("*ERROR: " + er.Message.ToString());
                     }//~using
@@ -346,9 +345,9 @@ namespace SchInter
                     }//for each
 
                 }//~if null
-                Console.WriteLine("write it out to " + applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".DWN");
+                Console.WriteLine("write it out to " + Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".DWN"));
                 //write it
-                using (StreamWriter swResults = new StreamWriter(applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".DWN"))
+                using (StreamWriter swResults = new StreamWriter(Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".DWN")))
                 {
                     swResults.Write(sb);
                 }//using
@@ -360,7 +359,7 @@ namespace SchInter
                 Console.WriteLine("*****ERROR*******");
                 try
                 {
-                    using (StreamWriter x = new StreamWriter(applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".DWN"))
+                    using (StreamWriter x = new StreamWriter(Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".DWN")))
                     {
                         x.Write("*ERROR: " + er.Message.ToString());
                     }//~using
@@ -489,7 +488,7 @@ namespace SchInter
                 // Send failures go to the .CAL file, not the .DWN file.
                 try
                 {
-                    using (StreamWriter x = new StreamWriter(applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".CAL"))
+                    using (StreamWriter x = new StreamWriter(Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".CAL")))
                     {
                         x.Write("*ERROR: " + er.Message.ToString());
                     }//~using
@@ -551,7 +550,7 @@ namespace SchInter
             {
                 try
                 {
-                    using (StreamWriter x = new StreamWriter(applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".CAL"))
+                    using (StreamWriter x = new StreamWriter(Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".CAL")))
                     {
                         x.Write("*ERROR: " + er.Message.ToString());
                     }//~using
@@ -611,7 +610,7 @@ namespace SchInter
 
                 }//~foreach
 
-                using (StreamWriter swResults = new StreamWriter(applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".CAL"))
+                using (StreamWriter swResults = new StreamWriter(Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".CAL")))
                 {
                     Console.WriteLine(sb);//just for debugging
                     swResults.AutoFlush = true;
@@ -629,7 +628,7 @@ namespace SchInter
                 try
                 {
                     // Listing errors go to the same .CAL file, replacing any partial list.
-                    using (StreamWriter x = new StreamWriter(applicationDriveLetter + ":\\belritec13\\schedule\\" + BelritecUser + ".CAL"))
+                    using (StreamWriter x = new StreamWriter(Path.Combine(applicationDriveLetter, "belritec13", "schedule", BelritecUser + ".CAL")))
                     {
                         x.Write("*ERROR: " + er.Message.ToString());
                     }//~using

@@ -47,6 +47,16 @@ Namespace Excel
 
         Public ReadOnly Property Worksheets As New Sheets()
 
+        ' The scheduler's export (002) adds its sheets through Sheets.
+        Public ReadOnly Property Sheets As Sheets
+            Get
+                Return Worksheets
+            End Get
+        End Property
+
+        Public Sub Activate()
+        End Sub
+
         Public Sub SaveAs(Optional ByVal Filename As Object = Nothing, Optional ByVal FileFormat As Object = Nothing, Optional ByVal Password As Object = Nothing,
                           Optional ByVal WriteResPassword As Object = Nothing, Optional ByVal ReadOnlyRecommended As Object = Nothing,
                           Optional ByVal CreateBackup As Object = Nothing, Optional ByVal AccessMode As XlSaveAsAccessMode = XlSaveAsAccessMode.xlNoChange)
@@ -71,11 +81,19 @@ Namespace Excel
                 Return byName(name)
             End Get
         End Property
+
+        ' A new sheet (Sheet1, Sheet2...; the caller may rename it).
+        Public Function Add() As Worksheet
+            Dim sheet As New Worksheet With {.Name = "Sheet" & (byName.Count + 1)}
+            byName(sheet.Name & "#" & Guid.NewGuid().ToString("N")) = sheet
+            Return sheet
+        End Function
     End Class
 
     Public Class Worksheet
         Public ReadOnly Property Cells As New Range(Me, 0, 0)
         Friend ReadOnly Values As New Dictionary(Of Long, Object)
+        Public Property Name As String = ""
     End Class
 
     ' Cells(row, column) of a sheet, and the value of one cell.
@@ -89,10 +107,15 @@ Namespace Excel
             Me.column = column
         End Sub
 
-        Default Public ReadOnly Property Item(ByVal RowIndex As Object, ByVal ColumnIndex As Object) As Range
+        ' Read: the cell's range; assigned (Cells(r, c) = value, as the scheduler does): its value.
+        Default Public Property Item(ByVal RowIndex As Object, ByVal ColumnIndex As Object) As Object
             Get
                 Return New Range(sheet, CInt(RowIndex), CInt(ColumnIndex))
             End Get
+            Set(ByVal v As Object)
+                Dim cell As New Range(sheet, CInt(RowIndex), CInt(ColumnIndex))
+                cell.Value = v
+            End Set
         End Property
 
         Public Property Value As Object

@@ -9,6 +9,19 @@ Namespace SendFileTo
 
     Public Class MAPI
         Private ReadOnly attachments As New List(Of String)
+        Private ReadOnly recipients As New List(Of String)
+
+        Public Sub New()
+        End Sub
+
+        ' The scheduler (002) gives the handle of the window the mail dialog belongs to.
+        Public Sub New(ByVal hwnd As IntPtr)
+        End Sub
+
+        Public Function AddRecipientTo(ByVal email As String) As Boolean
+            recipients.Add(email)
+            Return True
+        End Function
 
         Public Function AddAttachment(ByVal strAttachmentFileName As String) As Boolean
             attachments.Add(strAttachmentFileName)
@@ -23,6 +36,7 @@ Namespace SendFileTo
                 Directory.CreateDirectory(outbox)
                 Dim boundary = "=_" & Guid.NewGuid().ToString("N")
                 Dim sb As New StringBuilder()
+                If recipients.Count > 0 Then sb.Append("To: ").Append(String.Join(", ", recipients)).Append(vbCrLf)
                 sb.Append("Subject: ").Append(strSubject).Append(vbCrLf)
                 sb.Append("MIME-Version: 1.0").Append(vbCrLf)
                 sb.Append("Content-Type: multipart/mixed; boundary=""").Append(boundary).Append("""").Append(vbCrLf).Append(vbCrLf)
@@ -39,6 +53,7 @@ Namespace SendFileTo
                 sb.Append("--").Append(boundary).Append("--").Append(vbCrLf)
                 File.WriteAllText(Path.Combine(outbox, DateTime.Now.ToString("yyyyMMdd-HHmmss-fff") & ".eml"), sb.ToString())
                 attachments.Clear()
+                recipients.Clear()
                 Return 0
             Catch ex As IOException
                 Return 2

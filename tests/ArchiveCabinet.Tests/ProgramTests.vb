@@ -11,11 +11,12 @@ Public Class ProgramTests
     ' The command line names a folder to select; on Exit the window's size, state and the folder
     ' are kept, and the next start without arguments restores them. (Without a window manager
     ' the window cannot be maximized here, so the state kept is "not maximized".)
-    <Fact(Skip:="File > Exit by xdotool misses the menu after the in-process tests have run (passes alone); to be mended")>
+    <Fact>
     Public Sub ExitKeepsSizeStateAndFolderForTheNextStart()
         Using p As New Program(cab, Path.Combine(cab.Data, "OFFICE", "Policies", "2014"), "")
             Program.XDoTool("windowsize " & p.Window & " 900 650")
             Threading.Thread.Sleep(800)
+            Diag("exit1", p)
             p.ExitByMenu()
         End Using
         ' The form's size is the window's with its borders.
@@ -34,7 +35,7 @@ Public Class ProgramTests
     End Sub
 
     ' A second start hands its folder to the one already running, and ends.
-    <Fact(Skip:="File > Exit by xdotool misses the menu after the in-process tests have run (passes alone); to be mended")>
+    <Fact>
     Public Sub SecondStartHandsItsFolderToTheFirst()
         Using first As New Program(cab)
             Using second As New Program(cab, Path.Combine(cab.Data, "OFFICE", "Policies", "2014"), "")
@@ -44,6 +45,15 @@ Public Class ProgramTests
             first.ExitByMenu()
         End Using
         Assert.Equal(Folder, Program.Setting(cab, "SearchFolder"))
+    End Sub
+
+    Private Shared Sub Diag(tag As String, p As Program)
+        Dim lines As New List(Of String)
+        lines.Add("forms: " & String.Join(" | ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & ":" & f.Text & ":" & f.Visible)))
+        lines.Add("window " & p.Window & " active " & Program.XDoTool("getactivewindow") & " focus " & Program.XDoTool("getwindowfocus") & " mouse " & Program.XDoTool("getmouselocation"))
+        lines.Add(Program.XDoTool("search --onlyvisible --name ."))
+        IO.File.WriteAllLines("/tmp/h3/diag_" & tag & ".txt", lines)
+        Process.Start(New ProcessStartInfo("import", "-window root /tmp/h3/diag_" & tag & ".png") With {.UseShellExecute = False}).WaitForExit()
     End Sub
 
     ' UPDATE on the command line opens the Update Manager, which lists the release notes.

@@ -29,6 +29,7 @@ Public Class Host
         Dim cfg = New String(" "c, 4412).ToCharArray()
         Dim put = Sub(off As Integer, value As String) value.CopyTo(0, cfg, off, value.Length)
         put(0, Path.Combine(prog, "DT") & "/")
+        put(1224, "..") ' the Working Cabinet's drive of BELRITEC14\DBF (Load DDM)
         put(1226, Acct.ToString)
         put(3846, "0")
         put(4239, "pass42")

@@ -10,14 +10,14 @@ Public Class StatusTabTests
         Return File.ReadAllLines(host.GWCfg).Select(Function(l) l.Split({"><"}, StringSplitOptions.None)).ToArray()
     End Function
 
-    Private Sub Refresh(f As DortemexStatus)
+    Friend Shared Sub Refresh(f As DortemexStatus)
         Host.NoMessage(Sub()
                            f.RefreshBTN.PerformClick()
                            Host.WaitFor(Function() Not f.BackgroundWorker1.IsBusy)
                        End Sub)
     End Sub
 
-    Private Function Download(f As DortemexStatus, action As Action) As GWDownload
+    Friend Shared Function Download(f As DortemexStatus, action As Action) As GWDownload
         Dim dlg As GWDownload = Nothing
         Dialogs.WhileShowing(action, Sub(d)
                                          dlg = TryCast(d, GWDownload)

@@ -272,7 +272,8 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 try
                 {
                     stream = new MemoryStream(Store.PFXData);
-                    store = new Pkcs12Store(stream, Store.Password.ToCharArray());
+                    store = new Pkcs12StoreBuilder().Build();
+                    store.Load(stream, Store.Password.ToCharArray());
                 }
                 catch
                 {
@@ -351,7 +352,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     signDT = DateTime.Now;
                 }
                 pdfSignatureAppearance.SignDate = signDT;
-                pdfSignatureAppearance.SetCrypto(pk, chain, null, PdfSignatureAppearance.WINCER_SIGNED);
+                pdfSignatureAppearance.SetCrypto(pk, chain, null, PdfSignatureAppearance.WincerSigned);
                 if (!string.IsNullOrEmpty(_signatureInfo.Reason))
                 {
                     pdfSignatureAppearance.Reason = _signatureInfo.Reason;
@@ -366,7 +367,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     throw new Exception(ERROR_MSG_BAD_FIELD_NAME);
                 }
                 AcroFields form = pdfReader.AcroFields;
-                List<string> names = form.GetSignatureNames();
+                List<string> names = form.GetSignatureNames().ToList();
                 if (names.Contains(fieldName))
                 {
                     throw new Exception(ERROR_MSG_BAD_FIELD_NAME3);
@@ -376,7 +377,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 string signerName = string.Empty;
                 if (string.IsNullOrEmpty(_signatureInfo.SignerName))
                 {
-                    signerName = PdfPKCS7.GetSubjectFields(chain[0]).GetField("CN");
+                    signerName = PdfPkcs7.GetSubjectFields(chain[0]).GetField("CN");
                 }
                 else
                 {
@@ -422,13 +423,15 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     {
                         _appearanceInfo.SignatureImageOption = SignatureImageOptions.ImageOnly;
                     }
-                    BaseColor color = null;
-                    iTextSharp.text.Image img = iTextSharp.text.Image.GetInstance(_appearanceInfo.SignatureImage, color);
+                    MemoryStream png = new MemoryStream(); // the port reads images from encoded bytes
+                    _appearanceInfo.SignatureImage.Save(png, System.Drawing.Imaging.ImageFormat.Png);
+                    iTextSharp.text.Image img = iTextSharp.text.Image.GetInstance(png.ToArray());
                     switch (_appearanceInfo.SignatureImageOption)
                     {
                         case SignatureImageOptions.ImageOnly:
-                            pdfSignatureAppearance.Render = PdfSignatureAppearance.SignatureRender.Graphic;
-                            pdfSignatureAppearance.SignatureGraphic = img;
+                            pdfSignatureAppearance.Render = PdfSignatureAppearance.SignatureRender.Description; // the port has no Graphic: the image alone, no text
+                            pdfSignatureAppearance.Layer2Text = "";
+                            pdfSignatureAppearance.Image = img;
                             pdfSignatureAppearance.ImageScale = -1;
                             break;
                         case SignatureImageOptions.ImageBesideDetails:
@@ -454,27 +457,27 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     pdfSignatureAppearance.RunDirection = PdfWriter.RUN_DIRECTION_LTR;
                     pdfSignatureAppearance.Layer2Text = str.ToString();
                 }
-                PdfSignature dic = new PdfSignature(PdfName.ADOBE_PPKLITE, PdfName.ADBE_PKCS7_DETACHED);
+                PdfSignature dic = new PdfSignature(PdfName.AdobePpklite, PdfName.AdbePkcs7Detached);
                 _signatureInfo.SetFilter("Adobe.PPKLite");
                 _signatureInfo.SetSubFilter("adbe.pkcs7.detached");
-                dic.Put(PdfName.FT, PdfName.SIG);
+                dic.Put(PdfName.Ft, PdfName.Sig);
                 _signatureInfo.SetFieldType("Sig");
-                dic.Put(PdfName.NAME, new PdfString(signerName));
+                dic.Put(PdfName.Name, new PdfString(signerName));
                 _signatureInfo.SignerName = signerName;
                 dic.Put(PdfName.M, new PdfDate(signDT));
                 _signatureInfo.SetSignDateTime(signDT);
-                dic.Put(PdfName.REASON, new PdfString(_signatureInfo.Reason));
-                dic.Put(PdfName.LOCATION, new PdfString(_signatureInfo.Location));
+                dic.Put(PdfName.Reason, new PdfString(_signatureInfo.Reason));
+                dic.Put(PdfName.Location, new PdfString(_signatureInfo.Location));
                 AddPropBuildDictionary(ref dic);
                 AddCustomDictionaries(ref dic);
                 pdfSignatureAppearance.CryptoDictionary = dic;
 
                 int contentEstimated = _storeInfo.PFXData.Length;
-                Dictionary<PdfName, int> exc = new Dictionary<PdfName, int>();
-                exc.Add(PdfName.CONTENTS, (contentEstimated * 2) + 2);
+                var exc = new System.util.NullValueDictionary<PdfName, int>();
+                exc.Add(PdfName.Contents, (contentEstimated * 2) + 2);
                 pdfSignatureAppearance.PreClose(exc);
 
-                Stream s = pdfSignatureAppearance.GetRangeStream();
+                Stream s = pdfSignatureAppearance.RangeStream;
                 MemoryStream ss = new MemoryStream();
                 int read = 0;
                 byte[] buff = new byte[8192];
@@ -486,9 +489,9 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 ss.Close();
 
                 byte[] encodedSig = null;
-                PdfPKCS7 sgn = new PdfPKCS7(pk, chain, null, "SHA1", false);
+                PdfPkcs7 sgn = new PdfPkcs7(pk, chain, null, "SHA1", false);
                 sgn.Update(bb, 0, bb.Length);
-                encodedSig = sgn.GetEncodedPKCS7();
+                encodedSig = sgn.GetEncodedPkcs7();
 
                 byte[] paddedSig = new byte[contentEstimated];
                 System.Array.Copy(encodedSig, 0, paddedSig, 0, encodedSig.Length);
@@ -499,7 +502,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 }
 
                 PdfDictionary dic2 = new PdfDictionary();
-                dic2.Put(PdfName.CONTENTS, new PdfString(paddedSig).SetHexWriting(true));
+                dic2.Put(PdfName.Contents, new PdfString(paddedSig).SetHexWriting(true));
                 _signatureInfo.SetContents(hexString);
                 
                 pdfSignatureAppearance.Close(dic2);
@@ -588,7 +591,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 System.Globalization.CultureInfo.CurrentCulture.ClearCachedData();
                 DateTime signDT = DateTime.Now;
                 pdfSignatureAppearance.SignDate = signDT;
-                pdfSignatureAppearance.SetCrypto(null, chain, null, PdfSignatureAppearance.WINCER_SIGNED);
+                pdfSignatureAppearance.SetCrypto(null, chain, null, PdfSignatureAppearance.WincerSigned);
                 if (!string.IsNullOrEmpty(_signatureInfo.Reason))
                 {
                     pdfSignatureAppearance.Reason = _signatureInfo.Reason;
@@ -603,7 +606,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     throw new Exception(ERROR_MSG_BAD_FIELD_NAME);
                 }
                 AcroFields form = pdfReader.AcroFields;
-                List<string> names = form.GetSignatureNames();
+                List<string> names = form.GetSignatureNames().ToList();
                 if (names.Contains(fieldName))
                 {
                     throw new Exception(ERROR_MSG_BAD_FIELD_NAME3);
@@ -613,7 +616,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 string signerName = string.Empty;
                 if (string.IsNullOrEmpty(_signatureInfo.SignerName))
                 {
-                    signerName = PdfPKCS7.GetSubjectFields(chain[0]).GetField("CN");
+                    signerName = PdfPkcs7.GetSubjectFields(chain[0]).GetField("CN");
                 }
                 else
                 {
@@ -652,13 +655,15 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     {
                         _appearanceInfo.SignatureImageOption = SignatureImageOptions.ImageOnly;
                     }
-                    BaseColor color = null;
-                    iTextSharp.text.Image img = iTextSharp.text.Image.GetInstance(_appearanceInfo.SignatureImage, color);
+                    MemoryStream png = new MemoryStream(); // the port reads images from encoded bytes
+                    _appearanceInfo.SignatureImage.Save(png, System.Drawing.Imaging.ImageFormat.Png);
+                    iTextSharp.text.Image img = iTextSharp.text.Image.GetInstance(png.ToArray());
                     switch (_appearanceInfo.SignatureImageOption)
                     {
                         case SignatureImageOptions.ImageOnly:
-                            pdfSignatureAppearance.Render = PdfSignatureAppearance.SignatureRender.Graphic;
-                            pdfSignatureAppearance.SignatureGraphic = img;
+                            pdfSignatureAppearance.Render = PdfSignatureAppearance.SignatureRender.Description; // the port has no Graphic: the image alone, no text
+                            pdfSignatureAppearance.Layer2Text = "";
+                            pdfSignatureAppearance.Image = img;
                             pdfSignatureAppearance.ImageScale = -1;
                             break;
                         case SignatureImageOptions.ImageBesideDetails:
@@ -684,29 +689,29 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     pdfSignatureAppearance.RunDirection = PdfWriter.RUN_DIRECTION_LTR;
                     pdfSignatureAppearance.Layer2Text = str.ToString();
                 }
-                PdfSignature dic = new PdfSignature(PdfName.ADOBE_PPKLITE, PdfName.ADBE_PKCS7_DETACHED);
+                PdfSignature dic = new PdfSignature(PdfName.AdobePpklite, PdfName.AdbePkcs7Detached);
                 _signatureInfo.SetFilter("Adobe.PPKLite");
                 _signatureInfo.SetSubFilter("adbe.pkcs7.detached");
-                dic.Put(PdfName.FT, PdfName.SIG);
+                dic.Put(PdfName.Ft, PdfName.Sig);
                 _signatureInfo.SetFieldType("Sig");
-                dic.Put(PdfName.NAME, new PdfString(signerName));
+                dic.Put(PdfName.Name, new PdfString(signerName));
                 _signatureInfo.SignerName = signerName;
                 dic.Put(PdfName.M, new PdfDate(signDT));
                 _signatureInfo.SetSignDateTime(signDT);
-                dic.Put(PdfName.REASON, new PdfString(_signatureInfo.Reason));
-                dic.Put(PdfName.LOCATION, new PdfString(_signatureInfo.Location));
+                dic.Put(PdfName.Reason, new PdfString(_signatureInfo.Reason));
+                dic.Put(PdfName.Location, new PdfString(_signatureInfo.Location));
                 AddPropBuildDictionary(ref dic);
                 AddCustomDictionaries(ref dic);
                 pdfSignatureAppearance.CryptoDictionary = dic;
 
                 int contentEstimated = 4000;
-                Dictionary<PdfName, int> exc = new Dictionary<PdfName, int>();
-                exc.Add(PdfName.CONTENTS, (contentEstimated * 2) + 2);
+                var exc = new System.util.NullValueDictionary<PdfName, int>();
+                exc.Add(PdfName.Contents, (contentEstimated * 2) + 2);
                 pdfSignatureAppearance.PreClose(exc);
 
                 //.*.*.*.*.*.*.*.*.*.*.*.*. FOR PRESIGN and POSTSIGN *.*.*.*.*.*.*.*.*.*.*.*.*.*.*.*.*.*.*
                 PdfDictionary dic2 = new PdfDictionary();
-                Stream s = pdfSignatureAppearance.GetRangeStream();
+                Stream s = pdfSignatureAppearance.RangeStream;
                 MemoryStream ss = new MemoryStream();
                 int read = 0;
                 byte[] buff = new byte[8192];
@@ -725,7 +730,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 {
                     hexString += paddedSig[i].ToString("X2");
                 }
-                dic2.Put(PdfName.CONTENTS, new PdfString(paddedSig).SetHexWriting(true));
+                dic2.Put(PdfName.Contents, new PdfString(paddedSig).SetHexWriting(true));
                 _signatureInfo.SetContents(hexString);
                 
                 pdfSignatureAppearance.Close(dic2);
@@ -797,7 +802,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     _errorMessage = ERROR_MSG_BAD_SIG;
                     return null;
                 }
-                PdfPKCS7 sgn = new PdfPKCS7(null, chain, null, "SHA1", true);
+                PdfPkcs7 sgn = new PdfPkcs7(null, chain, null, "SHA1", true);
                 sgn.SetExternalDigest(signature, null, "RSA");
                 List<PdfObject> password = GetByteRange(_pdfDocument, fieldName);
                 if (password == null)
@@ -806,7 +811,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 }
                 long postSignReserved = Convert.ToInt64(password[1].ToString());
                 byte[] final = null;
-                byte[] ext = sgn.GetEncodedPKCS7();
+                byte[] ext = sgn.GetEncodedPkcs7();
                 var hexString = "";
                 if (ext != null)
                 {
@@ -945,7 +950,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 
                 propBuild = new PdfDictionary();
                 PdfDictionary app = new PdfDictionary();
-                app.Put(PdfName.NAME, new PdfName(appName));
+                app.Put(PdfName.Name, new PdfName(appName));
                 app.Put(new PdfName("OS"), new PdfString(osName));
                 app.Put(PdfName.R, new PdfNumber(numberVersion));
                 app.Put(new PdfName("REx"), new PdfString(versionNumber));
@@ -953,10 +958,10 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 propBuild.Put(new PdfName("App"), app);
                 PdfDictionary filter = new PdfDictionary();
                 filter.Put(new PdfName("Date"), new PdfString(signedDate));
-                filter.Put(PdfName.NAME, new PdfName(appName));
+                filter.Put(PdfName.Name, new PdfName(appName));
                 filter.Put(PdfName.R, new PdfNumber(numberVersion));
                 filter.Put(PdfName.V, new PdfNumber(minimumOPVersion));
-                propBuild.Put(PdfName.FILTER, filter);
+                propBuild.Put(PdfName.Filter, filter);
                 dictionary.Put(new PdfName("Prop_Build"), propBuild);
             }
             catch
@@ -995,8 +1000,8 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     throw new Exception(ERROR_MSG_BAD_FIELD_NAME2);
                 }
                 PdfDictionary dictionary = fields.GetSignatureDictionary(fieldName);
-                PdfArray array = (PdfArray)dictionary.Get(PdfName.BYTERANGE);
-                return array.ArrayList;
+                PdfArray array = (PdfArray)dictionary.Get(PdfName.Byterange);
+                return array.ArrayList.ToList();
             }
             catch (ArgumentException exc)
             { 

@@ -19,12 +19,6 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
     {
         #region CONSTANTS
 
-        /// <summary>
-        /// CERT_STORE_PROV_SYSTEM with CERT_SYSTEM_STORE_LOCAL_MACHINE opens the machine-wide
-        /// system stores, not the current user's, so per-user roots are never consulted.
-        /// </summary>
-        private static int CERT_STORE_PROV_SYSTEM = 10;
-        private static int CERT_SYSTEM_STORE_LOCAL_MACHINE = 0x00020000;
 
         private const string ERROR_MSG_BAD_DOC = "Could not load the PDF document. Invalid document may have been provided.";
         private const string ERROR_MSG_UNSIGNED_FIELDS_NOT_FOUND = "Unsigned signature fields not found in the document.";
@@ -66,15 +60,6 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
         private bool _isDisposed;
         #endregion
 
-        /// <summary>
-        /// These CryptoAPI imports tie certificate verification to Windows.
-        /// </summary>
-        [DllImport("CRYPT32", SetLastError = true, CharSet = CharSet.Unicode)]
-        public static extern IntPtr CertOpenStore(int storeProvider, int encodingType, int hcryptProv, int flags, string pvPara);
-        [DllImport("CRYPT32", SetLastError = true, CharSet = CharSet.Unicode)]
-        public static extern IntPtr CertEnumCertificatesInStore(IntPtr storeProvider, IntPtr prevCertContext);
-        [DllImport("CRYPT32", SetLastError = true, CharSet = CharSet.Unicode)]
-        public static extern bool CertCloseStore(IntPtr storeProvider, int flags);
 
         #region Constructor and Destructor
         /// <summary>
@@ -163,7 +148,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
 
                 AcroFields acroForm = _pdfReader.AcroFields;
                 // GetBlankSignatureNames lists signature fields that hold no signature value yet.
-                List<string> fieldNames = acroForm.GetBlankSignatureNames();
+                List<string> fieldNames = new List<string>(acroForm.GetBlankSignatureNames());
 
                 // An empty list is treated like null, so callers never receive an empty list, only
                 // null plus a message.
@@ -214,7 +199,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
                 }
 
                 AcroFields acroForm = _pdfReader.AcroFields;
-                List<string> names = acroForm.GetSignatureNames();
+                List<string> names = new List<string>(acroForm.GetSignatureNames());
 
                 if (names == null)
                 {
@@ -296,7 +281,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
 
                 AcroFields acroForm = _pdfReader.AcroFields;
 
-                PdfPKCS7 sig = acroForm.VerifySignature(fieldName);
+                PdfPkcs7 sig = acroForm.VerifySignature(fieldName);
                 bool result = sig.Verify();
                 // GetRevision is the document revision this signature covers, and TotalRevisions
                 // counts the revisions in the whole file. Equal values mean nothing was appended
@@ -367,38 +352,16 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
                 // them even when the document or field later turns out to be bad.
                 X509CertificateCollection trustedAnchors = new X509CertificateCollection();
 
-                //Get Trusted Root Certificates
-                IntPtr handleRootTrusts = CertOpenStore(CERT_STORE_PROV_SYSTEM, 0, 0, CERT_SYSTEM_STORE_LOCAL_MACHINE, "ROOT");
-                // IntPtr.Zero starts the enumeration. Each later call is passed the previous
-                // context, which CryptoAPI releases, so the managed wrapper has to be built from a
-                // handle before the next call.
-                IntPtr certHandleRootTrusts = CertEnumCertificatesInStore(handleRootTrusts, IntPtr.Zero);
-                int iFlag = 0;
-
-                while (certHandleRootTrusts != IntPtr.Zero)
+                //Get Trusted Root Certificates, then CA Certificates, from the machine-wide stores
+                foreach (StoreName storeName in new[] { StoreName.Root, StoreName.CertificateAuthority })
                 {
-                    // iFlag++ makes each insert append, keeping store enumeration order within
-                    // this loop.
-                    trustedAnchors.Insert(iFlag++, new X509Certificate(certHandleRootTrusts));
-                    certHandleRootTrusts = CertEnumCertificatesInStore(handleRootTrusts, certHandleRootTrusts);
+                    X509Store machineStore = new X509Store(storeName, StoreLocation.LocalMachine);
+                    machineStore.Open(OpenFlags.ReadOnly);
+                    trustedAnchors.AddRange(machineStore.Certificates);
+                    machineStore.Close();
                 }
-                CertCloseStore(handleRootTrusts, 0);
 
-                //Get CA Certificates
-                IntPtr handleCATrusts = CertOpenStore(CERT_STORE_PROV_SYSTEM, 0, 0, CERT_SYSTEM_STORE_LOCAL_MACHINE, "CA");
-                IntPtr certHandleCATrusts = CertEnumCertificatesInStore(handleCATrusts, IntPtr.Zero);
-                // The index is reset to 0, so CA-store certificates are inserted ahead of the root
-                // certificates. The final order is CA first, then root, and both sets are passed
-                // to VerifyCertificates as anchors.
-                iFlag = 0;
-                while (certHandleCATrusts != IntPtr.Zero)
-                {
-                    trustedAnchors.Insert(iFlag++, new X509Certificate(certHandleCATrusts));
-                    certHandleCATrusts = CertEnumCertificatesInStore(handleCATrusts, certHandleCATrusts);
-                }
-                CertCloseStore(handleCATrusts, 0);
-
-                // PdfPKCS7.VerifyCertificates takes BouncyCastle certificates, so every .NET store
+                // PdfPkcs7.VerifyCertificates takes BouncyCastle certificates, so every .NET store
                 // certificate is re-parsed from its DER bytes.
                 Org.BouncyCastle.X509.X509CertificateParser cp = new Org.BouncyCastle.X509.X509CertificateParser();
                 List<Org.BouncyCastle.X509.X509Certificate> anchors = new List<Org.BouncyCastle.X509.X509Certificate>();
@@ -447,7 +410,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
 
                 AcroFields acroForm = _pdfReader.AcroFields;
 
-                PdfPKCS7 sig = acroForm.VerifySignature(fieldName);
+                PdfPkcs7 sig = acroForm.VerifySignature(fieldName);
                 // The chain is checked at the signing time stored in the signature rather than the
                 // current time, so a certificate that expired after signing can still pass.
                 DateTime d = sig.SignDate;
@@ -455,7 +418,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
                 // With no CRL list passed, only chaining to the anchors at the signing date is
                 // checked. A null result means every certificate passed; otherwise element 0 is
                 // the failing certificate and element 1 the reason text.
-                object[] certResult = PdfPKCS7.VerifyCertificates(certificates, anchors, null, d);
+                object[] certResult = PdfPkcs7.VerifyCertificates(certificates, anchors, null, d);
                 CertificateVerificationDetails certificateVerificationDetails = new CertificateVerificationDetails();
                 if (certResult == null)
                 {
@@ -610,13 +573,13 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
                 PdfDictionary signatureDictionary = acroForm.GetSignatureDictionary(fieldName);
                 // The cast assumes /Contents is a string; any other type throws and is reported
                 // through the catch as ex.Message.
-                PdfString fs = (PdfString)signatureDictionary.Get(PdfName.CONTENTS);
+                PdfString fs = (PdfString)signatureDictionary.Get(PdfName.Contents);
 
                 // GetOriginalBytes returns the string as stored in the file, with no decryption
                 // applied. This matches the PDF rule that a signature's /Contents is left
                 // unencrypted in an encrypted document.
                 byte[] bytes = fs.GetOriginalBytes();
-                PdfPKCS7 p = new PdfPKCS7(bytes);
+                PdfPkcs7 p = new PdfPkcs7(bytes);
                 // SigningCertificate is a BouncyCastle object, so it is re-encoded to DER to build
                 // the .NET X509Certificate2 that GetDetailsFromCertificate reads.
                 X509Certificate2 x509Certificate2 = new X509Certificate2(p.SigningCertificate.GetEncoded());
@@ -823,7 +786,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
 
                 // /Name is optional in a signature dictionary, so its absence is reported as not
                 // found. The cast assumes a string value.
-                PdfString nm = (PdfString)signatureDictionary.Get(PdfName.NAME);
+                PdfString nm = (PdfString)signatureDictionary.Get(PdfName.Name);
 
                 if (nm == null)
                 {
@@ -902,7 +865,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
 
             //FILTER
             System.String filter = null;
-            PdfName fltr = (PdfName)signatureDictionary.Get(PdfName.FILTER);
+            PdfName fltr = (PdfName)signatureDictionary.Get(PdfName.Filter);
             if (fltr != null)
             {
                 System.Object fltrValue = (System.Object)fltr;
@@ -914,7 +877,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
 
             //SUB FILTER
             filter = null;
-            PdfName sfltr = (PdfName)signatureDictionary.Get(PdfName.SUBFILTER);
+            PdfName sfltr = (PdfName)signatureDictionary.Get(PdfName.Subfilter);
             if (sfltr != null)
             {
                 System.Object sfltrValue = (System.Object)sfltr;
@@ -934,7 +897,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
 
             //NAME
             filter = null;
-            PdfString nm = (PdfString)signatureDictionary.Get(PdfName.NAME);
+            PdfString nm = (PdfString)signatureDictionary.Get(PdfName.Name);
             if (nm != null)
             {
                 System.Object nmValue = (System.Object)nm;
@@ -962,7 +925,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
 
             //REASON
             filter = null;
-            PdfString reason = (PdfString)signatureDictionary.Get(PdfName.REASON);
+            PdfString reason = (PdfString)signatureDictionary.Get(PdfName.Reason);
             if (reason != null)
             {
                 System.Object reasonValue = (System.Object)reason;
@@ -972,7 +935,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
 
             //LOCATION
             filter = null;
-            PdfString loc = (PdfString)signatureDictionary.Get(PdfName.LOCATION);
+            PdfString loc = (PdfString)signatureDictionary.Get(PdfName.Location);
             if (loc != null)
             {
                 System.Object locValue = (System.Object)loc;
@@ -981,7 +944,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFVerfier
             }
 
             //CONTENTS
-            PdfString contents = (PdfString)signatureDictionary.Get(PdfName.CONTENTS);
+            PdfString contents = (PdfString)signatureDictionary.Get(PdfName.Contents);
             if (contents != null)
             {
                 byte[] contentBytes = contents.GetBytes();

@@ -56,9 +56,10 @@ namespace OComCal
 
     /// <summary>
     /// Copies the appointment out of ci and the settings out of ppa. Any exception shows a message
-    /// box and leaves the object partly filled, so later fields may keep their defaults.
+    /// box and leaves the object partly filled, so later fields may keep their defaults. ci is the
+    /// calendar control's item, so MibeRex's items and DorriRen's (OComCal.CalendarItem) both fit.
     /// </summary>
-    public PushPull(PushPullArgs ppa, CalendarItem ci)
+    public PushPull(PushPullArgs ppa, System.Windows.Forms.Calendar.CalendarItem ci)
     {
         try {
             // set up globals and constants 
@@ -107,7 +108,7 @@ namespace OComCal
     /// <summary>
     /// Reloads only the appointment fields. Auth state, pCi and the settings stay as they were.
     /// </summary>
-    public void SetCalendarItem(CalendarItem ci)
+    public void SetCalendarItem(System.Windows.Forms.Calendar.CalendarItem ci)
     {
 
         this.title = ci.Text;
@@ -582,9 +583,9 @@ namespace OComCal
         try
         {
             Microsoft.Office.Interop.Outlook.Application myNewOutlookApp = null;
-            // COM activation cast to the Outlook Application interface. Any COM failure ends in
-            // the catch below.
-            myNewOutlookApp = (Microsoft.Office.Interop.Outlook.Application)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("0006F03A-0000-0000-C000-000000000046")));
+            // Outlook's Application, created as SchInter creates it. Any failure ends in the catch
+            // below.
+            myNewOutlookApp = new Microsoft.Office.Interop.Outlook.Application();
 
             Microsoft.Office.Interop.Outlook.Folder myNewFolder = myNewOutlookApp.Session.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderCalendar) as Microsoft.Office.Interop.Outlook.Folder;
 
@@ -726,7 +727,7 @@ namespace OComCal
             Microsoft.Office.Interop.Outlook.Application objApp = null;
             Microsoft.Office.Interop.Outlook.AppointmentItem apptItem = null;
 
-            objApp = (Microsoft.Office.Interop.Outlook.Application)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("0006F03A-0000-0000-C000-000000000046")));
+            objApp = new Microsoft.Office.Interop.Outlook.Application();
 
             apptItem = (Microsoft.Office.Interop.Outlook.AppointmentItem)objApp.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olAppointmentItem);
 

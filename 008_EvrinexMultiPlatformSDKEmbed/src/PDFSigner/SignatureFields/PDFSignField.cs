@@ -211,11 +211,11 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner.SignatureFields
                     Rectangle signRect = new Rectangle(startingX, pageHeight - startingY, ending_X, pageHeight - ending_Y);
 
                     pdfFormField.FieldName = _fieldName;
-                    pdfFormField.SetWidget(signRect, PdfAnnotation.HIGHLIGHT_INVERT);
+                    pdfFormField.SetWidget(signRect, PdfAnnotation.HighlightInvert);
                     pdfFormField.Flags = PdfAnnotation.FLAGS_PRINT;
                     // A font size of 0 in the default appearance string lets the viewer scale the
                     // text automatically.
-                    pdfFormField.Put(PdfName.DA, new PdfString("/Helv 0 Tf 0 g"));
+                    pdfFormField.Put(PdfName.Da, new PdfString("/Helv 0 Tf 0 g"));
                     pdfFormField.Page = _pageNumber;
 
                     // The normal appearance only strokes the outline of the box, so the empty
@@ -223,7 +223,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner.SignatureFields
                     var appearance = PdfAppearance.CreateAppearance(pdfStamper.Writer, signRect.Width, signRect.Height);
                     appearance.Rectangle(0.1f, 0.1f, signRect.Width, signRect.Height);
                     appearance.Stroke();
-                    pdfFormField.SetAppearance(PdfAnnotation.APPEARANCE_NORMAL, appearance);
+                    pdfFormField.SetAppearance(PdfAnnotation.AppearanceNormal, appearance);
                     
                     pdfStamper.AddAnnotation(pdfFormField, _pageNumber);
                     // Must be closed before ToArray; the stamped output is completed only on
