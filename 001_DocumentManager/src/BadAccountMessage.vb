@@ -6,7 +6,7 @@ Public Class BadAccountMessage
 
     Private Sub SFPLink_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles SFPLink.LinkClicked
         ' The displayed text is the address opened, so editing it changes the click's target.
-        System.Diagnostics.Process.Start(SFPLink.Text)
+        If IO.Path.DirectorySeparatorChar = "/"c Then System.Diagnostics.Process.Start("xdg-open", SFPLink.Text) Else System.Diagnostics.Process.Start(SFPLink.Text) ' Mono: the desktop's opener
     End Sub
     Sub New(ByVal acctNumber As String)
         InitializeComponent()

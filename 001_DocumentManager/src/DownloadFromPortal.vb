@@ -48,6 +48,10 @@ Public Class DownloadFromPortal
         ' preparer entry.
         If PasswordTXT.Text <> "" Then
             pwd = PasswordTXT.Text
+        ElseIf pwd = "" Then
+            ' Logged in through another form: the login kept for this preparer.
+            Dim kept As SFPPreparer = New PreparerSFPXML().LookupSFPPreparer(DDM.preparerName)
+            If kept IsNot Nothing Then pwd = kept.pwd
         End If
 
         Dim suggestedPath As String
@@ -253,7 +257,7 @@ Public Class DownloadFromPortal
         Dim mHandle As New Threading.Mutex(True, DDM.exeDir.ToUpper.Replace(":", "").Replace("\", "") & "BUSY")
         DDM.busyMutex = mHandle
         For Each p In filePath
-            Dim fName As String = IO.Path.GetFileName(p)
+            Dim fName As String = IO.Path.GetFileName(p.Replace("\", IO.Path.DirectorySeparatorChar)) ' a portal path, joined with \
             Dim LogInService As New PortalServiceSoapClient
             ' Removing the file name leaves the folder part, for example "Clients\Smith\a.pdf"
             ' gives "Clients\Smith\".

@@ -116,6 +116,6 @@ Public Class UploadResult
     End Sub
 
     Private Sub LoginLink_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LoginLink.LinkClicked
-        System.Diagnostics.Process.Start(LoginLink.Text)
+        If IO.Path.DirectorySeparatorChar = "/"c Then System.Diagnostics.Process.Start("xdg-open", LoginLink.Text) Else System.Diagnostics.Process.Start(LoginLink.Text) ' Mono: the desktop's opener
     End Sub
 End Class

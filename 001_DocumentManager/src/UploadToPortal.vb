@@ -285,6 +285,6 @@ Public Class UploadToPortal
     End Sub
 
     Private Sub signUpLink_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles signUpLink.LinkClicked
-        System.Diagnostics.Process.Start("http://fileportal.example")
+        If IO.Path.DirectorySeparatorChar = "/"c Then System.Diagnostics.Process.Start("xdg-open", "http://fileportal.example") Else System.Diagnostics.Process.Start("http://fileportal.example") ' Mono: the desktop's opener
     End Sub
 End Class

@@ -1311,9 +1311,9 @@ Public Class ApptDetail
             ' LOGIN only when the result is 1.
             ft = GETPASSWORD(loggedPass)
             If ft = 1 Then
-                mainWindow.globalP = Process.Start("..\FT\Belritec14.exe", """DataEntry=" & IDTXT.Text & """ ""LOGIN=" & mainWindow.loggedUser.Trim & "|" & loggedPass & """")
+                mainWindow.globalP = Process.Start(IO.Path.Combine("..", "FT", "Belritec14.exe"), """DataEntry=" & IDTXT.Text & """ ""LOGIN=" & mainWindow.loggedUser.Trim & "|" & loggedPass & """")
             Else
-                mainWindow.globalP = Process.Start("..\FT\Belritec14.exe", """DataEntry=" & IDTXT.Text & """")
+                mainWindow.globalP = Process.Start(IO.Path.Combine("..", "FT", "Belritec14.exe"), """DataEntry=" & IDTXT.Text & """")
 
             End If
 
@@ -1784,9 +1784,9 @@ Public Class ApptDetail
             Dim loggedPass As String = mainWindow.loggedUser
             ft = GETPASSWORD(loggedPass)
             If ft = 1 Then
-                mainWindow.globalP = Process.Start("..\FT\Belritec14.exe", """Organizer=" & IDTXT.Text & """ ""LOGIN=" & mainWindow.loggedUser.Trim & "|" & loggedPass & """")
+                mainWindow.globalP = Process.Start(IO.Path.Combine("..", "FT", "Belritec14.exe"), """Organizer=" & IDTXT.Text & """ ""LOGIN=" & mainWindow.loggedUser.Trim & "|" & loggedPass & """")
             Else
-                mainWindow.globalP = Process.Start("..\FT\Belritec14.exe", """Organizer=" & IDTXT.Text & """")
+                mainWindow.globalP = Process.Start(IO.Path.Combine("..", "FT", "Belritec14.exe"), """Organizer=" & IDTXT.Text & """")
             End If
         End If
 
@@ -1802,9 +1802,9 @@ Public Class ApptDetail
             Dim loggedPass As String = mainWindow.loggedUser
             ft = GETPASSWORD(loggedPass)
             If ft = 1 Then
-                mainWindow.globalP = Process.Start("..\FT\Belritec14.exe", """Proforma=" & IDTXT.Text & """ ""LOGIN=" & mainWindow.loggedUser.Trim & "|" & loggedPass & """")
+                mainWindow.globalP = Process.Start(IO.Path.Combine("..", "FT", "Belritec14.exe"), """Proforma=" & IDTXT.Text & """ ""LOGIN=" & mainWindow.loggedUser.Trim & "|" & loggedPass & """")
             Else
-                mainWindow.globalP = Process.Start("..\FT\Belritec14.exe", """Proforma=" & IDTXT.Text & """")
+                mainWindow.globalP = Process.Start(IO.Path.Combine("..", "FT", "Belritec14.exe"), """Proforma=" & IDTXT.Text & """")
 
             End If
 

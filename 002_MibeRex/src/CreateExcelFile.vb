@@ -82,11 +82,9 @@ Public Class CreateExcelFile
     Public Shared Function CreateExcelDocument(ds As DataSet, excelFilename As String, sH1text As String) As Boolean
 
         Try
-            ' The created object is used as the Excel interop Application, so the class registered
-            ' under this CLSID must provide that interface; if creation fails, the exception lands
-            ' in the catch.
-            Dim excelClsid As New Guid("00024500-0000-0000-C000-000000000046")
-            Dim oExcel As Microsoft.Office.Interop.Excel.Application = Activator.CreateInstance(Type.GetTypeFromCLSID(excelClsid))
+            ' The Excel interop Application (no COM activation by CLSID on Mono: it aborts); if
+            ' creation fails, the exception lands in the catch.
+            Dim oExcel As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application()
             Dim oBook As Microsoft.Office.Interop.Excel.Workbook = oExcel.Workbooks.Add
 
             For Each dt As DataTable In ds.Tables

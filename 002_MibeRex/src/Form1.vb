@@ -1440,7 +1440,7 @@ Partial Public Class Form1
 
     Private Sub ExportBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportBTN.Click
 
-        If (System.Type.GetTypeFromProgID("Excel.Application") Is Nothing) Then
+        If (System.Type.GetType("Microsoft.Office.Interop.Excel.Application, Office") Is Nothing) Then   ' Mono has no GetTypeFromProgID: the interop assembly
             MsgBox("MS Excel will need to be installed in order to export appointments.", MsgBoxStyle.Exclamation, "MibeRex")
         Else
             exportExcel.mainForm1 = Me
@@ -1550,9 +1550,9 @@ Partial Public Class Form1
         sReturn = loggedUser
         iRes = GETPASSWORD(sReturn)
         If iRes = 1 Then
-            globalP = Process.Start("..\FT\Belritec14.exe", """Reports=Scheduler"" ""LOGIN=" & loggedUser.Trim & "|" & sReturn & """")
+            globalP = Process.Start(Path.Combine("..", "FT", "Belritec14.exe"), """Reports=Scheduler"" ""LOGIN=" & loggedUser.Trim & "|" & sReturn & """")
         Else
-            globalP = Process.Start("..\FT\Belritec14.exe", """Reports=Scheduler""")
+            globalP = Process.Start(Path.Combine("..", "FT", "Belritec14.exe"), """Reports=Scheduler""")
         End If
 
 

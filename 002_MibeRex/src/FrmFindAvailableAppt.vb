@@ -137,7 +137,7 @@ Public Class FrmFindAvailableAppt
         ' Only preparers with a .dsh file of their name beside the items file are listed; the name
         ' is trimmed for the path but added untrimmed.
         For Each sPrep As Object In mainWindow.SelectedPrepCMB.Items
-            Dim mUsrFileName As String = mainWindow.ItemsFile.DirectoryName & "\" & sPrep.ToString.Trim & ".dsh"
+            Dim mUsrFileName As String = IO.Path.Combine(mainWindow.ItemsFile.DirectoryName, sPrep.ToString.Trim & ".dsh")
 
             If My.Computer.FileSystem.FileExists(mUsrFileName) Then
                 lstPrepList.Add(sPrep.ToString)

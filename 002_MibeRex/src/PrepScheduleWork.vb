@@ -287,7 +287,7 @@ Public Class PrepScheduleWork
         ' Then round down using the minutes we want
         ' First get rid of the part that is less than our number,
         ' leaving us with a result evenly divisible by our minutes
-        Return DateTime.MinValue.Add(New TimeSpan(0, CInt(span.TotalMinutes) \ minutes * minutes, 0))
+        Return DateTime.MinValue.Add(New TimeSpan(0, (CInt(span.TotalMinutes) \ minutes) * minutes, 0))
 
     End Function
 

@@ -58,7 +58,7 @@ Public Class PullAppts
         Dim apptsToImport As IList(Of PushPull)
         Select Case ptPullArgs.product
             Case MibeRexExportImportProduct.GoogleCalendar
-                apptsToImport = CObj(ptPullItems).GetGoogleAppts()  ' bound at run time: 009's PushPull has no Google yet (012 holds it)
+                apptsToImport = ptPullItems.GetGoogleAppts()
             Case MibeRexExportImportProduct.OutlookCalendar
                 apptsToImport = ptPullItems.getOutlookAppts()
             Case MibeRexExportImportProduct.OutlookDotCom

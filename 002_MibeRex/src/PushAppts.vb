@@ -88,7 +88,7 @@ Public Class PushAppts
                     Case 1
 
                         SendingLBL.Text = "Sending appointments to Google"
-                        result = CObj(pp).SendAppt2Google()  ' bound at run time: 009's PushPull has no Google yet (012 holds it)
+                        result = pp.SendAppt2Google()
                         ' Later records reuse the calendar id this send returned, because args is
                         ' shared across the loop, so the initial "ASKWHICH" only reaches the first
                         ' Google send.
@@ -221,7 +221,7 @@ Public Class PushAppts
             Case 1
 
                 SendingLBL.Text = "Sending appointments to Google"
-                result = CObj(pp).SendAppt2Google()  ' bound at run time: 009's PushPull has no Google yet (012 holds it)
+                result = pp.SendAppt2Google()
                 args.googleCalendarId = pp.googleCalendarId
 
             Case 2

@@ -97,7 +97,7 @@ Module findNext
             Preparer = s2
             ' Each preparer's schedule is read from a file named after the trimmed preparer name,
             ' with the .dsh extension, in the same folder as the items file.
-            sTempFile = mainWindow.ItemsFile.DirectoryName & "\" & Preparer.Trim() + ".dsh"
+            sTempFile = IO.Path.Combine(mainWindow.ItemsFile.DirectoryName, Preparer.Trim() + ".dsh")
             If swork.ReadPrepScheduleSettings(sworksched, sTempFile, bQuickView, False) Then
                 If sworksched.Count > -1 Then
                     SchedRegular = swork.GetRegularSchedule(sworksched)

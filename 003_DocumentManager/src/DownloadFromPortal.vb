@@ -46,7 +46,13 @@ Public Class DownloadFromPortal
         ElseIf username = "" Then
             username = DDM.portalUserName
         End If
-        If PasswordTXT.Text <> "" Then pwd = PasswordTXT.Text
+        If PasswordTXT.Text <> "" Then
+            pwd = PasswordTXT.Text
+        ElseIf pwd = "" Then
+            ' Logged in through another form: the login kept for this preparer.
+            Dim kept As SFPPreparer = New PreparerSFPXML().LookupSFPPreparer(DDM.preparerName)
+            If kept IsNot Nothing Then pwd = kept.pwd
+        End If
 
         'save the suggested folder for the portal.
         If calledBy = DDM.PortalCalledBy.DownloadClient Then
@@ -304,7 +310,7 @@ Public Class DownloadFromPortal
         'comb thru each file selsected for download
         For Each tFilePath In filePath
             'get just the file name
-            isOK = Path.GetFileName(tFilePath)
+            isOK = Path.GetFileName(tFilePath.Replace("\", Path.DirectorySeparatorChar)) ' a portal path, joined with \
 
             'if file exists in client folder rename it.
             Dim response = New PortalService.PortalServiceSoapClient

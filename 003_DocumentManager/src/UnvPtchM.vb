@@ -8,7 +8,8 @@ Public Class UnvPtchM
     Private comp As String()
     Private connectInfo As connectionInfo
     Private filesToGet As String()
-    Private Const defaultSite As String = "http://rtpatch.vendor.example"
+    ' The update server's site: the UpdateSite setting of the program's .config where it has one.
+    Private ReadOnly defaultSite As String = If(System.Configuration.ConfigurationManager.AppSettings("UpdateSite"), "http://rtpatch.vendor.example")
     Private Const port As Long = 80
     Private Const Max_Buffer As Long = 4096
     Structure connectionInfo
@@ -28,7 +29,7 @@ Public Class UnvPtchM
         Dim ini12Path, tempExpiration, tmpString As String
         Dim strReturn As New System.Text.StringBuilder(255)
         Dim message As String = ""
-        ini12Path = Application.StartupPath & "\PtchMgr12.INI"
+        ini12Path = Path.Combine(Application.StartupPath, "PtchMgr12.INI")
 
         If My.Computer.FileSystem.FileExists(ini12Path) Then
             tempExpiration = ""
@@ -115,9 +116,9 @@ Public Class UnvPtchM
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitBtn.Click
 
-        If hostEXEName <> "" AndAlso My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & hostEXEName.Replace(" UPDATE", "")) Then
+        If hostEXEName <> "" AndAlso My.Computer.FileSystem.FileExists(Path.Combine(Application.StartupPath, hostEXEName.Replace(" UPDATE", ""))) Then
             If InStr(hostEXEName, "UPDATE") Then
-                System.Diagnostics.Process.Start(Application.StartupPath & "\" & hostEXEName.Replace(" UPDATE", ""), "UPDATE")
+                System.Diagnostics.Process.Start(Path.Combine(Application.StartupPath, hostEXEName.Replace(" UPDATE", "")), "UPDATE")
             Else
                 System.Diagnostics.Process.Start(hostEXEName)
             End If
@@ -137,8 +138,8 @@ Public Class UnvPtchM
 
     End Sub
     Private Sub PatchFiles()
-        Dim patchDir As String = Application.StartupPath & "\SERVPACK"
-        Dim archPatchDir As String = patchDir & "\Archive"
+        Dim patchDir As String = Path.Combine(Application.StartupPath, "SERVPACK")
+        Dim archPatchDir As String = Path.Combine(patchDir, "Archive")
         Dim fname, cmdline As String
         Dim rtpErrorCode As Long
         Dim logFile, filesTotal, filesInstalled As Long
@@ -190,14 +191,14 @@ Public Class UnvPtchM
                     GoTo skiptocomponent
                 End If
 
-                If My.Computer.FileSystem.FileExists(archPatchDir & "\" & fname) Then
+                If My.Computer.FileSystem.FileExists(Path.Combine(archPatchDir, fname)) Then
                     Kill(file)
                 Else
 
                     cmdline = "-u -nopdelaycopy " & Application.StartupPath & " " & file
                     logFile = 1
 
-                    FileOpen(logFile, Application.StartupPath & "\SERVPACK\" & comptype & "patch.log", OpenMode.Output)
+                    FileOpen(logFile, Path.Combine(patchDir, comptype & "patch.log"), OpenMode.Output)
                     filesInstalled = filesInstalled + 1
                     TopStatusLbl.Text = "Installing " & filesInstalled.ToString & " of " & filesTotal.ToString & " update(s)"
                     ProgressBar1.Value = (filesInstalled / filesTotal) * ProgressBar1.Maximum
@@ -270,22 +271,22 @@ Public Class UnvPtchM
                         FileClose(logFile)
 
                     Else ' patch installation succeeded
-                        If My.Computer.FileSystem.FileExists(archPatchDir & "\" & fname) Then
-                            Kill(archPatchDir & "\" & fname)
+                        If My.Computer.FileSystem.FileExists(Path.Combine(archPatchDir, fname)) Then
+                            Kill(Path.Combine(archPatchDir, fname))
                         End If
-                        If My.Computer.FileSystem.FileExists(archPatchDir & "\" & Path.GetFileNameWithoutExtension(fname) & ".log") Then
-                            Kill(archPatchDir & "\" & Path.GetFileNameWithoutExtension(fname) & ".log")
+                        If My.Computer.FileSystem.FileExists(Path.Combine(archPatchDir, Path.GetFileNameWithoutExtension(fname) & ".log")) Then
+                            Kill(Path.Combine(archPatchDir, Path.GetFileNameWithoutExtension(fname) & ".log"))
                         End If
                         My.Computer.FileSystem.CreateDirectory(archPatchDir)
                         Try
-                            My.Computer.FileSystem.MoveFile(patchDir & "\" & fname, archPatchDir & "\" & fname)
-                            My.Computer.FileSystem.MoveFile(patchDir & "\" & comptype & "patch.log", archPatchDir & "\" & Path.GetFileNameWithoutExtension(fname) & ".log")
+                            My.Computer.FileSystem.MoveFile(Path.Combine(patchDir, fname), Path.Combine(archPatchDir, fname))
+                            My.Computer.FileSystem.MoveFile(Path.Combine(patchDir, comptype & "patch.log"), Path.Combine(archPatchDir, Path.GetFileNameWithoutExtension(fname) & ".log"))
                             If My.Computer.FileSystem.GetFiles(Application.StartupPath, FileIO.SearchOption.SearchTopLevelOnly, "RN*.TXT").Count Then
                                 'If move to archive the readme may be there too
-                                If My.Computer.FileSystem.FileExists(patchDir & "\NOTES\" & Path.GetFileNameWithoutExtension(fname) & ".TXT") Then
-                                    Kill(patchDir & "\NOTES\" & Path.GetFileNameWithoutExtension(fname) & ".TXT")
+                                If My.Computer.FileSystem.FileExists(Path.Combine(patchDir, "NOTES", Path.GetFileNameWithoutExtension(fname) & ".txt")) Then
+                                    Kill(Path.Combine(patchDir, "NOTES", Path.GetFileNameWithoutExtension(fname) & ".txt"))
                                 End If
-                                My.Computer.FileSystem.MoveFile(My.Computer.FileSystem.GetFiles(Application.StartupPath, FileIO.SearchOption.SearchTopLevelOnly, "RN*.TXT")(0).ToString, patchDir & "\NOTES\" & Path.GetFileNameWithoutExtension(fname) & ".TXT")
+                                My.Computer.FileSystem.MoveFile(My.Computer.FileSystem.GetFiles(Application.StartupPath, FileIO.SearchOption.SearchTopLevelOnly, "RN*.TXT")(0).ToString, Path.Combine(patchDir, "NOTES", Path.GetFileNameWithoutExtension(fname) & ".txt"))
                             End If
 
                         Catch ex As Exception
@@ -344,7 +345,7 @@ skiptocomponent:
     Private Function GetUpdates() As Long
         Dim filecnt As Long = 0
         Dim fname As String
-        fname = Application.StartupPath & "\" & hostEXEName
+        fname = Path.Combine(Application.StartupPath, hostEXEName)
         fname = fname.Replace(" UPDATE", "")
 
 
@@ -392,7 +393,7 @@ skiptocomponent:
         Dim myWebResponse As HttpWebResponse
         Dim myHttpWebRequest1 As HttpWebRequest
 
-        Dim myTextListener As New TextWriterTraceListener(Application.StartupPath & "\servpack\getfiles.txt")
+        Dim myTextListener As New TextWriterTraceListener(Path.Combine(Application.StartupPath, "SERVPACK", "getfiles.txt"))
         'Adding the trace
         Trace.Listeners.Add(myTextListener)
 
@@ -425,7 +426,8 @@ skiptocomponent:
 
                     AddHandler myWebClient.DownloadProgressChanged, AddressOf DownloadProgressCallback
 
-                    myWebClient.DownloadFileAsync(myUri, Application.StartupPath & "\SERVPACK\" & Mid(fname, fname.IndexOf("/") + 2).Trim)
+                    ' Fetched whole before it returns: the patches are applied as soon as GetFiles returns.
+                    myWebClient.DownloadFile(myUri, Path.Combine(Application.StartupPath, "SERVPACK", Mid(fname, fname.IndexOf("/") + 2).Trim))
 
 
                     Trace.WriteLine(Application.StartupPath & "\SERVPACK\" & Mid(fname, fname.IndexOf("/") + 2).Trim & " created.")
@@ -541,7 +543,7 @@ skiptocomponent:
     Private Sub GetAvailableUpdates(ByVal postData As String, ByRef filesToGet() As String)
         Static times As Long
 
-        Using myTextListener As New TextWriterTraceListener(Application.StartupPath & "\servpack\getupd.txt")
+        Using myTextListener As New TextWriterTraceListener(Path.Combine(Application.StartupPath, "SERVPACK", "getupd.txt"))
             Dim myHttpWebRequest As HttpWebRequest
             Dim myRequestStream, sStream As Stream
             Dim sReader As StreamReader
@@ -622,12 +624,12 @@ skiptocomponent:
         Dim ret As String
         Dim index As Long
         Dim fname As String
-        Dim filePathTemp As String = Application.StartupPath & "\ServPack"
+        Dim filePathTemp As String = Path.Combine(Application.StartupPath, "SERVPACK")
         index = 0
         For i As Long = index To UBound(comp)
             lastFile = 0
             If My.Computer.FileSystem.GetFiles(filePathTemp, FileIO.SearchOption.SearchTopLevelOnly, comp(i) & "*.RTP").Count = 0 Then
-                filePathTemp = Application.StartupPath & "\ServPack\Archive"
+                filePathTemp = Path.Combine(Application.StartupPath, "SERVPACK", "Archive")
 
             End If
             For Each fname In My.Computer.FileSystem.GetFiles(filePathTemp, FileIO.SearchOption.SearchTopLevelOnly, comp(i) & "*.RTP")
@@ -653,7 +655,7 @@ skiptocomponent:
         Dim arrUpdate() As Long
         Dim intTemp As Long
         Dim tempStr As String
-        Dim myTraceListener As New TextWriterTraceListener(filePath.TrimEnd("\"c) & "\servpack\detectgaps.txt")
+        Dim myTraceListener As New TextWriterTraceListener(Path.Combine(filePath, "SERVPACK", "detectgaps.txt"))
         Using (myTraceListener)
 
             Trace.Listeners.Add(myTraceListener)
@@ -675,7 +677,7 @@ skiptocomponent:
                 Trace.WriteLine("add update files to array")
                 ' ##Patch Files
                 Trace.WriteLine("adding patch files to sequence array")
-                For Each sFile In My.Computer.FileSystem.GetFiles(filePath.TrimEnd("\"c) & "\servpack", FileIO.SearchOption.SearchTopLevelOnly, comp(x) & "*.RTP")
+                For Each sFile In My.Computer.FileSystem.GetFiles(Path.Combine(filePath, "SERVPACK"), FileIO.SearchOption.SearchTopLevelOnly, comp(x) & "*.RTP")
 
                     ReDim Preserve arrUpdate(arrUpdate.GetUpperBound(0) + 1)
                     arrUpdate(arrUpdate.GetUpperBound(0)) = Path.GetFileName(sFile).Substring(4, 5)
@@ -686,7 +688,7 @@ skiptocomponent:
                 Trace.WriteLine("checking archive")
 
                 Trace.WriteLine("adding archive files to sequence array")
-                For Each sFile In My.Computer.FileSystem.GetFiles(filePath.TrimEnd("\"c) & "\servpack\archive", FileIO.SearchOption.SearchTopLevelOnly, comp(x) & "*.RTP")
+                For Each sFile In My.Computer.FileSystem.GetFiles(Path.Combine(filePath, "SERVPACK", "Archive"), FileIO.SearchOption.SearchTopLevelOnly, comp(x) & "*.RTP")
 
                     ReDim Preserve arrUpdate(arrUpdate.GetUpperBound(0) + 1)
                     arrUpdate(arrUpdate.GetUpperBound(0)) = Path.GetFileName(sFile).Substring(4, 5)
@@ -762,7 +764,7 @@ skiptocomponent:
 
     Private Sub UnvPtchM_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
 
-        If My.Computer.FileSystem.GetFiles(Application.StartupPath & "\servpack", FileIO.SearchOption.SearchTopLevelOnly, "*.RTP").Count Then
+        If My.Computer.FileSystem.GetFiles(Path.Combine(Application.StartupPath, "SERVPACK"), FileIO.SearchOption.SearchTopLevelOnly, "*.RTP").Count Then
             UpdatesNeededLbl.Text = "Unisntalled updates found.  Click Install below."
             InstallBtn.Visible = True
         Else

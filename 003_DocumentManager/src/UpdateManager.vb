@@ -35,11 +35,11 @@ Public Class UpdateManager
     End Sub
 
     Private Sub HelpBtn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpBtn.Click
-        Help.ShowHelp(Me, DDM.exeDir.TrimEnd("\") & "\DMS.CHM", HelpNavigator.KeywordIndex, "Update")
+        Help.ShowHelp(Me, Path.Combine(DDM.exeDir, "DMS.CHM"), HelpNavigator.KeywordIndex, "Update")
     End Sub
 
     Private Sub UpdateButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UpdateButton.Click
-        Dim updateProcess As Process = Process.Start(DDM.exeDir.TrimEnd("\") & "\PTCHMGR2.EXE", "MIRONIX.EXE UPDATE")
+        Dim updateProcess As Process = Process.Start(Path.Combine(DDM.exeDir, "PTCHMGR2.EXE"), "MIRONIX.EXE UPDATE")
         If Not IsNothing(updateProcess) Then
             ' The main window closes only when a new updater process was started, since
             ' Process.Start returns Nothing otherwise.
@@ -48,7 +48,7 @@ Public Class UpdateManager
     End Sub
 
     Private Sub Automatic_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Automatic.Click
-        Process.Start(DDM.exeDir.TrimEnd("\") & "\DDMAUUP.EXE", "SHOW")
+        Process.Start(Path.Combine(DDM.exeDir, "DDMAUUP.EXE"), "SHOW")
     End Sub
 
 #End Region

@@ -29,7 +29,7 @@ Public Class UploadResult
 
     Private Sub LoginLink_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LoginLink.LinkClicked
         ' Starts whatever address was built from Domain above.
-        System.Diagnostics.Process.Start(LoginLink.Text)
+        If IO.Path.DirectorySeparatorChar = "/"c Then System.Diagnostics.Process.Start("xdg-open", LoginLink.Text) Else System.Diagnostics.Process.Start(LoginLink.Text) ' Mono: the desktop's opener
 
     End Sub
 End Class

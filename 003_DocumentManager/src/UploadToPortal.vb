@@ -375,6 +375,6 @@ Public Class UploadToPortal
 
     ' Launch the secureFilePro sign up screen via a web browser
     Private Sub signUpLink_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles signUpLink.LinkClicked
-        Process.Start("http://portal-signup.example")
+        If IO.Path.DirectorySeparatorChar = "/"c Then Process.Start("xdg-open", "http://portal-signup.example") Else Process.Start("http://portal-signup.example") ' Mono: the desktop's opener
     End Sub
 End Class

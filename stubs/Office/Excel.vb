@@ -3,7 +3,13 @@
 ' quit, and the cells of a named sheet. A wrong password raises Excel's error 1004, as the callers
 ' expect. File form: OfficeFile.vb. Cells hold what the program puts in; a workbook read from
 ' disk has its bytes kept but its cells are not read (no spreadsheet reader here), so they start
-' empty.
+' empty. Shown (Visible = True), each workbook not yet saved is written out as a real .xlsx of its
+' sheets' cells, BookN.xlsx in the folder OFFICE_STANDIN_FOLDER names (else the temp folder), as
+' Excel would show it to the user.
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Security
+
 Namespace Excel
 
     Public Enum XlSaveAsAccessMode
@@ -13,7 +19,25 @@ Namespace Excel
     End Enum
 
     Public Class Application
+        Private shown As Boolean
         Public Property Visible As Boolean
+            Get
+                Return shown
+            End Get
+            Set(ByVal value As Boolean)
+                shown = value
+                If Not value Then Return
+                Dim folder As String = If(Environment.GetEnvironmentVariable("OFFICE_STANDIN_FOLDER"), Path.GetTempPath())
+                For Each wb As Workbook In Workbooks.Added.Where(Function(b) b.FullName = "")
+                    Dim n As Integer = 1
+                    While File.Exists(Path.Combine(folder, "Book" & n & ".xlsx"))
+                        n += 1
+                    End While
+                    wb.FullName = Path.Combine(folder, "Book" & n & ".xlsx")
+                    wb.WriteXlsx(wb.FullName)
+                Next
+            End Set
+        End Property
         Public ReadOnly Property Workbooks As New Workbooks()
 
         Public Sub Quit()
@@ -21,6 +45,7 @@ Namespace Excel
     End Class
 
     Public Class Workbooks
+        Friend ReadOnly Added As New List(Of Workbook)
 
         Public Function Open(ByVal Filename As String, Optional ByVal UpdateLinks As Object = Nothing, Optional ByVal [ReadOnly] As Object = Nothing,
                              Optional ByVal Format As Object = Nothing, Optional ByVal Password As Object = Nothing,
@@ -35,7 +60,9 @@ Namespace Excel
         End Function
 
         Public Function Add(Optional ByVal Template As Object = Nothing) As Workbook
-            Return New Workbook()
+            Dim wb As New Workbook()
+            Added.Add(wb)
+            Return wb
         End Function
 
     End Class
@@ -65,6 +92,41 @@ Namespace Excel
             FullName = target
         End Sub
 
+        ' The sheets' cells as an .xlsx package (text cells, inline strings).
+        Friend Sub WriteXlsx(ByVal fileName As String)
+            Dim sheetList As List(Of Worksheet) = Worksheets.All.ToList()
+            Using zip As New ZipArchive(New FileStream(fileName, FileMode.Create), ZipArchiveMode.Create)
+                Dim put = Sub(name As String, xml As String)
+                              Using w As New StreamWriter(zip.CreateEntry(name).Open())
+                                  w.Write("<?xml version=""1.0"" encoding=""UTF-8"" standalone=""yes""?>" & xml)
+                              End Using
+                          End Sub
+                Const ns As String = "http://schemas.openxmlformats.org/"
+                put("[Content_Types].xml", "<Types xmlns=""" & ns & "package/2006/content-types""><Default Extension=""rels"" ContentType=""application/vnd.openxmlformats-package.relationships+xml""/><Default Extension=""xml"" ContentType=""application/xml""/><Override PartName=""/xl/workbook.xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml""/>" &
+                    String.Concat(sheetList.Select(Function(sh, i) "<Override PartName=""/xl/worksheets/sheet" & (i + 1) & ".xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml""/>")) & "</Types>")
+                put("_rels/.rels", "<Relationships xmlns=""" & ns & "package/2006/relationships""><Relationship Id=""rId1"" Type=""" & ns & "officeDocument/2006/relationships/officeDocument"" Target=""xl/workbook.xml""/></Relationships>")
+                put("xl/workbook.xml", "<workbook xmlns=""" & ns & "spreadsheetml/2006/main"" xmlns:r=""" & ns & "officeDocument/2006/relationships""><sheets>" &
+                    String.Concat(sheetList.Select(Function(sh, i) "<sheet name=""" & SecurityElement.Escape(sh.Name) & """ sheetId=""" & (i + 1) & """ r:id=""rId" & (i + 1) & """/>")) & "</sheets></workbook>")
+                put("xl/_rels/workbook.xml.rels", "<Relationships xmlns=""" & ns & "package/2006/relationships"">" &
+                    String.Concat(sheetList.Select(Function(sh, i) "<Relationship Id=""rId" & (i + 1) & """ Type=""" & ns & "officeDocument/2006/relationships/worksheet"" Target=""worksheets/sheet" & (i + 1) & ".xml""/>")) & "</Relationships>")
+                For i As Integer = 0 To sheetList.Count - 1
+                    Dim rows = sheetList(i).Values.Where(Function(c) c.Value IsNot Nothing).OrderBy(Function(c) c.Key).GroupBy(Function(c) c.Key >> 16)
+                    put("xl/worksheets/sheet" & (i + 1) & ".xml", "<worksheet xmlns=""" & ns & "spreadsheetml/2006/main""><sheetData>" &
+                        String.Concat(rows.Select(Function(r) "<row r=""" & r.Key & """>" & String.Concat(r.Select(Function(c) "<c r=""" & ColumnName(CInt(c.Key And &HFFFF)) & r.Key & """ t=""inlineStr""><is><t>" & SecurityElement.Escape(CStr(c.Value)) & "</t></is></c>")) & "</row>")) &
+                        "</sheetData></worksheet>")
+                Next
+            End Using
+        End Sub
+
+        Private Shared Function ColumnName(ByVal column As Integer) As String
+            Dim name As String = ""
+            While column > 0
+                name = Chr(65 + (column - 1) Mod 26) & name
+                column = (column - 1) \ 26
+            End While
+            Return name
+        End Function
+
         Public Sub Close(Optional ByVal SaveChanges As Object = Nothing, Optional ByVal Filename As Object = Nothing, Optional ByVal RouteWorkbook As Object = Nothing)
         End Sub
 
@@ -73,6 +135,12 @@ Namespace Excel
     ' The workbook's sheets by name; a sheet is made on first use.
     Public Class Sheets
         Private ReadOnly byName As New Dictionary(Of String, Worksheet)(StringComparer.OrdinalIgnoreCase)
+
+        Friend ReadOnly Property All As IEnumerable(Of Worksheet)
+            Get
+                Return byName.Values
+            End Get
+        End Property
 
         Default Public ReadOnly Property Item(ByVal Index As Object) As Object
             Get

@@ -67,6 +67,7 @@ namespace ServiceStandIn
         static void Answer(HttpListenerContext context, Dictionary<string, ISoapService> services)
         {
             var req = context.Request;
+            if (UpdateServer.Answer(context)) return; // the patch manager's update server: plain HTTP, not SOAP
             var name = req.Url.AbsolutePath.Trim('/').Split('/').LastOrDefault() ?? "";
             if (!services.TryGetValue(name, out var service))
             {

@@ -72,7 +72,7 @@ Public Class CabinetJobTests
         Cabinet.Pump(Function() False, 1) ' this process's own window goes first
         Using p As New Program(cab)
             Dim options = ""
-            Dim w = Program.XDoTool("search --onlyvisible --pid " & p.Proc.Id & " --name ""Archive Cabinet$""").Trim().Split(ControlChars.Lf).Last()
+            Dim w = p.Window
             For i = 1 To 6
                 ' A busy machine may draw the menu late: the clicks are tried again.
                 Program.XDoTool("mousemove --window " & w & " 85 14 click 1")

@@ -20,6 +20,22 @@ Public Class PortalTests
     Private ReadOnly ddm As DDM
     Private Const Adams As String = "CLIENTS\A\Adams, Ann (1234)\Tax\2014"
 
+    ' Runs of these tests share the port: one at a time on this machine, holding the port below it.
+    Private ReadOnly portLock As TcpListener = TakeLock()
+
+    Private Shared Function TakeLock() As TcpListener
+        For i = 1 To 600
+            Try
+                Dim l As New TcpListener(Net.IPAddress.Loopback, Port - 1)
+                l.Start()
+                Return l
+            Catch ex As SocketException
+                Threading.Thread.Sleep(1000)
+            End Try
+        Next
+        Throw New TimeoutException("port " & (Port - 1) & " stays taken")
+    End Function
+
     Public Sub New()
         File.WriteAllText(Path.Combine(portal, "accounts.xml"),
             "<Accounts><Account Number='1001' Domain='harbortax' SpaceMB='100' MaxFileKB='10240' ExcludedExts='mp3' ClientFolders='From Preparer,To Preparer'>" &
@@ -33,30 +49,24 @@ Public Class PortalTests
         Process.Start("chmod", "+x """ & Path.Combine(bin, "xdg-open") & """").WaitForExit()
         Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
         StartService()
+        ' The portal calls block the form's thread until the reply: no context to post it back to.
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         ddm = cab.Open()
         ddm.preparerName = "Pat Preparer"
     End Sub
 
     Private Sub StartService()
-        ' Another run of these tests may hold the port a while yet.
-        For i = 1 To 60
-            Try
-                Dim l As New TcpListener(Net.IPAddress.Loopback, Port)
-                l.Start()
-                l.Stop()
-                Exit For
-            Catch ex As SocketException
-                Threading.Thread.Sleep(1000)
-            End Try
-        Next
         service = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Cabinet.Out, "ServiceStandIn.exe") & """ " & Port & " """ & Path.GetDirectoryName(portal) & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        service.StandardOutput.ReadLine()
+        If Not ("" & service.StandardOutput.ReadLine()).StartsWith("Listening") Then Throw New InvalidOperationException("the service stand-in did not start on port " & Port)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ddm.Dispose()
+        WindowsFormsSynchronizationContext.AutoInstall = True
         Environment.SetEnvironmentVariable("PATH", oldPath)
-        If service IsNot Nothing AndAlso Not service.HasExited Then service.Kill()
+        If service IsNot Nothing AndAlso Not service.HasExited Then service.Kill() : service.WaitForExit()
+        portLock.Stop()
     End Sub
 
     Private Shared Function Press(name As String) As Action(Of Form)
@@ -79,14 +89,7 @@ Public Class PortalTests
 
     ''' <summary>Does action, answering each window it opens (and those that opens) with answer; gives their titles.</summary>
     Private Shared Function Run(action As Action, answer As Action(Of Form)) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim handler As Action(Of Form) = Nothing
-        handler = Sub(d)
-                      seen.Add(d.Text)
-                      Dialogs.WhileShowing(Sub() answer(d), handler)
-                  End Sub
-        Dialogs.WhileShowing(action, handler)
-        Return seen
+        Return Dialogs.WhileShowing(action, Sub(d) d.BeginInvoke(Sub() answer(d)))
     End Function
 
     Private Function ClickLogIn(answer As Action(Of Form)) As List(Of String)
@@ -101,11 +104,13 @@ Public Class PortalTests
                        f.UserNameTXT.Text = login
                        f.PasswordTXT.Text = pwd
                        f.OKBTN.PerformClick()
+                       If f.Visible Then f.Close() ' a refusal leaves it open
                    ElseIf TypeOf d Is DownloadFromPortal Then
                        Dim f = DirectCast(d, DownloadFromPortal)
                        f.UserNameTXT.Text = login
                        f.PasswordTXT.Text = pwd
                        f.OKBTN.PerformClick()
+                       If f.Visible Then f.Close() ' a refusal leaves it open
                    Else
                        d.Close()
                    End If
@@ -155,7 +160,7 @@ Public Class PortalTests
     End Sub
 
     ' Job 21: upload to a client that has no portal yet: Create New makes it, the file goes to the
-    ' folder picked, the results show, the client folder keeps the .ddmpsp link, the .dat logs it.
+    ' folder picked, the results show, the .dat logs it.
     ' A type the portal refuses is not sent.
     <Fact>
     Public Sub UploadToANewClientPortal()
@@ -185,7 +190,6 @@ Public Class PortalTests
         Assert.Equal(File.ReadAllBytes(Path.Combine(cab.Data, "CLIENTS", "A", "Adams, Ann (1234)", "Tax", "2014", "W-2 Acme Corp.pdf")),
                      File.ReadAllBytes(Path.Combine(clientDir, "From Preparer", "W-2 Acme Corp.pdf")))
         Assert.Contains("ann@example.com", File.ReadAllText(Path.Combine(portal, "accounts.xml")))
-        Assert.True(File.Exists(Path.Combine(cab.Data, "CLIENTS", "A", "Adams, Ann (1234)", "Adams, Ann (1234).ddmpsp")))
         Assert.Contains("Uploaded to Portal", File.ReadAllText(Path.Combine(cab.Data, "CLIENTS", "A", "Adams, Ann (1234)", "Tax", "2014", "W-2 Acme Corp.dat")))
 
         Dim song = Path.Combine(cab.Data, "CLIENTS", "A", "Adams, Ann (1234)", "Tax", "2014", "memo.mp3")

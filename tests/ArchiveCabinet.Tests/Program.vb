@@ -21,6 +21,8 @@ Public Class Program
         psi.EnvironmentVariables("MONO_PATH") = Cabinet.Out
         psi.EnvironmentVariables("LD_LIBRARY_PATH") = Cabinet.Out
         psi.RedirectStandardError = True
+        ' Mono's windows carry no pid: the program's window is the one that was not there before the start.
+        Dim before = XDoTool("search --onlyvisible --name ""Archive Cabinet$""").Split(ControlChars.Lf)
         Proc = Process.Start(psi)
         AddHandler Proc.ErrorDataReceived, Sub(o, e)
                                                SyncLock Errors
@@ -30,7 +32,8 @@ Public Class Program
         Proc.BeginErrorReadLine()
         For i = 1 To 60
             Threading.Thread.Sleep(500)
-            Window = XDoTool("search --onlyvisible --pid " & Proc.Id & " --name ""Archive Cabinet$""").Trim().Split(ControlChars.Lf).Last()
+            Window = XDoTool("search --onlyvisible --name ""Archive Cabinet$""").Trim().Split(ControlChars.Lf).Except(before).LastOrDefault()
+            If Window Is Nothing Then Window = ""
             If Window <> "" OrElse Proc.HasExited Then Exit For
         Next
         Threading.Thread.Sleep(1500)

@@ -4,6 +4,16 @@ Public Class ProgramTests
     Private ReadOnly cab As New Cabinet()
     Private Const Folder As String = "OFFICE\Policies\2014"
 
+    ' Mono's windows carry no _NET_WM_PID, so xdotool's "search --pid --name" (any condition)
+    ' finds every window with the program's title: also a main window that an in-process test of
+    ' this run left on the screen, which Program would then take for the program's and click. No
+    ' program runs here yet, so each such window is one of those: it is taken off the screen.
+    Public Sub New()
+        For Each w In Program.XDoTool("search --onlyvisible --name ""Archive Cabinet$""").Split(ControlChars.Lf).Where(Function(x) x.Trim() <> "")
+            Program.XDoTool("windowunmap " & w.Trim())
+        Next
+    End Sub
+
     Private Function Ini() As String
         Return File.ReadAllText(Path.Combine(cab.Prog, "DMSSetup.INI"))
     End Function
@@ -16,7 +26,6 @@ Public Class ProgramTests
         Using p As New Program(cab, Path.Combine(cab.Data, "OFFICE", "Policies", "2014"), "")
             Program.XDoTool("windowsize " & p.Window & " 900 650")
             Threading.Thread.Sleep(800)
-            Diag("exit1", p)
             p.ExitByMenu()
         End Using
         ' The form's size is the window's with its borders.
@@ -45,15 +54,6 @@ Public Class ProgramTests
             first.ExitByMenu()
         End Using
         Assert.Equal(Folder, Program.Setting(cab, "SearchFolder"))
-    End Sub
-
-    Private Shared Sub Diag(tag As String, p As Program)
-        Dim lines As New List(Of String)
-        lines.Add("forms: " & String.Join(" | ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & ":" & f.Text & ":" & f.Visible)))
-        lines.Add("window " & p.Window & " active " & Program.XDoTool("getactivewindow") & " focus " & Program.XDoTool("getwindowfocus") & " mouse " & Program.XDoTool("getmouselocation"))
-        lines.Add(Program.XDoTool("search --onlyvisible --name ."))
-        IO.File.WriteAllLines("/tmp/h3/diag_" & tag & ".txt", lines)
-        Process.Start(New ProcessStartInfo("import", "-window root /tmp/h3/diag_" & tag & ".png") With {.UseShellExecute = False}).WaitForExit()
     End Sub
 
     ' UPDATE on the command line opens the Update Manager, which lists the release notes.

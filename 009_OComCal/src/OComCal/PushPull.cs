@@ -576,6 +576,101 @@ namespace OComCal
     }
     //=== end o.Com ===============================================================================
 
+    //=== Google ==================================================================================
+    // Google Calendar is SchInter's (012): its SchInter_test1 sends one event or reads a range, given
+    // SchInter's command-line arguments, and hands the outcome back in its files, as to any host:
+    // <drive>\belritec13\schedule\<BelritecUser>.CAL for a send's error, .DWN for the events read.
+
+    // The Google account asked for once and kept while the program runs (until Google refuses it).
+    private static string googleUser, googlePassword;
+
+    private SchInter.SchInter_test1 GoogleRequest(int googleDirection, out string outFile, string extension)
+    {
+        if (string.IsNullOrEmpty(this.userName))
+        {
+            if (googleUser == null) GoogleSignIn();
+            this.userName = googleUser;
+            this.password = googlePassword;
+        }
+        string[] args = { googleDirection.ToString(), "1", this.title ?? "", this.description ?? "", this.location ?? "",
+                          this.startdate.ToString("HHmm"), this.startdate.ToString("MMddyyyy"),
+                          this.enddate.ToString("HHmm"), this.enddate.ToString("MMddyyyy"),
+                          this.userName ?? "", this.password ?? "", this.BelritecUser };
+        SchInter.SchInter_test1 x = new SchInter.SchInter_test1(args);
+        outFile = Path.Combine(x.applicationDriveLetter, "belritec13", "schedule", this.BelritecUser + extension);
+        Directory.CreateDirectory(Path.GetDirectoryName(outFile));
+        File.Delete(outFile);
+        return x;
+    }
+
+    // Asks for the Google account and password (Cancel leaves them empty, which Google refuses).
+    private static void GoogleSignIn()
+    {
+        using (Form f = new Form { Text = "Sign in to Google Calendar", FormBorderStyle = FormBorderStyle.FixedDialog, StartPosition = FormStartPosition.CenterScreen, MaximizeBox = false, MinimizeBox = false, ClientSize = new System.Drawing.Size(320, 130) })
+        {
+            TextBox accountTXT = new TextBox { Name = "accountTXT", Bounds = new System.Drawing.Rectangle(130, 12, 178, 22) };
+            TextBox passwordTXT = new TextBox { Name = "passwordTXT", Bounds = new System.Drawing.Rectangle(130, 44, 178, 22), UseSystemPasswordChar = true };
+            Button signInBTN = new Button { Name = "signInBTN", Text = "Sign in", Bounds = new System.Drawing.Rectangle(152, 90, 75, 26), DialogResult = DialogResult.OK };
+            Button cancelBTN = new Button { Name = "cancelBTN", Text = "Cancel", Bounds = new System.Drawing.Rectangle(233, 90, 75, 26), DialogResult = DialogResult.Cancel };
+            f.Controls.AddRange(new Control[] { new Label { Text = "Google account", Location = new System.Drawing.Point(12, 15), AutoSize = true }, accountTXT,
+                                                new Label { Text = "Password", Location = new System.Drawing.Point(12, 47), AutoSize = true }, passwordTXT, signInBTN, cancelBTN });
+            f.AcceptButton = signInBTN;
+            f.CancelButton = cancelBTN;
+            bool ok = f.ShowDialog() == DialogResult.OK;
+            googleUser = ok ? accountTXT.Text : "";
+            googlePassword = ok ? passwordTXT.Text : "";
+        }
+    }
+
+    /// <summary>
+    /// Sends this appointment to the Google account's default calendar; false (after showing the
+    /// error) when SchInter reports one.
+    /// </summary>
+    public bool SendAppt2Google()
+    {
+        string calFile;
+        GoogleRequest(1, out calFile, ".CAL").SendAppt2Google();
+        if (!File.Exists(calFile)) return true;
+        string error = File.ReadAllText(calFile);
+        googleUser = null;
+        MessageBox.Show(error, "MibeRex", MessageBoxButtons.OK, MessageBoxIcon.Error);
+        return false;
+    }
+
+    /// <summary>
+    /// The Google events from startdate to enddate, from the records SchInter writes
+    /// (title||description||location||HHMM||MMDDYYYY||minutes!!); an error comes back as one entry
+    /// titled "*ERROR: ...".
+    /// </summary>
+    public List<PushPull> GetGoogleAppts()
+    {
+        string dwnFile;
+        GoogleRequest(2, out dwnFile, ".DWN").GetGoogleAppts();
+        string text = File.Exists(dwnFile) ? File.ReadAllText(dwnFile) : "*ERROR: no answer from Google";
+        List<PushPull> appttimes = new List<PushPull>();
+        if (text.StartsWith("*ERROR"))
+        {
+            googleUser = null;
+            PushPull pp = new PushPull(new PushPullArgs(), this.pCi);
+            pp.title = text;
+            appttimes.Add(pp);
+            return appttimes;
+        }
+        foreach (string record in text.Split(new[] { "!!\r\n" }, StringSplitOptions.RemoveEmptyEntries))
+        {
+            string[] f = record.Split(new[] { "||" }, StringSplitOptions.None);
+            PushPull pp = new PushPull(new PushPullArgs(), this.pCi);
+            pp.title = f[0];
+            pp.description = f[1];
+            pp.location = f[2];
+            pp.startdate = DateTime.ParseExact(f[4] + f[3], "MMddyyyyHHmm", System.Globalization.CultureInfo.InvariantCulture);
+            pp.enddate = pp.startdate.AddMinutes(Convert.ToDouble(f[5]));
+            appttimes.Add(pp);
+        }
+        return appttimes;
+    }
+    //=== end Google ==============================================================================
+
 
     public List<PushPull> getOutlookAppts()
     {

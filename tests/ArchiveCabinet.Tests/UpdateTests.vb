@@ -1,0 +1,111 @@
+Imports System.IO
+Imports DocumentManager
+
+''' <summary>
+''' The update path: the Update Manager (job 28) and the patch manager PTCHMGR2.EXE it starts
+''' (UnvPtchM, job 38) against the update server of the service stand-in (stubs/Services) and the
+''' RTPatch stand-in (stubs/RTPatch).
+''' </summary>
+Public Class UpdateTests
+    Private Const Port As Integer = 8763
+    Private ReadOnly cab As New Cabinet()
+
+    ''' <summary>Copies the patch manager to name in the program folder (standing in there for a program of that name), with its native stand-ins.</summary>
+    Private Function Copy(name As String) As String
+        Dim f = Path.Combine(cab.Prog, name)
+        For Each so In {"libkernel32ini.so", "libpatchw32.so"}
+            If Not File.Exists(Path.Combine(cab.Prog, so)) Then File.Copy(Path.Combine(Cabinet.Out, so), Path.Combine(cab.Prog, so))
+        Next
+        File.Copy(Path.Combine(Cabinet.Out, "PTCHMGR2.EXE"), f)
+        File.Copy(Path.Combine(Cabinet.Out, "PTCHMGR2.EXE.config"), f & ".config")
+        Return f
+    End Function
+
+    ''' <summary>Whether a process (mono) runs exe with the arguments args within 40 s; it is ended.</summary>
+    Private Shared Function Ran(exe As String, ParamArray args As String()) As Boolean
+        For i = 1 To 40
+            For Each d In Directory.GetDirectories("/proc").Where(Function(x) Path.GetFileName(x).All(AddressOf Char.IsDigit))
+                Dim cmd = ""
+                Try
+                    cmd = File.ReadAllText(Path.Combine(d, "cmdline"))
+                Catch ex As Exception
+                End Try
+                If cmd.Split(ChrW(0)).Skip(1).SequenceEqual({exe}.Concat(args).Concat({""})) Then
+                    Process.GetProcessById(CInt(Path.GetFileName(d))).Kill()
+                    Return True
+                End If
+            Next
+            Cabinet.Pump(Function() False, 1)
+        Next
+        Return False
+    End Function
+
+    ' Job 28: the notes of SERVPACK\NOTES are listed (name and release date); Automatic starts
+    ' DDMAUUP.EXE SHOW; Update starts PTCHMGR2.EXE "MIRONIX.EXE UPDATE" and closes the cabinet.
+    <Fact>
+    Public Sub UpdateManagerListsNotesAndStartsTheUpdaters()
+        Dim auto = Copy("DDMAUUP.EXE"), patcher = Copy("PTCHMGR2.EXE")
+        Dim ddm = cab.Open()
+        Using m As New UpdateManager()
+            m.Show() ' its buttons click only when shown
+            Dim note = m.UpdateNotes.Items.Cast(Of ListViewItem)().Single()
+            Assert.Equal({"DDM 2014.1", "01/15/2015"}, {note.Text, note.SubItems(1).Text})
+            m.Automatic.PerformClick()
+            Assert.True(Ran(auto, "SHOW"), "DDMAUUP.EXE SHOW was not started")
+            m.UpdateButton.PerformClick()
+            Assert.True(Ran(patcher, "MIRONIX.EXE", "UPDATE"), "PTCHMGR2.EXE was not started")
+            Assert.True(ddm.IsDisposed)
+        End Using
+    End Sub
+
+    ' Job 38: PTCHMGR2.EXE, started as the Update Manager starts it, checks the update server with
+    ' the EFIN and password of PtchMgr12.INI, and Get Updates downloads the newer patch, applies it
+    ' (its files replace the program folder's), archives it and files its release note.
+    <Fact>
+    Public Sub PatchManagerDownloadsAndAppliesThePatch()
+        Dim ini = Path.Combine(cab.Prog, "PtchMgr12.INI")
+        File.WriteAllText(ini, File.ReadAllText(ini).Replace("EFIN=" & vbCrLf, "EFIN=123456" & vbCrLf).Replace("PWD=" & vbCrLf, "PWD=trgeqc6" & vbCrLf))
+        For Each f In {"PTCHMGR2.EXE", "MIRONIX.exe"}
+            File.Copy(Path.Combine(Cabinet.Out, f), Path.Combine(cab.Prog, f))
+        Next
+        File.WriteAllText(Path.Combine(cab.Prog, "PTCHMGR2.EXE.config"), File.ReadAllText(Path.Combine(Cabinet.Out, "PTCHMGR2.EXE.config")).Replace("127.0.0.1:8731", "127.0.0.1:" & Port))
+        Directory.CreateDirectory(Path.Combine(cab.Prog, "SERVPACK", "Archive"))
+        Dim updates = Directory.CreateDirectory(Path.Combine(cab.Root, "service", "Updates", "files")).Parent.FullName
+        Dim sample = Path.Combine(Cabinet.Out, "..", "stubs", "Services", "SampleData", "Updates")
+        File.Copy(Path.Combine(sample, "accounts.txt"), Path.Combine(updates, "accounts.txt"))
+        File.Copy(Path.Combine(sample, "files", "DM1400001.RTP"), Path.Combine(updates, "files", "DM1400001.RTP"))
+        Using service = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Cabinet.Out, "ServiceStandIn.exe") & """ " & Port & " """ & Path.GetDirectoryName(updates) & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Assert.StartsWith("Listening", service.StandardOutput.ReadLine())
+            Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(cab.Prog, "PTCHMGR2.EXE") & """ ""MIRONIX.EXE UPDATE""") With {.UseShellExecute = False}
+            psi.EnvironmentVariables("HOME") = Program.Home(cab)
+            psi.EnvironmentVariables("LD_LIBRARY_PATH") = Cabinet.Out
+            Using p = Process.Start(psi)
+                Try
+                    ' The check's answer: one patch newer than none held.
+                    Assert.Equal("Updates check: <DM1400001.RTP 218", service.StandardOutput.ReadLine())
+                    Dim w = ""
+                    For i = 1 To 40
+                        w = Program.XDoTool("search --onlyvisible --pid " & p.Id & " --name ""^Archive Cabinet$""").Trim().Split(ControlChars.Lf).First()
+                        If w <> "" Then Exit For
+                        Threading.Thread.Sleep(500)
+                    Next
+                    Dim status = Path.Combine(cab.Prog, "DocumentStatus.txt")
+                    Dim archived = Path.Combine(cab.Prog, "SERVPACK", "Archive", "DM1400001.RTP")
+                    For i = 1 To 10 ' Get Updates (the click is tried again on a busy machine)
+                        Program.XDoTool("windowraise " & w)
+                        Program.XDoTool("mousemove --window " & w & " 394 188 click 1")
+                        Cabinet.Pump(Function() File.Exists(archived), 3)
+                        If File.Exists(archived) Then Exit For
+                    Next
+                    Assert.True(File.Exists(archived), "the patch was not applied")
+                    Assert.EndsWith("Filed" & vbCrLf & "E-filed" & vbCrLf, File.ReadAllText(status))
+                    Assert.StartsWith("DDM 2014.2.txt" & vbCrLf & "Release Date: 02/20/2015", File.ReadAllText(Path.Combine(cab.Prog, "SERVPACK", "NOTES", "DM1400001.txt")))
+                    Assert.Contains(vbTab & "123456" & vbTab & "DM1400001.RTP", File.ReadAllText(Path.Combine(updates, "log.txt")))
+                Finally
+                    If Not p.HasExited Then p.Kill()
+                    service.Kill()
+                End Try
+            End Using
+        End Using
+    End Sub
+End Class
