@@ -21,4 +21,26 @@ Public Module Dialogs
         End Try
         Return seen
     End Function
+
+    ''' <summary>Answers an InputBox with the text given.</summary>
+    Public Function Typing(text As String) As Action(Of Form)
+        Return Sub(d)
+                   Dim box = All(d).OfType(Of TextBox)().FirstOrDefault()
+                   If box Is Nothing Then d.Close() : Return
+                   box.Text = text
+                   All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "OK").PerformClick()
+               End Sub
+    End Function
+
+    Public Function All(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(All(x)))
+    End Function
+
+    Public Sub Pump(until As Func(Of Boolean), Optional seconds As Integer = 20)
+        Dim sw = Stopwatch.StartNew()
+        While Not until() AndAlso sw.Elapsed.TotalSeconds < seconds
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
 End Module

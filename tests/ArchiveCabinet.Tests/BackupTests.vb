@@ -12,7 +12,7 @@ Public Class BackupTests
 
     Public Sub New()
         File.AppendAllText(Path.Combine(cab.Prog, "DMSSetup.INI"), "BackupLocation=" & store & vbCrLf)
-        Cabinet.Pump(Function() False, 1) ' windows the in-process tests closed go first (and release the pointer)
+        Pump(Function() False, 1) ' windows the in-process tests closed go first (and release the pointer)
     End Sub
 
     Private Function Folder(ParamArray parts As String()) As String

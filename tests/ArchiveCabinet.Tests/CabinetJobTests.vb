@@ -21,7 +21,7 @@ Public Class CabinetJobTests
     End Function
 
     Private Shared Function Find(Of T As Control)(d As Control, text As String) As T
-        Return Cabinet.All(d).OfType(Of T)().First(Function(c) c.Text.Replace("&", "") = text)
+        Return All(d).OfType(Of T)().First(Function(c) c.Text.Replace("&", "") = text)
     End Function
 
     ' Job 25: a client's folder goes under its letter in the CLIENTS cabinet, with the subfolders
@@ -48,7 +48,7 @@ Public Class CabinetJobTests
                              Sub(d)
                                  Dim f = DirectCast(d, TreeFolderSetup)
                                  f.CustTree.SelectedNode = f.CustTree.Nodes(0)
-                                 Dialogs.WhileShowing(Sub() f.AddBTN.PerformClick(), Cabinet.Typing("Letters"))
+                                 Dialogs.WhileShowing(Sub() f.AddBTN.PerformClick(), Typing("Letters"))
                                  f.SaveBTN.PerformClick()
                              End Sub)
         Assert.Contains("DDMROOTCLIENTNAMEDDM\Letters" & vbCrLf, File.ReadAllText(Path.Combine(cab.Data, "DDMFLDRS.CFG")))
@@ -69,7 +69,7 @@ Public Class CabinetJobTests
     Public Sub SetupOptionsSaves()
         File.WriteAllText(Path.Combine(cab.Prog, "PtchMgr12.INI"), "[PatchManager]" & vbCrLf & "ACCT=1001" & vbCrLf & "EFIN=123456" & vbCrLf)
         ddm.Dispose()
-        Cabinet.Pump(Function() False, 1) ' this process's own window goes first
+        Pump(Function() False, 1) ' this process's own window goes first
         Using p As New Program(cab)
             Dim options = ""
             Dim w = p.Window
@@ -86,7 +86,7 @@ Public Class CabinetJobTests
             Assert.NotEqual("", options)
             Threading.Thread.Sleep(1000)
             Program.XDoTool("key Return") ' Save is the dialog's AcceptButton
-            Cabinet.Pump(Function() File.ReadAllText(Path.Combine(cab.Prog, "common.txt")).StartsWith("Add Common"), 10)
+            Pump(Function() File.ReadAllText(Path.Combine(cab.Prog, "common.txt")).StartsWith("Add Common"), 10)
             p.ExitByMenu()
         End Using
         Assert.Contains("ACCT=1001", File.ReadAllText(Path.Combine(cab.Prog, "PtchMgr12.INI")))

@@ -52,7 +52,7 @@ Public Class DocumentJobTests
     End Function
 
     Private Function Opened() As String()
-        Cabinet.Pump(Function() File.Exists(openLog), 5)
+        Pump(Function() File.Exists(openLog), 5)
         Threading.Thread.Sleep(300)
         Return If(File.Exists(openLog), File.ReadAllLines(openLog), {})
     End Function
@@ -61,9 +61,9 @@ Public Class DocumentJobTests
     Private Shared Function Choosing(fileName As String) As Action(Of Form)
         Return Sub(d)
                    If TypeOf d Is DDM Then Return
-                   Dim box = Cabinet.All(d).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                   Dim box = All(d).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
                    box.Text = fileName
-                   Cabinet.All(d).OfType(Of Button)().First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+                   All(d).OfType(Of Button)().First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
                End Sub
     End Function
 
@@ -80,16 +80,16 @@ Public Class DocumentJobTests
     <Fact>
     Public Sub NewTextWordAndExcelFiles()
         cab.Node(ddm, Policies)
-        Dialogs.WhileShowing(Sub() ddm.NewTextFileToolStripMenuItem.PerformClick(), Cabinet.Typing("Notes"))
-        Dialogs.WhileShowing(Sub() ddm.NewWordFileToolStripMenuItem.PerformClick(), Cabinet.Typing("Memo"))
-        Dialogs.WhileShowing(Sub() ddm.NewExcelFileToolStripMenuItem.PerformClick(), Cabinet.Typing("Budget"))
+        Dialogs.WhileShowing(Sub() ddm.NewTextFileToolStripMenuItem.PerformClick(), Typing("Notes"))
+        Dialogs.WhileShowing(Sub() ddm.NewWordFileToolStripMenuItem.PerformClick(), Typing("Memo"))
+        Dialogs.WhileShowing(Sub() ddm.NewExcelFileToolStripMenuItem.PerformClick(), Typing("Budget"))
         For Each f In {"Notes.TXT", "Memo.DOC", "Budget.XLSX"}
             Assert.True(File.Exists(Path.Combine(Folder(Policies), f)), f)
         Next
         Assert.Equal({Path.Combine(Folder(Policies), "Notes.TXT")}, Opened())
         Assert.Equal({"Budget", "Memo", "Notes", "Office policy"}, Names())
         ' A name already there is refused and selected.
-        Dim shown = Dialogs.WhileShowing(Sub() ddm.NewTextFileToolStripMenuItem.PerformClick(), Cabinet.Typing("Notes"))
+        Dim shown = Dialogs.WhileShowing(Sub() ddm.NewTextFileToolStripMenuItem.PerformClick(), Typing("Notes"))
         Assert.Contains("Belritec Document Manager", shown)
     End Sub
 
@@ -159,7 +159,7 @@ Public Class DocumentJobTests
     Public Sub RenameAndDeleteADocument()
         cab.Node(ddm, Adams)
         Pick("W-2 Acme Corp")
-        Dialogs.WhileShowing(Sub() ddm.RenameDocumentToolStripMenuItem.PerformClick(), Cabinet.Typing("W-2 Acme 2014"))
+        Dialogs.WhileShowing(Sub() ddm.RenameDocumentToolStripMenuItem.PerformClick(), Typing("W-2 Acme 2014"))
         Assert.Equal({"1099-B Brokerage", "Form 8879 signed", "W-2 Acme 2014"}, Names())
         Assert.Contains("Document Renamed from W-2 Acme Corp.pdf", Dat(Adams, "W-2 Acme 2014"))
 
@@ -264,7 +264,7 @@ Public Class DocumentJobTests
         Assert.True(TypePassword.hasPassword(Path.Combine(Folder(Adams), "1099-B Brokerage.pdf"), DDM.FileType.PDF))
 
         cab.Node(ddm, Policies)
-        Dialogs.WhileShowing(Sub() ddm.NewWordFileToolStripMenuItem.PerformClick(), Cabinet.Typing("Memo"))
+        Dialogs.WhileShowing(Sub() ddm.NewWordFileToolStripMenuItem.PerformClick(), Dialogs.Typing("Memo"))
         Pick("Memo")
         Dialogs.WhileShowing(Sub() ddm.LVWPasswordProtection.PerformClick(), typing)
         Assert.True(TypePassword.hasPassword(Path.Combine(Folder(Policies), "Memo.DOC"), DDM.FileType.DOC))

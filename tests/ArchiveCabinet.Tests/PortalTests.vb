@@ -70,7 +70,7 @@ Public Class PortalTests
     End Sub
 
     Private Shared Function Press(name As String) As Action(Of Form)
-        Return Sub(d) Cabinet.All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = name).PerformClick()
+        Return Sub(d) All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = name).PerformClick()
     End Function
 
     Private Shared Sub Pick(tree As TreeView, fullPath As String)
@@ -279,7 +279,7 @@ Public Class PortalTests
     <Fact>
     Public Sub GoToTheWebPortal()
         ddm.GoToWebPortalToolStripMenuItem.PerformClick()
-        Cabinet.Pump(Function() File.Exists(opened), 5)
+        Pump(Function() File.Exists(opened), 5)
         Assert.Contains("harbortax.fileportal.example/portal/login.aspx", File.ReadAllText(opened))
         File.WriteAllText(Path.Combine(cab.Prog, "PtchMgr12.INI"), "[PatchManager]" & vbCrLf & "ACCT=1002" & vbCrLf)
         Assert.Contains("Account Error", Run(Sub() ddm.GoToWebPortalToolStripMenuItem.PerformClick(), Sub(d) d.Close()))

@@ -103,7 +103,7 @@ Public Class SmtpTests
                                                  f.SendBTN.PerformClick()
                                              End Sub)
             Assert.Equal(1, shown.Count)
-            Cabinet.Pump(Function() server.Log.ToString().Contains(vbLf & "." & vbLf) OrElse server.Log.ToString().EndsWith("." & Environment.NewLine), 10)
+            Pump(Function() server.Log.ToString().Contains(vbLf & "." & vbLf) OrElse server.Log.ToString().EndsWith("." & Environment.NewLine), 10)
             Dim log = server.Log.ToString()
             Assert.Contains("RCPT TO:<client@example.com>", log)
             Assert.Contains(Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("Mail#1")), log)

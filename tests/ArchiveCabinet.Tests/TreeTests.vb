@@ -32,17 +32,17 @@ Public Class TreeTests
     ' folder on disk and are selected; a name already there is refused.
     <Fact>
     Public Sub NewCabinetDrawerAndFolder()
-        Dialogs.WhileShowing(Sub() ddm.TSB_New_Cabinet.PerformClick(), Cabinet.Typing("ARCHIVE"))
+        Dialogs.WhileShowing(Sub() ddm.TSB_New_Cabinet.PerformClick(), Typing("ARCHIVE"))
         Assert.True(Directory.Exists(Path.Combine(cab.Data, "ARCHIVE")))
         Assert.Equal("ARCHIVE", ddm.DdmTree1.SelectedNode.FullPath)
-        Dialogs.WhileShowing(Sub() ddm.NewDrawerF3ToolStripMenuItem.PerformClick(), Cabinet.Typing("2013"))
+        Dialogs.WhileShowing(Sub() ddm.NewDrawerF3ToolStripMenuItem.PerformClick(), Typing("2013"))
         Assert.Equal("ARCHIVE\2013", ddm.DdmTree1.SelectedNode.FullPath)
-        Dialogs.WhileShowing(Sub() ddm.NewFolderForToolStripMenuItem.PerformClick(), Cabinet.Typing("Returns"))
+        Dialogs.WhileShowing(Sub() ddm.NewFolderForToolStripMenuItem.PerformClick(), Typing("Returns"))
         Assert.True(Directory.Exists(Path.Combine(cab.Data, "ARCHIVE", "2013", "Returns")))
         Assert.Equal("ARCHIVE\2013\Returns", ddm.DdmTree1.SelectedNode.FullPath)
 
         cab.Node(ddm, "OFFICE")
-        Dim shown = Dialogs.WhileShowing(Sub() ddm.TSB_New_Drawer.PerformClick(), Cabinet.Typing("forms"))
+        Dim shown = Dialogs.WhileShowing(Sub() ddm.TSB_New_Drawer.PerformClick(), Typing("forms"))
         Assert.Contains("Belritec Document Manager", shown)
         Assert.Equal("OFFICE\Forms", ddm.DdmTree1.SelectedNode.FullPath)
     End Sub
@@ -52,12 +52,12 @@ Public Class TreeTests
     <Fact>
     Public Sub RenameAndDeleteAFolder()
         cab.Node(ddm, "OFFICE\Forms\Templates")
-        Dialogs.WhileShowing(Sub() ddm.RenameToolStripMenuItem1.PerformClick(), Cabinet.Typing("Blank Forms"))
+        Dialogs.WhileShowing(Sub() ddm.RenameToolStripMenuItem1.PerformClick(), Typing("Blank Forms"))
         Assert.True(Directory.Exists(Path.Combine(cab.Data, "OFFICE", "Forms", "Blank Forms")))
         Assert.False(Directory.Exists(Path.Combine(cab.Data, "OFFICE", "Forms", "Templates")))
         Assert.Equal("OFFICE\Forms\Blank Forms", ddm.DdmTree1.SelectedNode.FullPath)
 
-        Dim shown = Dialogs.WhileShowing(Sub() ddm.RenameToolStripMenuItem1.PerformClick(), Cabinet.Typing("Engagement Letters"))
+        Dim shown = Dialogs.WhileShowing(Sub() ddm.RenameToolStripMenuItem1.PerformClick(), Typing("Engagement Letters"))
         Assert.Contains("Rename Error", shown)
 
         shown = Dialogs.WhileShowing(Sub() ddm.DeleteToolStripMenuItem1.PerformClick(), Sub(d) d.Close())
@@ -78,10 +78,10 @@ Public Class TreeTests
         Dim both = {"CLIENTS\A\Adams, Ann (1234)\Tax", "CLIENTS\B\Baker, Bob (4444)\Tax"}
         ddm.TextBox1.Text = "tax"
         ddm.Button1.PerformClick()
-        Cabinet.Pump(Function() ddm.DdmTree1.SelectedNode.Text = "Tax")
+        Pump(Function() ddm.DdmTree1.SelectedNode.Text = "Tax")
         Dim first = ddm.DdmTree1.SelectedNode.FullPath
         Assert.Contains(first, both)
-        Cabinet.Pump(Function() Not ddm.DdmTree1.BackgroundWorker1.IsBusy)
+        Pump(Function() Not ddm.DdmTree1.BackgroundWorker1.IsBusy)
         ddm.Button1.PerformClick()
         Assert.Equal(both.Single(Function(p) p <> first), ddm.DdmTree1.SelectedNode.FullPath)
         Dim shown = Dialogs.WhileShowing(Sub() ddm.Button1.PerformClick(), Sub(d) d.Close())

@@ -35,7 +35,7 @@ Public Class UpdateTests
                     Return True
                 End If
             Next
-            Cabinet.Pump(Function() False, 1)
+            Pump(Function() False, 1)
         Next
         Return False
     End Function
@@ -94,7 +94,7 @@ Public Class UpdateTests
                     For i = 1 To 10 ' Get Updates (the click is tried again on a busy machine)
                         Program.XDoTool("windowraise " & w)
                         Program.XDoTool("mousemove --window " & w & " 394 188 click 1")
-                        Cabinet.Pump(Function() File.Exists(archived), 3)
+                        Pump(Function() File.Exists(archived), 3)
                         If File.Exists(archived) Then Exit For
                     Next
                     Assert.True(File.Exists(archived), "the patch was not applied")

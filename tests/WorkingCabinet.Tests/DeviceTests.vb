@@ -13,7 +13,7 @@ Public Class DeviceTests
     End Function
 
     Private Shared Function Find(Of T As Control)(d As Control, text As String) As T
-        Return Tax.All(d).OfType(Of T)().First(Function(c) c.Text.Replace("&", "") = text)
+        Return All(d).OfType(Of T)().First(Function(c) c.Text.Replace("&", "") = text)
     End Function
 
     Private Shared Sub MakePdf(file As String, Optional bookmark As String = Nothing)

@@ -50,14 +50,14 @@ Public Class DocumentTests
         Dim tax As New Tax()
         Using f = tax.Open()
             f.DdmTree1.SelectedNode = f.DdmTree1.Nodes(2)
-            Dialogs.WhileShowing(Sub() f.NewTextFileToolStripMenuItem.PerformClick(), Tax.Typing("Notes"))
+            Dialogs.WhileShowing(Sub() f.NewTextFileToolStripMenuItem.PerformClick(), Typing("Notes"))
             Assert.True(File.Exists(Path.Combine(tax.Docs(Tax.Baker), "Notes.TXT")))
             ' Job 34: F5 lists it.
             Assert.DoesNotContain("Notes", Names(f))
             GetType(DDM).GetMethod("DDM_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(Keys.F5)})
             Assert.Contains("Notes", Names(f))
-            Dialogs.WhileShowing(Sub() f.NewWordFileToolStripMenuItem.PerformClick(), Tax.Typing("Memo"))
-            Dialogs.WhileShowing(Sub() f.NewExcelFileToolStripMenuItem.PerformClick(), Tax.Typing("Budget"))
+            Dialogs.WhileShowing(Sub() f.NewWordFileToolStripMenuItem.PerformClick(), Typing("Memo"))
+            Dialogs.WhileShowing(Sub() f.NewExcelFileToolStripMenuItem.PerformClick(), Typing("Budget"))
             Assert.Equal({"Budget", "Memo", "Notes"}, Directory.GetFiles(tax.Docs(Tax.Baker)).Select(Function(p) Path.GetFileNameWithoutExtension(p)).Where(Function(n) Not {"W2", "1099-B"}.Contains(n)).OrderBy(Function(n) n).ToArray())
         End Using
     End Sub
@@ -134,7 +134,7 @@ Public Class DocumentTests
         Using f = tax.Open()
             f.DdmTree1.SelectedNode = f.DdmTree1.Nodes(1)
             Pick(f, "W2")
-            Dialogs.WhileShowing(Sub() f.RenameDocumentToolStripMenuItem.PerformClick(), Tax.Typing("W2 Acme"))
+            Dialogs.WhileShowing(Sub() f.RenameDocumentToolStripMenuItem.PerformClick(), Typing("W2 Acme"))
             Assert.True(File.Exists(Path.Combine(docs, "W2 Acme.pdf")))
             Assert.Contains("Document Renamed from W2.pdf", File.ReadAllText(Path.Combine(docs, "W2 Acme.dat")))
             Pick(f, "1099-B")

@@ -9,7 +9,7 @@ Public Class FolderTests
         Using f = tax.Open()
             f.TextBox1.Text = "correspond"
             f.Button1.PerformClick()
-            Tax.Pump(Function() f.DdmTree1.SelectedNode.Text = "Correspondence")
+            Pump(Function() f.DdmTree1.SelectedNode.Text = "Correspondence")
             Assert.Equal("ADAMS, ANN (6789)\Correspondence", f.DdmTree1.SelectedNode.FullPath)
         End Using
     End Sub
@@ -22,10 +22,10 @@ Public Class FolderTests
         Dim docs = tax.Docs(Tax.Adams)
         Using f = tax.Open()
             f.DdmTree1.SelectedNode = f.DdmTree1.Nodes(1)
-            Dialogs.WhileShowing(Sub() f.TSB_New_Folder.PerformClick(), Tax.Typing("Letters"))
+            Dialogs.WhileShowing(Sub() f.TSB_New_Folder.PerformClick(), Typing("Letters"))
             Assert.True(Directory.Exists(Path.Combine(docs, "Letters")))
             Assert.Equal("Letters", f.DdmTree1.SelectedNode.Text)
-            Dialogs.WhileShowing(Sub() f.RenameToolStripMenuItem1.PerformClick(), Tax.Typing("Mail"))
+            Dialogs.WhileShowing(Sub() f.RenameToolStripMenuItem1.PerformClick(), Typing("Mail"))
             Assert.True(Directory.Exists(Path.Combine(docs, "Mail")))
             Assert.False(Directory.Exists(Path.Combine(docs, "Letters")))
             Assert.Equal(Path.Combine(docs, "Mail"), f.DdmTree1.SelectedNode.Tag)

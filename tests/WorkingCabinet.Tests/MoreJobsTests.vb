@@ -76,13 +76,13 @@ Public Class MoreJobsTests
         Using f = tax.Open()
             f.ARCHIVERBTN.PerformClick()
             Dim dlg = Application.OpenForms.OfType(Of FENMEDEX.FENMEDEX)().Single()
-            Dim named = Function(name As String) Tax.All(dlg).Single(Function(c) c.Name = name)
+            Dim named = Function(name As String) All(dlg).Single(Function(c) c.Name = name)
             Try
                 Dim clients = DirectCast(named("ClientTVW"), TreeView)
                 Assert.Equal({"ADAMS, ANN (6789)", "BAKER, BOB (4444)", "CHEN, CAROL (7777)"}, Tax.Texts(clients.Nodes))
                 clients.Nodes(0).Checked = True
                 DirectCast(named("OKBTN"), Button).PerformClick()
-                Tax.Pump(Function() named("CLOSEBTN").Text = "&Close", 30)
+                Pump(Function() named("CLOSEBTN").Text = "&Close", 30)
                 Assert.Equal("Archiving: 1 of: 1" & vbNewLine & "Process Complete", named("ProgressLBL").Text)
             Finally
                 dlg.Dispose()
@@ -95,7 +95,7 @@ Public Class MoreJobsTests
     ''' <summary>The arguments of the DorteMex.exe started with dbf (found among the processes, then ended).</summary>
     Private Shared Function DorteMexArgs(dbf As String) As String()
         Dim args As String() = Nothing
-        Tax.Pump(Function()
+        Pump(Function()
                      For Each procDir In Directory.GetDirectories("/proc").Where(Function(d) Path.GetFileName(d).All(AddressOf Char.IsDigit))
                          Try
                              Dim cmd = File.ReadAllText(Path.Combine(procDir, "cmdline")).TrimEnd(ChrW(0)).Split(ChrW(0))
@@ -212,7 +212,7 @@ Public Class MoreJobsTests
         File.WriteAllText(Path.Combine(prog, "PtchMgr12.INI"), "[PatchManager]" & vbCrLf & "ACCT=100200" & vbCrLf)
         File.WriteAllText(Path.Combine(prog, "DMSSetup.INI"), "[Belritec Document Manager]" & vbCrLf & "Data Path=" & Path.Combine(tax.Root, "BELRITEC14", "DDM") & "/" & vbCrLf)
         File.Copy(Path.Combine(Tax.Out, "DocumentStatus.txt"), Path.Combine(prog, "DocumentStatus.txt"))
-        Tax.Pump(Function() False, 1) ' windows the in-process tests closed go first (and release the pointer)
+        Pump(Function() False, 1) ' windows the in-process tests closed go first (and release the pointer)
         Using p = Start(tax, prog, "", tax.Data, tax.Dbf, "Pat Preparer")
             Try
                 Dim search = Function(name As String) XDo("search --onlyvisible --pid " & p.Id & " --name """ & name & """").Trim().Split(ControlChars.Lf).First()
@@ -238,7 +238,7 @@ Public Class MoreJobsTests
                 Assert.NotEqual("", options)
                 Threading.Thread.Sleep(1000)
                 XDo("key --window " & options & " Return") ' Save is the dialog's AcceptButton
-                Tax.Pump(Function() File.Exists(Path.Combine(prog, "common.txt")), 10)
+                Pump(Function() File.Exists(Path.Combine(prog, "common.txt")), 10)
             Finally
                 If Not p.HasExited Then p.Kill()
             End Try

@@ -231,11 +231,11 @@ Public Class PortalTests
         DDM.acctNum = "1002"
         Assert.Contains("Account Error", Run(Sub() ddm.GoToWebPortalToolStripMenuItem.PerformClick(),
             Sub(d)
-                Dim link = Tax.All(d).OfType(Of LinkLabel)().First()
+                Dim link = All(d).OfType(Of LinkLabel)().First()
                 d.GetType().GetMethod("SFPLink_LinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {link, New LinkLabelLinkClickedEventArgs(link.Links(0))})
                 d.Close()
             End Sub))
-        Assert.Contains(Tax.All(New BadAccountMessage("1002")).OfType(Of LinkLabel)().First().Text, tax.Opened())
+        Assert.Contains(All(New BadAccountMessage("1002")).OfType(Of LinkLabel)().First().Text, tax.Opened())
         DDM.acctNum = "100200"
         service.Kill()
         service.WaitForExit()

@@ -57,7 +57,7 @@ Public Class StartTests
         Using f = tax.Open()
             Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(Tax.Out, "drkdms.exe") & """ " & Tax.Baker & " """ & tax.Data & """ """ & tax.Dbf & """ ""Sam Second"" ""BAKER, BOB""") With {.UseShellExecute = False}
             Using p = Process.Start(psi)
-                Tax.Pump(Function() p.HasExited AndAlso DDM.preparerName = "Sam Second")
+                Pump(Function() p.HasExited AndAlso DDM.preparerName = "Sam Second")
                 Assert.True(p.HasExited)
             End Using
             Assert.Equal("Sam Second", DDM.preparerName)
