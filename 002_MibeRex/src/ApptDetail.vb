@@ -1358,10 +1358,10 @@ Public Class ApptDetail
                     'For each item in the openlist check to see if it equals the item selected in the list
                     If loItem.ItemCount = ItemCount Then
                         ApptDateDTP.Text = loItem.StartTime.ToShortDateString
-                        StartTimeDTP.Text = loItem.StartTime.ToShortTimeString
+                        StartTimeDTP.Value = loItem.StartTime
                         ' The end time uses the duration table directly, so ApptDuration must be 0
                         ' to 13 here.
-                        EndTimeDTP.Text = loItem.StartTime.AddMinutes(iApptDurationMinutes(mainWindow.settings.ApptDuration))
+                        EndTimeDTP.Value = loItem.StartTime.AddMinutes(iApptDurationMinutes(mainWindow.settings.ApptDuration))
                         PrepsLB.SelectedItems.Clear()
                         preparer = (loItem.Preparer)
                         ' Preparer names are lowercased before lookup, so list entries must be

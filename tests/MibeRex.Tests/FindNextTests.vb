@@ -1,0 +1,46 @@
+Imports MibeRex
+
+''' <summary>Find the next free slot from the appointment dialog (the preparer's .dsh schedule).</summary>
+Public Class FindNextTests
+    ' The quick list offers pat's openings from now on; picking the first puts its date and
+    ' start time in the appointment, with the default length (settings.ApptDuration) after it.
+    <Fact>
+    Public Sub PickingAnOpeningFromTheQuickListFillsTheAppointment()
+        Dim s As New Sched()
+        Dim f = s.Open({"pat", "START"})
+        Dim first As Date, count As Integer, got As Date(), done As Boolean
+        Try
+            Dim seen = Sched.Answering(Sub() f.NewApptBTN.PerformClick(),
+                            Sub(d)
+                                Dim q = TryCast(d, FrmFindAvailableAppt)
+                                If q IsNot Nothing Then
+                                    q.TabControl1.SelectedIndex = 1   ' the Quick List tab (its OK is not clicked while hidden)
+                                    Application.DoEvents()
+                                    count = q.lvQuickView.Items.Count
+                                    q.lvQuickView.Items(0).Selected = True
+                                    first = CDate(q.lvQuickView.Items(0).Text)
+                                    q.btnOkQuickList.PerformClick()
+                                    Return
+                                End If
+                                Dim a = TryCast(d, ApptDetail)
+                                If a Is Nothing Then   ' "No" to saving on close
+                                    Dim b = Sched.All(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = "No")
+                                    If b Is Nothing Then d.Close() Else b.PerformClick()
+                                    Return
+                                End If
+                                a.PrepsLB.SelectedItem = "pat"
+                                a.TBFindNextAppt.PerformClick()
+                                got = {a.ApptDateDTP.Value.Date, a.StartTimeDTP.Value, a.EndTimeDTP.Value}
+                                done = True
+                                a.Close()
+                            End Sub)
+            Assert.True(done, String.Join(" / ", seen))
+            Assert.True(count > 0 AndAlso first > Now)
+            Assert.Equal(first.Date, got(0))
+            Assert.Equal(first.TimeOfDay, got(1).TimeOfDay)
+            Assert.Equal(first.AddMinutes({5, 10, 15, 20, 25, 30, 35, 40, 45, 50, 55, 60, 75, 90}(f.settings.ApptDuration)).TimeOfDay, got(2).TimeOfDay)
+        Finally
+            Sched.Close(f)
+        End Try
+    End Sub
+End Class
