@@ -15,18 +15,20 @@ Public Class Cabinet
     Public ReadOnly Prog As String = Directory.CreateDirectory(Path.Combine(Root, "prog")).FullName
     Public ReadOnly Data As String = Path.Combine(Root, "data")
 
+    ' Files are copied by reading and writing them: Mono's File.Copy was seen spinning for ever when a
+    ' child process of an earlier test ended during the copy.
     Public Sub New(Optional password As String = "", Optional withPasswordFile As Boolean = True)
         For Each f In {"DocumentStatus.txt", "common.txt", "PtchMgr12.INI"}
-            File.Copy(Path.Combine(Sample, f), Path.Combine(Prog, f))
+            File.WriteAllBytes(Path.Combine(Prog, f), File.ReadAllBytes(Path.Combine(Sample, f)))
         Next
         For Each f In Directory.GetFiles(Path.Combine(Sample, "BelritecDDM"), "*", SearchOption.AllDirectories)
             Dim target = Data & f.Substring(Path.Combine(Sample, "BelritecDDM").Length)
             Directory.CreateDirectory(Path.GetDirectoryName(target))
-            File.Copy(f, target)
+            File.WriteAllBytes(target, File.ReadAllBytes(f))
         Next
         Dim notes = Directory.CreateDirectory(Path.Combine(Prog, "SERVPACK", "NOTES")).FullName
         For Each f In Directory.GetFiles(Path.Combine(Sample, "SERVPACK", "NOTES"))
-            File.Copy(f, Path.Combine(notes, Path.GetFileName(f)))
+            File.WriteAllBytes(Path.Combine(notes, Path.GetFileName(f)), File.ReadAllBytes(f))
         Next
         File.WriteAllText(Path.Combine(Prog, "DMSSetup.INI"), "[Belritec Document Manager]" & vbCrLf & "Data Path=" & Data & "/" & vbCrLf)
         If withPasswordFile Then File.WriteAllBytes(Path.Combine(Prog, "DDSPW.DAT"), Encode(password))

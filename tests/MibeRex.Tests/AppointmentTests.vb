@@ -4,7 +4,7 @@ Imports MibeRex
 ''' <summary>New appointments through the appointment dialog, saved by SaveAppointment's rules.</summary>
 Public Class AppointmentTests
     Private Shared Sub Press(d As Form, text As String)
-        Sched.All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
+        All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
     End Sub
 
     ''' <summary>Fills the dialog (first name, preparers, day and times) and saves; "Yes" to leave it, answer to other questions.</summary>

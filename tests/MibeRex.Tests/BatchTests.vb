@@ -24,7 +24,7 @@ Public Class BatchTests
             Assert.True(made.All(Function(i) i.batch AndAlso i.groupGUID = made(0).groupGUID))
 
             Sched.Answering(Sub() f.UndoBatchGeneratedAppointmentsToolStripMenuItem.PerformClick(),
-                            Sub(d) Sched.All(d).OfType(Of Button)().First(Function(x) {"Yes", "OK"}.Contains(x.Text.Replace("&", ""))).PerformClick())
+                            Sub(d) All(d).OfType(Of Button)().First(Function(x) {"Yes", "OK"}.Contains(x.Text.Replace("&", ""))).PerformClick())
             Dim reread = New FileHelpers.FileHelperEngine(Of Appointment)().ReadFile(s.Appts)
             Assert.Equal({False, False, True, True}, reread.Select(Function(a) a.deleted).ToArray())
         Finally

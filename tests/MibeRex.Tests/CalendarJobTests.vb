@@ -26,7 +26,7 @@ Public Class CalendarJobTests
                                       Sub(d)
                                           Dim a = TryCast(d, ApptDetail)
                                           If a Is Nothing Then
-                                              Sched.All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
+                                              All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
                                               Return
                                           End If
                                           Assert.Equal("ANN", a.FirstNameTXT.Text)
@@ -82,7 +82,7 @@ Public Class CalendarJobTests
                                       Sub(d)
                                           Dim a = TryCast(d, ApptDetail)
                                           If a Is Nothing Then
-                                              Sched.All(d).OfType(Of Button)().First(Function(b) {"Yes", "OK"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+                                              All(d).OfType(Of Button)().First(Function(b) {"Yes", "OK"}.Contains(b.Text.Replace("&", ""))).PerformClick()
                                           Else
                                               a.TBDeleteAppt.PerformClick()
                                           End If

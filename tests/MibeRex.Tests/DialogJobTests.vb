@@ -4,7 +4,7 @@ Imports MibeRex
 ''' <summary>The appointment dialog's look-ups through the tax program, and Setup.</summary>
 Public Class DialogJobTests
     Private Shared Sub Press(d As Form, text As String)
-        Sched.All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
+        All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
     End Sub
 
     <Fact>
@@ -94,7 +94,7 @@ Public Class DialogJobTests
                                           ElseIf TypeOf d Is FrmScheduleSetup Then
                                               CType(d, FrmScheduleSetup).OkBTN.PerformClick()
                                           Else
-                                              Dim yes = Sched.All(d).OfType(Of Button)().FirstOrDefault(Function(b) {"Yes", "OK"}.Contains(b.Text.Replace("&", "")))
+                                              Dim yes = All(d).OfType(Of Button)().FirstOrDefault(Function(b) {"Yes", "OK"}.Contains(b.Text.Replace("&", "")))
                                               If yes Is Nothing Then d.Close() Else yes.PerformClick()
                                           End If
                                       End Sub)
@@ -126,7 +126,7 @@ Public Class DialogJobTests
                                                                  t.cbStartTime.SelectedIndex = 1   ' from midnight
                                                                  t.OkBTN.PerformClick()
                                                              End Sub)
-            Sched.Pump(Function() File.Exists(copy), 10)
+            Pump(Function() File.Exists(copy), 10)
             Assert.True(File.Exists(copy), String.Join(" / ", seen))
             Dim html = File.ReadAllText(copy)
             Assert.Contains("ANN", html)

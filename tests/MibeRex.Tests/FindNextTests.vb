@@ -24,7 +24,7 @@ Public Class FindNextTests
                                 End If
                                 Dim a = TryCast(d, ApptDetail)
                                 If a Is Nothing Then   ' "No" to saving on close
-                                    Dim b = Sched.All(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = "No")
+                                    Dim b = All(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = "No")
                                     If b Is Nothing Then d.Close() Else b.PerformClick()
                                     Return
                                 End If

@@ -6,7 +6,7 @@ Imports MibeRex
 Public Class MoreJobsTests
     ' "No" where the box asks (auto-fill, leaving unsaved), else closed.
     Private Shared Sub No(d As Form)
-        Dim b = Sched.All(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = "No")
+        Dim b = All(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = "No")
         If b Is Nothing Then d.Close() Else b.PerformClick()
     End Sub
 

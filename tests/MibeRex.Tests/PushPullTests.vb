@@ -32,15 +32,15 @@ Public Class PushPullTests
     End Function
 
     Private Shared Sub Press(d As Form, text As String)
-        Sched.All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
+        All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
     End Sub
 
     ''' <summary>Answers the Google sign-in with that password, imports all a pull lists, closes the rest.</summary>
     Private Shared Function Answers(Optional password As String = "secret-1") As Action(Of Form)
         Return Sub(d)
                    If d.Text = "Sign in to Google Calendar" Then
-                       Sched.All(d).First(Function(c) c.Name = "accountTXT").Text = "pat@example.com"
-                       Sched.All(d).First(Function(c) c.Name = "passwordTXT").Text = password
+                       All(d).First(Function(c) c.Name = "accountTXT").Text = "pat@example.com"
+                       All(d).First(Function(c) c.Name = "passwordTXT").Text = password
                        Press(d, "Sign in")
                    ElseIf TypeOf d Is PullAppts Then
                        If DirectCast(d, PullAppts).ListView1.Items.Count = 0 Then Return   ' an error closes it itself

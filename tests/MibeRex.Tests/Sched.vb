@@ -111,18 +111,6 @@ Public Class Sched
         Return String.Join(" ", All(d).OfType(Of Label).Select(Function(l) l.Text))
     End Function
 
-    Public Shared Function All(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(All(x)))
-    End Function
-
-    Public Shared Sub Pump(until As Func(Of Boolean), Optional seconds As Integer = 20)
-        Dim sw = Stopwatch.StartNew()
-        While Not until() AndAlso sw.Elapsed.TotalSeconds < seconds
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
     ''' <summary>The names on the items the calendar shows.</summary>
     Public Shared Function Shown(f As Form1) As String()
         Return f.Calendar1.Items.Select(Function(i) i.firstName.Trim).OrderBy(Function(n) n).ToArray()

@@ -71,7 +71,7 @@ Public Class StartTests
             Application.DoEvents()
             s.Write(Sched.Record("pat", "ANN", "ADAMS", Sched.Monday.AddHours(9), 60),
                     Sched.Record("pat", "ERIN", "EVANS", Sched.Monday.AddHours(15), 30))
-            Sched.Pump(Function() f.items.Count = 2)
+            Pump(Function() f.items.Count = 2)
             Application.DoEvents()
             Assert.Equal({"ANN", "ERIN"}, Sched.Shown(f))
         Finally
