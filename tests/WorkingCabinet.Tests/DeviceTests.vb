@@ -171,7 +171,7 @@ Public Class DeviceTests
     Public Sub F10OpensTheFolder()
         Dim tax As New Tax()
         Using f = tax.Open()
-            f.DdmTree1.SelectedNode = f.DdmTree1.Nodes(2)
+            f.DdmTree1.SelectedNode = f.DdmTree1.Nodes.Cast(Of TreeNode)().First(Function(n) f.DdmTree1.getPathFromNode(n) = tax.Docs(Tax.Baker))
             GetType(DDM).GetMethod("DDM_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(Keys.F10)})
             Assert.Equal({tax.Docs(Tax.Baker)}, tax.Opened())
         End Using
