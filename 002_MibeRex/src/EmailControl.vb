@@ -78,8 +78,7 @@ Public Class EmailControl
                 Dim scopes As IList(Of String) = New List(Of String)()
                 scopes.Add(GmailService.Scope.GmailCompose)
                 Dim credential As UserCredential
-                ' TrimEnd keeps "C:\App\" from becoming "C:\App\\dataPak.json".
-                Using stream = New FileStream(Form1.exeDir.TrimEnd("\") & "\dataPak.json", FileMode.Open, FileAccess.Read)
+                Using stream = New FileStream(Path.Combine(Form1.exeDir, "dataPak.json"), FileMode.Open, FileAccess.Read)
                     ' The call blocks on Result until authorization completes.
                     credential = GoogleWebAuthorizationBroker.AuthorizeAsync(GoogleClientSecrets.Load(stream).Secrets,
                                                                              scopes,
@@ -125,24 +124,15 @@ As String
           .Replace("=", "")
     End Function
     ''' <summary>
-    ''' Writes the message as MIME through nonpublic members of System.Net.Mail. If those members
-    ''' differ, a lookup returns Nothing and the call throws.
+    ''' Writes the message as MIME: SmtpClient puts it as a file into a pickup folder instead of
+    ''' sending it to a server, and the file is read back.
     ''' </summary>
     Private Function ConvertMailMessageToMemoryStream(ByVal message As MailMessage) As MemoryStream
-        Dim FLAGS As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        Dim assembly As System.Reflection.Assembly = GetType(SmtpClient).Assembly
-        Dim _mailWriterType As Type = _
-        assembly.GetType("System.Net.Mail.MailWriter")
-        Dim stream As MemoryStream = New System.IO.MemoryStream()
-        Dim mailWriterContructor As ConstructorInfo = _
-        _mailWriterType.GetConstructor(BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, _
-                                                       New Type() {GetType(System.IO.Stream)}, Nothing)
-        Dim mailWriter As Object = mailWriterContructor.Invoke(New Object() {stream})
-        Dim sendmethod As MethodInfo = GetType(MailMessage).GetMethod("Send", BindingFlags.NonPublic Or BindingFlags.Instance)
-        sendmethod.Invoke(message, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Object() {mailWriter, True, True}, Nothing)
-        Dim closeMethod As MethodInfo = mailWriter.[GetType]().GetMethod("Close", BindingFlags.NonPublic Or BindingFlags.Instance)
-        closeMethod.Invoke(mailWriter, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Object() {}, Nothing)
-        ' The caller reads the stream with ToArray, which also works on a closed MemoryStream.
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim writer As New SmtpClient() With {.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory, .PickupDirectoryLocation = folder}
+        writer.Send(message)
+        Dim stream As MemoryStream = New MemoryStream(File.ReadAllBytes(Directory.GetFiles(folder)(0)))
+        Directory.Delete(folder, True)
         Return stream
     End Function
 

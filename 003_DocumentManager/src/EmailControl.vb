@@ -55,8 +55,7 @@ Public Class EmailControl
                 scope.Add(Google.Apis.Gmail.v1.GmailService.Scope.GmailCompose)
 
                 Dim credential As Google.Apis.Auth.OAuth2.UserCredential
-                ' TrimEnd keeps "C:\App\" from giving a doubled backslash before dataPak.json.
-                Using stream = New System.IO.FileStream(DDM.exeDir.TrimEnd("\"c) & "\dataPak.json", System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                Using stream = New System.IO.FileStream(System.IO.Path.Combine(DDM.exeDir, "dataPak.json"), System.IO.FileMode.Open, System.IO.FileAccess.Read)
                     ' Result blocks the dialog until authorization finishes, which may ask the
                     ' user to consent in a browser.
                     credential = Google.Apis.Auth.OAuth2.GoogleWebAuthorizationBroker.AuthorizeAsync(Google.Apis.Auth.OAuth2.GoogleClientSecrets.Load(stream).Secrets, scope, "me", System.Threading.CancellationToken.None, Nothing).Result
@@ -104,19 +103,13 @@ closing:
     End Sub
 
     Private Function ConvertMailMessageToMemoryStream(ByVal message As System.Net.Mail.MailMessage) As System.IO.MemoryStream
-        Dim bindings As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-        Dim wrapperAssembly As Reflection.Assembly = GetType(System.Net.Mail.SmtpClient).Assembly
-        Dim mainMemStream As New System.IO.MemoryStream ' the stream to write the message to
-        Dim mailWriterType As System.Type = wrapperAssembly.[GetType]("System.Net.Mail.MailWriter") ' internal type
-        Dim mailWriterContructor As Reflection.ConstructorInfo = mailWriterType.GetConstructor(bindings, Nothing, New System.Type() {GetType(System.IO.Stream)}, Nothing) ' instanciating a new MailWriter
-        Dim mailWriter As Object = mailWriterContructor.Invoke(New Object() {mainMemStream})
-        Dim sendMethod As Reflection.MethodInfo = GetType(System.Net.Mail.MailMessage).GetMethod("Send", bindings) 'internal method for mail sending
-        ' Calls the internal MailMessage.Send with an internal MailWriter so the full MIME message
-        ' is written into memory instead of to a server. This relies on internal members of
-        ' System.Net.Mail.
-        sendMethod.Invoke(message, bindings, Nothing, New Object() {mailWriter, True, True}, Nothing) ' manually invoking MailMessage.Send
-        Dim closeMethod As Reflection.MethodInfo = mailWriter.[GetType]().GetMethod("Close", bindings)
-        closeMethod.Invoke(mailWriter, bindings, Nothing, New Object() {}, Nothing) 'Closing the mailwriter
+        ' SmtpClient writes the full MIME message as a file into a pickup folder instead of to a
+        ' server; the file is read back into memory for the Gmail API.
+        Dim folder As String = System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName())).FullName
+        Dim writer As New System.Net.Mail.SmtpClient() With {.DeliveryMethod = System.Net.Mail.SmtpDeliveryMethod.SpecifiedPickupDirectory, .PickupDirectoryLocation = folder}
+        writer.Send(message)
+        Dim mainMemStream As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(System.IO.Directory.GetFiles(folder)(0)))
+        System.IO.Directory.Delete(folder, True)
         Return mainMemStream 'returning stream for gmail API
     End Function
 End Class

@@ -19,19 +19,31 @@ Public Class Cabinet
     ' child process of an earlier test ended during the copy.
     Public Sub New(Optional password As String = "", Optional withPasswordFile As Boolean = True)
         For Each f In {"DocumentStatus.txt", "common.txt", "PtchMgr12.INI"}
-            File.WriteAllBytes(Path.Combine(Prog, f), File.ReadAllBytes(Path.Combine(Sample, f)))
+            CopyFile(Path.Combine(Sample, f), Path.Combine(Prog, f))
         Next
         For Each f In Directory.GetFiles(Path.Combine(Sample, "BelritecDDM"), "*", SearchOption.AllDirectories)
             Dim target = Data & f.Substring(Path.Combine(Sample, "BelritecDDM").Length)
             Directory.CreateDirectory(Path.GetDirectoryName(target))
-            File.WriteAllBytes(target, File.ReadAllBytes(f))
+            CopyFile(f, target)
         Next
         Dim notes = Directory.CreateDirectory(Path.Combine(Prog, "SERVPACK", "NOTES")).FullName
         For Each f In Directory.GetFiles(Path.Combine(Sample, "SERVPACK", "NOTES"))
-            File.WriteAllBytes(Path.Combine(notes, Path.GetFileName(f)), File.ReadAllBytes(f))
+            CopyFile(f, Path.Combine(notes, Path.GetFileName(f)))
         Next
         File.WriteAllText(Path.Combine(Prog, "DMSSetup.INI"), "[Belritec Document Manager]" & vbCrLf & "Data Path=" & Data & "/" & vbCrLf)
         If withPasswordFile Then File.WriteAllBytes(Path.Combine(Prog, "DDSPW.DAT"), Encode(password))
+    End Sub
+
+    ''' <summary>A read was also seen ending early then (EndOfStreamException): it is tried again.</summary>
+    Private Shared Sub CopyFile(source As String, target As String)
+        For attempt = 1 To 5
+            Try
+                File.WriteAllBytes(target, File.ReadAllBytes(source))
+                Return
+            Catch ex As EndOfStreamException When attempt < 5
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
     End Sub
 
     ''' <summary>DDSPW.DAT's encoding, the one DDM_Load undoes: odd places less their index, even places plus it, then a 0.</summary>
