@@ -3,17 +3,13 @@ Imports MibeRex
 
 ''' <summary>New appointments through the appointment dialog, saved by SaveAppointment's rules.</summary>
 Public Class AppointmentTests
-    Private Shared Sub Press(d As Form, text As String)
-        All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
-    End Sub
-
     ''' <summary>Fills the dialog (first name, preparers, day and times) and saves; "Yes" to leave it, answer to other questions.</summary>
     Private Shared Function Filling(first As String, preps As String(), start As Date, minutes As Integer, Optional question As String = "Yes") As Action(Of Form)
         Return Sub(d)
                    Dim a = TryCast(d, ApptDetail)
                    If a Is Nothing Then
                        Dim msg = Sched.Message(d)
-                       Press(d, If(msg.StartsWith("Appointment has been saved"), "Yes", question))
+                       Sched.Press(d, If(msg.StartsWith("Appointment has been saved"), "Yes", question))
                        Return
                    End If
                    a.FirstNameTXT.Text = first
@@ -79,7 +75,7 @@ Public Class AppointmentTests
                                                                                 Filling("IVY", {"pat"}, Sched.Monday.AddHours(9.5), 30)(d)
                                                                                 d.Close()
                                                                             Else
-                                                                                Press(d, "No")   ' the overlap, then leaving unsaved
+                                                                                Sched.Press(d, "No")   ' the overlap, then leaving unsaved
                                                                             End If
                                                                         End Sub)
             Assert.Contains(seen, Function(t) t.Contains("ANN ADAMS"))

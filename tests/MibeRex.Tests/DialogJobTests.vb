@@ -3,10 +3,6 @@ Imports MibeRex
 
 ''' <summary>The appointment dialog's look-ups through the tax program, and Setup.</summary>
 Public Class DialogJobTests
-    Private Shared Sub Press(d As Form, text As String)
-        All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
-    End Sub
-
     <Fact>
     Public Sub ClientIdFillsFromTheReturnAndZipGivesCityAndState()
         Dim s As New Sched()
@@ -18,7 +14,7 @@ Public Class DialogJobTests
                                 Dim a = TryCast(d, ApptDetail)
                                 If a Is Nothing Then
                                     ' "auto fill from the tax return?" yes; leaving unsaved: no.
-                                    Press(d, If(Sched.Message(d).Contains("auto fill"), "Yes", "No"))
+                                    Sched.Press(d, If(Sched.Message(d).Contains("auto fill"), "Yes", "No"))
                                     Return
                                 End If
                                 a.IDTXT.Text = "222334444"

@@ -26,8 +26,7 @@ Public Class EmailTests
                                        a.EmailNowBTN.PerformClick()
                                        a.Close()
                                    Else
-                                       Dim no = All(d).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "No")
-                                       If no Is Nothing Then d.Close() Else no.PerformClick()
+                                       Sched.No(d)
                                    End If
                                End Sub)
     End Function

@@ -4,12 +4,6 @@ Imports MibeRex
 
 ''' <summary>Export to Excel, the tax program's screens and the appointment letter by mail.</summary>
 Public Class MoreJobsTests
-    ' "No" where the box asks (auto-fill, leaving unsaved), else closed.
-    Private Shared Sub No(d As Form)
-        Dim b = All(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = "No")
-        If b Is Nothing Then d.Close() Else b.PerformClick()
-    End Sub
-
     ' Export: the week's appointments go into the workbook Excel (its stand-in) shows, one row each.
     <Fact>
     Public Sub ExportPutsTheWeeksAppointmentsIntoTheShownWorkbook()
@@ -50,7 +44,7 @@ Public Class MoreJobsTests
             Sched.Answering(Sub() f.NewApptBTN.PerformClick(),
                             Sub(d)
                                 Dim a = TryCast(d, ApptDetail)
-                                If a Is Nothing Then No(d) : Return
+                                If a Is Nothing Then Sched.No(d) : Return
                                 a.IDTXT.Text = "12345"
                                 a.TBDataEntry.PerformClick()   ' not 9 digits: asked for a valid ID
                                 a.IDTXT.Text = "222334444"
@@ -77,7 +71,7 @@ Public Class MoreJobsTests
             Sched.Answering(Sub() f.NewApptBTN.PerformClick(),
                             Sub(d)
                                 Dim a = TryCast(d, ApptDetail)
-                                If a Is Nothing Then No(d) : Return
+                                If a Is Nothing Then Sched.No(d) : Return
                                 a.FirstNameTXT.Text = "EVE"
                                 a.LastNameTXT.Text = "EVANS"
                                 a.EmailTXT.Text = "eve@example.com"
@@ -113,7 +107,7 @@ Public Class MoreJobsTests
                                     Return
                                 End If
                                 Dim a = TryCast(d, ApptDetail)
-                                If a Is Nothing Then No(d) : Return
+                                If a Is Nothing Then Sched.No(d) : Return
                                 a.TBFindClient.PerformClick()
                                 got.AddRange({a.IDTXT.Text, a.FirstNameTXT.Text, a.LastNameTXT.Text})
                                 a.Close()

@@ -31,21 +31,17 @@ Public Class PushPullTests
         Return New FileHelperEngine(Of Appointment)().ReadFile(s.Appts)
     End Function
 
-    Private Shared Sub Press(d As Form, text As String)
-        All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
-    End Sub
-
     ''' <summary>Answers the Google sign-in with that password, imports all a pull lists, closes the rest.</summary>
     Private Shared Function Answers(Optional password As String = "secret-1") As Action(Of Form)
         Return Sub(d)
                    If d.Text = "Sign in to Google Calendar" Then
                        All(d).First(Function(c) c.Name = "accountTXT").Text = "pat@example.com"
                        All(d).First(Function(c) c.Name = "passwordTXT").Text = password
-                       Press(d, "Sign in")
+                       Sched.Press(d, "Sign in")
                    ElseIf TypeOf d Is PullAppts Then
                        If DirectCast(d, PullAppts).ListView1.Items.Count = 0 Then Return   ' an error closes it itself
-                       Press(d, "Select All")
-                       Press(d, "Import")
+                       Sched.Press(d, "Select All")
+                       Sched.Press(d, "Import")
                    ElseIf Not TypeOf d Is PushAppts Then
                        d.Close()
                    End If
@@ -109,7 +105,7 @@ Public Class PushPullTests
                             Sub(d)
                                 Dim a = TryCast(d, ApptDetail)
                                 If a Is Nothing Then
-                                    If Sched.Message(d).StartsWith("Appointment has been saved") Then Press(d, "Yes") Else Answers()(d)
+                                    If Sched.Message(d).StartsWith("Appointment has been saved") Then Sched.Press(d, "Yes") Else Answers()(d)
                                     Return
                                 End If
                                 a.FirstNameTXT.Text = "GINA"
@@ -235,7 +231,7 @@ Public Class PushPullTests
         s.Write(Sched.Record("pat", "ANN", "ADAMS", Today.AddHours(9), 60), imp)
         Dim f = s.Open({"pat", "START"})
         Try
-            Sched.Answering(Sub() f.RemoveImportedBTN.PerformClick(), Sub(d) Press(d, "Yes"))
+            Sched.Answering(Sub() f.RemoveImportedBTN.PerformClick(), Sub(d) Sched.Press(d, "Yes"))
             Assert.Equal({False, True}, Records(s).Select(Function(a) a.deleted))
         Finally
             Sched.Close(f)

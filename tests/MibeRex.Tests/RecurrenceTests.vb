@@ -5,10 +5,6 @@ Imports MibeRex
 
 ''' <summary>Recurrence through the appointment dialog: RecurrenceScreen, its list of dates (RecurrenceScreenVerify) and the rows saved.</summary>
 Public Class RecurrenceTests
-    Private Shared Sub Press(d As Form, text As String)
-        All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
-    End Sub
-
     Private Shared Function Rows(s As Sched) As Appointment()
         Return New FileHelperEngine(Of Appointment)().ReadFile(s.Appts)
     End Function
@@ -31,9 +27,9 @@ Public Class RecurrenceTests
                                            pick(CType(d, RecurrenceScreen))
                                        ElseIf TypeOf d Is RecurrenceScreenVerify Then
                                            listed.AddRange(CType(d, RecurrenceScreenVerify).lvQuickView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
-                                           Press(d, "Save")
+                                           Sched.Press(d, "Save")
                                        Else
-                                           Press(d, If(All(d).OfType(Of Button).Any(Function(b) b.Text = "OK"), "OK", answer))
+                                           Sched.Press(d, If(All(d).OfType(Of Button).Any(Function(b) b.Text = "OK"), "OK", answer))
                                        End If
                                    End Sub)
         messages?.AddRange(seen)
@@ -54,7 +50,7 @@ Public Class RecurrenceTests
                                                  r.DailyRDO.Checked = True
                                                  r.MondayCHK.Checked = True : r.WednesdayCHK.Checked = True : r.FridayCHK.Checked = True
                                                  r.EndDateDTP.Value = start.Date.AddDays(13)
-                                                 Press(r, "OK")
+                                                 Sched.Press(r, "OK")
                                              End Sub)
             Dim expect = {0, 1, 3, 6, 8, 10, 13}.Select(Function(n) start.AddDays(n)).ToArray()
             Assert.Equal(Dates(expect), listed.ToArray())
@@ -76,12 +72,12 @@ Public Class RecurrenceTests
                                                                    r.MonthlyRDO.Checked = True : r.WeekOfMonthRDO.Checked = True
                                                                    r.WeekOfMonthNumberCMB.SelectedIndex = 4   ' last
                                                                    r.EndDateDTP.Value = #12/31/2027#
-                                                                   Press(r, "OK")
+                                                                   Sched.Press(r, "OK")
                                                                End Sub)
             Assert.Equal(Dates(#8/31/2027#, #9/28/2027#, #10/26/2027#, #11/30/2027#, #12/28/2027#), byWeek.ToArray())
             Dim byDay = Recurring(f, #8/31/2027 5:00:00 PM#, Sub(r)
                                                                   r.MonthlyRDO.Checked = True : r.EndDateDTP.Value = #12/31/2027#
-                                                                  Press(r, "OK")
+                                                                  Sched.Press(r, "OK")
                                                               End Sub)
             Assert.Equal(Dates(#8/31/2027#, #9/30/2027#, #10/31/2027#, #11/30/2027#, #12/31/2027#), byDay.ToArray())
             Dim made = Rows(s).Skip(4).ToArray()
@@ -102,13 +98,13 @@ Public Class RecurrenceTests
             Dim endAfterReset As Date
             Dim seen As New List(Of String)
             Recurring(f, start, Sub(r)
-                                    Press(r, "OK")   ' daily, no weekday ticked
+                                    Sched.Press(r, "OK")   ' daily, no weekday ticked
                                     r.EndDateDTP.Value = start.Date.AddDays(-1)
                                     endAfterReset = r.EndDateDTP.Value
                                     r.MonthlyRDO.Checked = True
                                     r.EndDateDTP.Value = start.Date.AddDays(20)
-                                    Press(r, "OK")
-                                    Press(r, "Cancel")
+                                    Sched.Press(r, "OK")
+                                    Sched.Press(r, "Cancel")
                                 End Sub, "No", seen)
             Assert.Equal(start.Date, endAfterReset.Date)
             Assert.Contains(seen, Function(t) t.Contains("at least one day of the week"))
@@ -142,9 +138,9 @@ Public Class RecurrenceTests
                                 ElseIf TypeOf d Is RecurrenceScreen Then
                                     Dim r = CType(d, RecurrenceScreen)
                                     loaded = r.WeeklyRDO.Checked AndAlso r.btnRemoveRecur.Visible AndAlso r.EndDateDTP.Value.Date = t.AddDays(14).Date
-                                    Press(d, "Remove Recurrence")
+                                    Sched.Press(d, "Remove Recurrence")
                                 Else
-                                    Press(d, "Yes")   ' delete the later ones; saved, leave
+                                    Sched.Press(d, "Yes")   ' delete the later ones; saved, leave
                                 End If
                             End Sub)
             Assert.True(loaded)

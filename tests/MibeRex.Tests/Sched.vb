@@ -116,6 +116,17 @@ Public Class Sched
         Return f.Calendar1.Items.Select(Function(i) i.firstName.Trim).OrderBy(Function(n) n).ToArray()
     End Function
 
+    ''' <summary>Presses the window's button with this text.</summary>
+    Public Shared Sub Press(d As Form, text As String)
+        All(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
+    End Sub
+
+    ''' <summary>Answers No where the window has that button, else closes it.</summary>
+    Public Shared Sub No(d As Form)
+        Dim b = All(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = "No")
+        If b Is Nothing Then d.Close() Else b.PerformClick()
+    End Sub
+
     Public Shared Sub Check(f As Form1, prep As String, Optional value As Boolean = True)
         f.PrepsLB.SetItemChecked(f.PrepsLB.Items.IndexOf(prep), value)
     End Sub
