@@ -84,7 +84,8 @@ Public Class TreeTests
         Pump(Function() Not ddm.DdmTree1.BackgroundWorker1.IsBusy)
         ddm.Button1.PerformClick()
         Assert.Equal(both.Single(Function(p) p <> first), ddm.DdmTree1.SelectedNode.FullPath)
-        Dim shown = Dialogs.WhileShowing(Sub() ddm.Button1.PerformClick(), Sub(d) d.Close())
+        Pump(Function() Not ddm.DdmTree1.BackgroundWorker1.IsBusy)
+        Dim shown = Dialogs.WhileShowing(Sub() ddm.Button1.PerformClick(), Sub(d) d.BeginInvoke(New Action(AddressOf d.Close)))   ' once the box is up (a box closed while it was still coming up stayed open)
         Assert.Equal({"Search"}, shown)
         Assert.Equal("", ddm.TextBox1.Text)
     End Sub
