@@ -256,7 +256,7 @@ Partial Public Class DortemexStatus
             pw = ACTresp.GWAuthData.Password
         Else
             MsgBox("An error occured.  " & ACTresp.Status.Message & "  If you have setup your account with DorteMex at support.taxvendor.example, please go to Setup>ERO in the Ledgerline Tax Software and verify your account number and password.", MsgBoxStyle.Exclamation, "Login Error")
-            Me.Close()
+            Me.Invoke(New MethodInvoker(AddressOf Me.Close))
         End If
 
 
@@ -481,6 +481,7 @@ Partial Public Class DortemexStatus
             End If
 
         Next
+        If Not IsNothing(WhichClientCMB.SelectedItem) Then LoadSavedJob(WhichClientCMB.SelectedItem)
     End Sub
 
     ''' <summary>

@@ -170,6 +170,8 @@ Public Class GWDownload
                                 If Not gotSSN Then
                                     tsSSN = ""
                                 End If
+                            Else
+                                tsSSN = encryptSSN(tsSSN)
                             End If
                             If tsSSN <> "" Then
                                 Try

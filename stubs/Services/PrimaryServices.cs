@@ -50,15 +50,21 @@ namespace ServiceStandIn
             }
         }
 
-        // The service login comes with the call as HTTP Basic credentials.
+        // The service login comes with the call as HTTP Basic credentials: a service login and password
+        // of GWAuthorize's accounts (<data folder>/GWAuthorize/accounts.txt); others get 401.
         static string Home(HttpListenerRequest http)
         {
             var auth = http.Headers["Authorization"] ?? "";
             if (!auth.StartsWith("Basic ", StringComparison.OrdinalIgnoreCase))
                 throw new LoginRequired();
-            var login = Encoding.UTF8.GetString(Convert.FromBase64String(auth.Substring(6).Trim())).Split(':')[0];
+            var credentials = Encoding.UTF8.GetString(Convert.FromBase64String(auth.Substring(6).Trim())).Split(new[] { ':' }, 2);
+            var login = credentials[0];
             if (login == "" || login.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0 || login.StartsWith("."))
                 throw new SoapFault("The service login is not valid.");
+            var accounts = Path.Combine(Program.DataDir, "GWAuthorize", "accounts.txt");
+            if (!File.Exists(accounts) || !File.ReadAllLines(accounts).Select(l => l.Split('|'))
+                    .Any(f => f.Length >= 4 && f[2] == login && f[3] == (credentials.Length > 1 ? credentials[1] : "")))
+                throw new LoginRequired();
             return Directory.CreateDirectory(Path.Combine(Program.DataDir, "PrimaryServices", login)).FullName;
         }
 

@@ -67,6 +67,8 @@ namespace ServiceStandIn
         static void Answer(HttpListenerContext context, Dictionary<string, ISoapService> services)
         {
             var req = context.Request;
+            // Every answer closes its connection: Mono's client would reuse one that HttpListener has dropped.
+            context.Response.KeepAlive = false;
             if (UpdateServer.Answer(context)) return; // the patch manager's update server: plain HTTP, not SOAP
             var name = req.Url.AbsolutePath.Trim('/').Split('/').LastOrDefault() ?? "";
             if (!services.TryGetValue(name, out var service))

@@ -93,6 +93,36 @@ Public Class ShellTests
         End Try
     End Sub
 
+    ' An account login that GWAuthorize refuses shows its message and ends DorteMex.exe (here a
+    ' copy whose .config names this project's stand-in).
+    <Fact>
+    Public Sub ARefusedLoginEndsTheProgram()
+        Dim config = Path.Combine(host.Root, "cf", "Config.14")
+        Dim text = File.ReadAllText(config).ToCharArray()
+        Call "wrong!".CopyTo(0, text, 4239, 6)
+        File.WriteAllText(config, New String(text))
+        Dim out = Path.GetDirectoryName(GetType(DortemexStatus).Assembly.Location)
+        Dim exe = Path.Combine(Directory.CreateDirectory(Path.Combine(host.Root, "prog")).FullName, "DorteMex.exe")
+        File.Copy(Path.Combine(out, "DorteMex.exe"), exe)
+        File.WriteAllText(exe & ".config", File.ReadAllText(Path.Combine(out, "DorteMex.exe.config")).Replace("127.0.0.1:8731", "127.0.0.1:" & Host.Port))
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False, .WorkingDirectory = Path.Combine(host.Root, "BELRITEC14")}
+        psi.EnvironmentVariables("MONO_PATH") = out
+        psi.EnvironmentVariables("LD_LIBRARY_PATH") = out
+        Using p = Process.Start(psi)
+            Try
+                Dim box = ""
+                Host.WaitFor(Function()
+                                 box = XDo("search --onlyvisible --pid " & p.Id & " --name ""^Login Error$""")
+                                 Return box <> ""
+                             End Function, 60)
+                XDo("key --window " & box.Split(ControlChars.Lf)(0) & " Return")
+                Assert.True(p.WaitForExit(20000), "DorteMex.exe did not end")
+            Finally
+                If Not p.HasExited Then p.Kill()
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>The process this test process started with the given program on its command line.</summary>
     Private Shared Function Child(program As String) As Process
         Dim self = Process.GetCurrentProcess().Id.ToString

@@ -89,7 +89,17 @@ Public Class StatusTabTests
         Dim folder = Path.Combine(host.ClientFolder(123456789), "DorteMex")
         Assert.Equal({"""Document"",""Bytes"",""Client ID""", """w2.pdf"",""" & New FileInfo(Path.Combine(folder, "w2.pdf")).Length & """,""00ECB570"""},
                      File.ReadAllLines(Path.Combine(folder, "TradeSheet.csv")))
-        Assert.Single(Directory.GetFiles(Path.Combine(host.Root, "BELRITEC14", "IMPORT"), "*-2014.xls"))
+        Assert.Equal({"00ECB570-2014.xls"}, Directory.GetFiles(Path.Combine(host.Root, "BELRITEC14", "IMPORT"), "*-2014.xls").Select(Function(p) Path.GetFileName(p)))
+    End Sub
+
+    ' The service takes only the account's own service login and password.
+    <Fact>
+    Public Sub TheServiceRefusesAWrongServicePassword()
+        Dim client As New Global.DorteMex.DorteMex.PrimaryServicesClient()
+        client.ClientCredentials.UserName.UserName = host.Login
+        client.ClientCredentials.UserName.Password = "svc" & host.Acct & "x"
+        Dim refused = Assert.ThrowsAny(Of Exception)(Sub() Threading.Tasks.Task.Run(Function() client.getTokenInfo()).Wait())
+        Assert.Contains("401", refused.ToString())
     End Sub
 
     <Fact>

@@ -25,6 +25,11 @@ Public Class SubmitTabTests
         AddFile(f, host.Pdf(Adams, "w2.pdf"))
         f.ReadyBTN.PerformClick()
         f.SavedJobsLVW.Items(0).Checked = True
+        Return Submit(f)
+    End Function
+
+    ''' <summary>Submits the checked jobs, answering the upload window and the questions.</summary>
+    Friend Shared Function Submit(f As DortemexStatus) As List(Of String)
         Return Dialogs.WhileShowing(Sub() f.SubmitBTN.PerformClick(),
                                     Sub(d)
                                         If TypeOf d Is GWUpload Then Host.ClickWhen(CType(d, GWUpload).CloseBTN, "&Close") Else Host.Press(d, If(d.Text = "Already Submitted", "Yes", "OK"))
@@ -110,6 +115,25 @@ Public Class SubmitTabTests
         Dim stored = XElement.Load(Path.Combine(Host.Data, "PrimaryServices", host.Login, "jobs", "1001", "job.xml"))
         Assert.Equal("00ECB570", stored.Element("clientId").Value)
         Assert.True(File.Exists(Path.Combine(Host.Data, "PrimaryServices", host.Login, "jobs", "1001", "gwtosend.zip")))
+    End Sub
+
+    ' Submitting one client's job keeps the job of the client on the screen: an option ticked
+    ' then saves that job with its files.
+    <Fact>
+    Public Sub AfterSubmitTheShownClientsJobKeepsItsFiles()
+        host.BuyTokens(1)
+        Dim f = host.Start()
+        f.WhichClientCMB.SelectedIndex = 0
+        AddFile(f, host.Pdf(Adams, "w2.pdf"))
+        f.ReadyBTN.PerformClick()
+        f.WhichClientCMB.SelectedIndex = 1
+        Dim k1 = host.Pdf(222334444, "k1.pdf")
+        AddFile(f, k1)
+        f.SavedJobsLVW.Items.Find(GWDownload.encryptSSN(Adams.ToString), False)(0).Checked = True
+        Assert.Contains("Upload", Submit(f))
+        f.PopulateCHK.Checked = True
+        Dim baker = JobFiles().Single(Function(n) Not n.StartsWith("SENT"))
+        Assert.Equal({k1}, File.ReadAllLines(Path.Combine(host.Dbf, "DorteMex", baker)))
     End Sub
 
     ' The service refuses a job that costs more tokens than the account has; a second job for the

@@ -3,7 +3,15 @@ Imports System.IO
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class ArchiveTests
+    Implements IDisposable
     Private ReadOnly root As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    Private Shared ReadOnly Map As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "EDMMGR.MAP")
+    Private ReadOnly mapFound As String = If(File.Exists(Map), File.ReadAllText(Map), Nothing)
+
+    ' The program's map is put back as it was found.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If mapFound Is Nothing Then File.Delete(Map) Else File.WriteAllText(Map, mapFound)
+    End Sub
 
     ' A client's root node as the Working Cabinet's DDMTree builds it: the text shows the name,
     ' Name holds the encrypted ID and Tag the client's documents folder; subfolders are children.
@@ -24,7 +32,7 @@ Public Class ArchiveTests
     ' The EDMMGR stand-in reads the client-to-archive map beside the program.
     Private Function MapArchive(ParamArray ids() As Integer) As String
         Dim archive = Path.Combine(root, "archive")
-        File.WriteAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "EDMMGR.MAP"),
+        File.WriteAllLines(Map,
                            ids.Select(Function(i) i.ToString("000000000") & "=" & Path.Combine(archive, i.ToString())))
         Return archive
     End Function

@@ -72,22 +72,28 @@ Public Class MoreJobsTests
     Public Sub ArchiveClients()
         Dim tax As New Tax()
         Dim archive = Path.Combine(tax.Root, "archive")
-        File.WriteAllText(Path.Combine(Tax.Out, "EDMMGR.MAP"), Tax.Adams & "=" & archive & vbLf)
-        Using f = tax.Open()
-            f.ARCHIVERBTN.PerformClick()
-            Dim dlg = Application.OpenForms.OfType(Of FENMEDEX.FENMEDEX)().Single()
-            Dim named = Function(name As String) All(dlg).Single(Function(c) c.Name = name)
-            Try
-                Dim clients = DirectCast(named("ClientTVW"), TreeView)
-                Assert.Equal({"ADAMS, ANN (6789)", "BAKER, BOB (4444)", "CHEN, CAROL (7777)"}, Tax.Texts(clients.Nodes))
-                clients.Nodes(0).Checked = True
-                DirectCast(named("OKBTN"), Button).PerformClick()
-                Pump(Function() named("CLOSEBTN").Text = "&Close", 30)
-                Assert.Equal("Archiving: 1 of: 1" & vbNewLine & "Process Complete", named("ProgressLBL").Text)
-            Finally
-                dlg.Dispose()
-            End Try
-        End Using
+        Dim map = Path.Combine(Tax.Out, "EDMMGR.MAP")
+        Dim found = If(File.Exists(map), File.ReadAllText(map), Nothing)
+        File.WriteAllText(map, Tax.Adams & "=" & archive & vbLf)
+        Try
+            Using f = tax.Open()
+                f.ARCHIVERBTN.PerformClick()
+                Dim dlg = Application.OpenForms.OfType(Of FENMEDEX.FENMEDEX)().Single()
+                Dim named = Function(name As String) All(dlg).Single(Function(c) c.Name = name)
+                Try
+                    Dim clients = DirectCast(named("ClientTVW"), TreeView)
+                    Assert.Equal({"ADAMS, ANN (6789)", "BAKER, BOB (4444)", "CHEN, CAROL (7777)"}, Tax.Texts(clients.Nodes))
+                    clients.Nodes(0).Checked = True
+                    DirectCast(named("OKBTN"), Button).PerformClick()
+                    Pump(Function() named("CLOSEBTN").Text = "&Close", 30)
+                    Assert.Equal("Archiving: 1 of: 1" & vbNewLine & "Process Complete", named("ProgressLBL").Text)
+                Finally
+                    dlg.Dispose()
+                End Try
+            End Using
+        Finally
+            If found Is Nothing Then File.Delete(map) Else File.WriteAllText(map, found)
+        End Try
         Assert.True(File.Exists(Path.Combine(archive, "W2.pdf")))
         Assert.True(File.Exists(Path.Combine(archive, "Correspondence", "Letter.txt")))
     End Sub
