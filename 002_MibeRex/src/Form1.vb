@@ -64,7 +64,7 @@ Partial Public Class Form1
                     Return
                 ElseIf e.CommandLine(0) = "UPDATE" Then
                     If isRunning("Reminder") Then
-                        Process.Start(exeDir.TrimEnd("\"c) & "\Reminder.exe", "SHUTDOWN")
+                        Process.Start(System.IO.Path.Combine(exeDir, "Reminder.exe"), "SHUTDOWN")
                     End If
 
                     Return
@@ -845,7 +845,7 @@ Partial Public Class Form1
             Me.Close()
         ElseIf login.ToUpper = "UPDATE" Then
             If isRunning("Reminder") Then
-                Process.Start(exeDir.TrimEnd("\"c) & "\Reminder.exe", "SHUTDOWN")
+                Process.Start(System.IO.Path.Combine(exeDir, "Reminder.exe"), "SHUTDOWN")
             End If
             Me.Close()
         Else
@@ -868,7 +868,7 @@ Partial Public Class Form1
             If independentOpen Then
                 If Not IsNothing(settings.RemindersOnOff) Then
                     If settings.RemindersOnOff Then
-                        Process.Start(exeDir & "\Reminder.exe", loggedUser & "|" & schedDir)
+                        Process.Start(System.IO.Path.Combine(exeDir, "Reminder.exe"), loggedUser & "|" & schedDir)
                     End If
                 End If
 
@@ -979,7 +979,7 @@ Partial Public Class Form1
         loggedUser = prep
 
         If settings.RemindersOnOff Then
-            Process.Start(exeDir & "\Reminder.exe", loggedUser & "|" & schedDir)
+            Process.Start(System.IO.Path.Combine(exeDir, "Reminder.exe"), loggedUser & "|" & schedDir)
         End If
 
         'set selected person in combo box

@@ -580,8 +580,12 @@ Partial Public Class DDM
     End Sub
 
     Private Sub TSB_Help_Click(sender As System.Object, e As System.EventArgs) Handles TSB_Help.Click
-        ' The help file is expected in the program folder.
-        Process.Start(exeDir.TrimEnd("\") & "\DMS.CHM")
+        ' The help file is expected in the program folder; on Linux the desktop's opener (xdg-open) opens it.
+        If Path.DirectorySeparatorChar = "/"c Then
+            Process.Start("xdg-open", """" & Path.Combine(exeDir, "DMS.CHM") & """")
+        Else
+            Process.Start(Path.Combine(exeDir, "DMS.CHM"))
+        End If
     End Sub
 
 End Class

@@ -123,7 +123,7 @@ Public Class TreeFolderSetup
         SaveTree()
         If AddAllCHK.Checked Then
             ' When add custom folders checked, call the Folder Manager to add the custom folders to each client
-            System.Diagnostics.Process.Start(DDM.exeDir.TrimEnd("\") & "\fldrmgr.exe", "CUSTOMFOLDER " & Chr(34) & DDM.dataPath & Chr(34) & " 2014")
+            System.Diagnostics.Process.Start(Path.Combine(DDM.exeDir, "fldrmgr.exe"), "CUSTOMFOLDER " & Chr(34) & DDM.dataPath & Chr(34) & " 2014")
         End If
         Me.Close()
     End Sub

@@ -41,17 +41,22 @@ Public Class CabinetJobTests
     End Sub
 
     ' Job 26: a folder added to the client template is saved in DDMFLDRS.CFG, and the next client
-    ' gets it.
+    ' gets it; "Add custom folders to each client now" hands the data path to fldrmgr.exe beside the program.
     <Fact>
     Public Sub ClientFolderTemplate()
+        File.Copy(Path.Combine(Cabinet.Out, "fldrmgr.exe"), Path.Combine(cab.Prog, "fldrmgr.exe"))
         Dialogs.WhileShowing(Sub() ddm.CustomFoldersToolStripMenuItem.PerformClick(),
                              Sub(d)
                                  Dim f = DirectCast(d, TreeFolderSetup)
                                  f.CustTree.SelectedNode = f.CustTree.Nodes(0)
                                  Dialogs.WhileShowing(Sub() f.AddBTN.PerformClick(), Typing("Letters"))
+                                 f.AddAllCHK.Checked = True
                                  f.SaveBTN.PerformClick()
                              End Sub)
         Assert.Contains("DDMROOTCLIENTNAMEDDM\Letters" & vbCrLf, File.ReadAllText(Path.Combine(cab.Data, "DDMFLDRS.CFG")))
+        Dim log = Path.Combine(cab.Prog, "fldrmgr.log")
+        Pump(Function() File.Exists(log))
+        Assert.Equal({"""CUSTOMFOLDER"" """ & cab.Data & "/"" ""2014"""}, File.ReadAllLines(log))
         Dialogs.WhileShowing(Sub() ddm.AddClientBTN.PerformClick(),
                              Sub(d)
                                  Dim f = DirectCast(d, AddNewClient)

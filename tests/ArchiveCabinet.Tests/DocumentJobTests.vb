@@ -288,6 +288,13 @@ Public Class DocumentJobTests
             Assert.Equal(1, merged.Outlines.Count)
         End Using
     End Sub
+
+    ' Job 36: Help > Help System hands the help file beside the program to the desktop's opener.
+    <Fact>
+    Public Sub HelpOpensTheHelpFile()
+        ddm.HelpSystemF1ToolStripMenuItem.PerformClick()
+        Assert.Equal({Path.Combine(cab.Prog, "DMS.CHM")}, Opened())
+    End Sub
     ' Job 36: Help > Video Tutorials opens the video in the browser.
     <Fact>
     Public Sub VideoLinkOpensInTheBrowser()

@@ -123,6 +123,18 @@ Public Class ShellTests
         End Using
     End Sub
 
+    ' In the tax program's internal mode (the sample Config.14), Load DDM starts ddmcur.exe beside DorteMex.
+    <Fact>
+    Public Sub LoadDDMStartsTheInternalManager()
+        Dim f = host.Start()
+        DortemexStatus.exeDir = Path.GetDirectoryName(GetType(DortemexStatus).Assembly.Location)
+        Dim log = Path.Combine(DortemexStatus.exeDir, "ddmcur.log")
+        File.Delete(log)
+        f.ADDMBTN.PerformClick()
+        Host.WaitFor(Function() File.Exists(log), 20)
+        Assert.True(File.Exists(log))
+    End Sub
+
     ''' <summary>The process this test process started with the given program on its command line.</summary>
     Private Shared Function Child(program As String) As Process
         Dim self = Process.GetCurrentProcess().Id.ToString

@@ -51,6 +51,28 @@ Public Class DialogJobTests
             Sched.Close(f)
         End Try
     End Sub
+
+    ' Reminders on: the next start hands the preparer and the schedule folder to Reminder.exe beside the program.
+    <Fact>
+    Public Sub RemindersOnStartTheReminderProgramForThePreparer()
+        Dim s As New Sched()
+        Dim f = s.Open({"pat", "START"})
+        Sched.Answering(Sub() f.SetupBTN.PerformClick(),
+                        Sub(d)
+                            CType(d, FrmSettings).RemindersCHK.Checked = True
+                            CType(d, FrmSettings).SaveBTN.PerformClick()
+                        End Sub)
+        Sched.Close(f)
+        Dim log = Path.Combine(Sched.Out, "Reminder.log")
+        File.Delete(log)
+        f = s.Open({"pat", "START"})
+        Try
+            Pump(Function() File.Exists(log))
+            Assert.Equal({"""pat|" & f.schedDir & """"}, File.ReadAllLines(log))
+        Finally
+            Sched.Close(f)
+        End Try
+    End Sub
     <Fact>
     Public Sub SearchFindsAppointmentsButNotOthersPrivateOnesAndSortsByColumn()
         Dim s As New Sched()
