@@ -70,6 +70,7 @@ Partial Public Class Form1
                     Return
                 End If
 
+                bIsSSNum = False
                 If e.CommandLine.Count > 1 Then
                     If e.CommandLine(1).ToUpper <> "START" Then
                         bIsSSNum = True

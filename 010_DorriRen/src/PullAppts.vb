@@ -160,6 +160,8 @@ Public Class PullAppts
             ' sending it back.
             tmpCalItem.imported = True
             tmpCalItem.recordNumber = recordNumber
+            tmpCalItem.clientStat = "X"
+            tmpCalItem.apptType = "I"
 
             mainWindow.items.Add(tmpCalItem)
 

@@ -120,7 +120,7 @@ namespace SchInter
         {
             try
             {
-                double timediff1, timediff, duration;
+                double duration;
                 string writetext;
                 StringBuilder sb = new StringBuilder();
                 // Credentials are set only when a user name was given. Otherwise the query runs
@@ -215,9 +215,7 @@ namespace SchInter
                         Console.WriteLine("enddate = " + enddate);
 
                         // calc in mins
-                        timediff1 = (entry.Times[0].EndTime.Hour - entry.Times[0].StartTime.Hour) * 60;
-                        timediff = (entry.Times[0].EndTime.Minute - entry.Times[0].StartTime.Minute); // minutes
-                        duration = timediff1 + timediff;
+                        duration = (entry.Times[0].EndTime - entry.Times[0].StartTime).TotalMinutes;
 
                         //write it out and get ready for the next entry
                         writetext = title + "||" + description + "||" + location + "||" + starttime + "||" + startdate + "||" + duration + "!!\r\n";

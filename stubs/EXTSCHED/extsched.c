@@ -178,7 +178,7 @@ int64_t ZIPSEARCH(WCHAR **zip)
     return found;
 }
 
-/* A client's demographics from the tax return: 1 and the fields after the ID, else 0. */
+/* A client's demographics from the tax return: 1 and the fields after the ID, else 0 and no string. */
 int32_t READDEMO(WCHAR **id, int32_t len)
 {
     char *in = from_bstr(*id);
@@ -195,6 +195,7 @@ int32_t READDEMO(WCHAR **id, int32_t len)
             break;
         }
     }
+    if (!found) *id = NULL;
     if (f) fclose(f);
     free(in);
     return found;

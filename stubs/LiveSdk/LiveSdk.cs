@@ -1,6 +1,7 @@
 // Stand-in for the Live SDK (Microsoft.Live) and the Outlook.com service behind it: sign-in
 // (login.live.com's authorize page, the code-for-token exchange, refresh tokens) and the REST
-// calendar "me/events" (GET lists the account's events, POST adds one). The service keeps its data
+// calendar "me/events" (GET lists the account's events, those starting from the query's start_time
+// to its end_time when it gives them; POST adds one). The service keeps its data
 // in a local folder, LIVE_STANDIN_FOLDER, else LiveStandIn in the local application data:
 //   accounts.txt             one "account|password" line per Microsoft account
 //   codes/<code>, tokens/<token>, refresh/<token>   the account a code or token was given for
@@ -248,7 +249,7 @@ namespace Microsoft.Live
 
         private static string CheckPath(string path)
         {
-            if (path == null || path.Trim('/').ToLowerInvariant() != "me/events")
+            if (path == null || path.Split('?')[0].Trim('/').ToLowerInvariant() != "me/events")
                 throw new LiveConnectException("request_url_invalid", "The URL \"" + path + "\" isn't valid.");
             return path;
         }
@@ -259,13 +260,17 @@ namespace Microsoft.Live
             {
                 CheckPath(path);
                 string dir = LiveService.EventsFolder(Account());
+                Uri uri = new Uri("https://apis.live.net/v5.0/" + path);
+                string from = LiveSignInPage.Query(uri, "start_time"), to = LiveSignInPage.Query(uri, "end_time");
                 var data = new List<object>();
                 foreach (string file in Directory.GetFiles(dir, "*.xml").OrderBy(f => f))
                 {
                     IDictionary<string, object> ev = new ExpandoObject();
                     ev["id"] = "event." + Path.GetFileNameWithoutExtension(file);
                     foreach (XElement x in XElement.Load(file).Elements()) ev[x.Name.LocalName] = x.Value;
-                    data.Add(ev);
+                    DateTimeOffset start = DateTimeOffset.Parse((string)ev["start_time"], CultureInfo.InvariantCulture);
+                    if ((from == null || start >= DateTimeOffset.Parse(from, CultureInfo.InvariantCulture)) && (to == null || start <= DateTimeOffset.Parse(to, CultureInfo.InvariantCulture)))
+                        data.Add(ev);
                 }
                 IDictionary<string, object> result = new ExpandoObject();
                 result["data"] = data;

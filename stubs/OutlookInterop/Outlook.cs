@@ -3,7 +3,8 @@
 // sending an appointment, and reading the calendar's items sorted and restricted by a filter
 // "[Start] >= '<date>' AND [End] <= '<date>'" (dates in the current culture, as Outlook takes them).
 // The calendar is a local folder: OUTLOOK_STANDIN_FOLDER, else OutlookStandIn in the local
-// application data; one XML file per appointment (Subject, Body, Location, Start, End).
+// application data; one XML file per appointment (Subject, Body, Location, Start, End, to the minute
+// as Outlook keeps them).
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -152,8 +153,9 @@ namespace Microsoft.Office.Interop.Outlook
         public string Subject { get; set; }
         public string Body { get; set; }
         public string Location { get; set; }
-        public DateTime Start { get; set; }
-        public DateTime End { get; set; }
+        private DateTime start, end;
+        public DateTime Start { get { return start; } set { start = value.AddTicks(-(value.Ticks % TimeSpan.TicksPerMinute)); } }
+        public DateTime End { get { return end; } set { end = value.AddTicks(-(value.Ticks % TimeSpan.TicksPerMinute)); } }
 
         public int Duration
         {

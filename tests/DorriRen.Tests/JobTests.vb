@@ -21,22 +21,29 @@ Public Class JobTests
         End Using
     End Sub
 
-    ' <user> 1 <index>: that one appointment is sent, whoever's it is, and marked exported.
+    ' <user> 1 <index>: that one appointment is sent, whoever's it is, and marked exported; its time
+    ' goes to UTC with the offset of its own day (summer time in New York, though sent in winter).
     <Fact>
     Public Sub PushOneSendsThatAppt()
-        Using r As New DorriRenRun(Appt("pat", "ANN ADAMS", Day.AddDays(2).AddHours(9)), Appt("lee", "CAROL CHEN", Day.AddDays(3).AddHours(11)))
-            Assert.Equal(0, r.Run("pat 1 1", SignIn(), Answer("Scheduler", "key Return")))
-            Assert.Equal({Tuple.Create("CAROL CHEN", New DateTimeOffset(Day.AddDays(3).AddHours(11)))}, r.EventList())
+        Using r As New DorriRenRun(Appt("pat", "ANN ADAMS", Day.AddDays(2).AddHours(9)), Appt("lee", "CAROL CHEN", #7/10/2027 9:00 AM#))
+            Environment.SetEnvironmentVariable("TZ", "America/New_York")
+            Try
+                Assert.Equal(0, r.Run("pat 1 1", SignIn(), Answer("Scheduler", "key Return")))
+            Finally
+                Environment.SetEnvironmentVariable("TZ", Nothing)
+            End Try
+            Assert.Equal({Tuple.Create("CAROL CHEN", New DateTimeOffset(#7/10/2027 1:00 PM#, TimeSpan.Zero))}, r.EventList())
             Assert.Equal({False, True}, r.Appts().Select(Function(a) a.exported))
         End Using
     End Sub
 
-    ' <user> 2: the calendar's events are listed, except those the schedule already holds as
-    ' exported or imported; the ticked ones are added to appts.sch as the user's imported appointments.
+    ' <user> 2: the calendar's events of the coming year are listed, except those the schedule already
+    ' holds as exported or imported; the ticked ones are added to appts.sch as the user's imported appointments.
     <Fact>
     Public Sub PullImportsTickedEventsNotYetInSchedule()
         Dim diaz = Day.AddDays(4).AddHours(14)
         Using r As New DorriRenRun(Appt("pat", "DAVE DIAZ", diaz, exported:=True))
+            r.PutEvent("0", "Past", Day.AddDays(-42).AddHours(9))
             r.PutEvent("a", "DAVE DIAZ", diaz)
             r.PutEvent("b", "Dentist", Day.AddDays(10).AddHours(15))
             r.PutEvent("c", "Lunch", Day.AddDays(11).AddHours(12), "with Bob", "Main St")
@@ -47,6 +54,7 @@ Public Class JobTests
             Dim lunch = appts(1)
             Assert.Equal({"pat", "with Bob", "Main St", "1"}, {lunch.preparer, lunch.comment, lunch.street, lunch.recordNumber.ToString()})
             Assert.True(lunch.imported)
+            Assert.Equal({"I", "X"}, {lunch.apptType, lunch.clientStat})
             Assert.Equal(Day.AddDays(11).AddHours(12), lunch.start)
             Assert.Equal(Day.AddDays(11).AddHours(13), lunch.end)
             ' Select All now lists Dentist only.

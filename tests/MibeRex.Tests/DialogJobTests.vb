@@ -17,13 +17,18 @@ Public Class DialogJobTests
                                     Sched.Press(d, If(Sched.Message(d).Contains("auto fill"), "Yes", "No"))
                                     Return
                                 End If
-                                a.IDTXT.Text = "222334444"
-                                got.AddRange({a.FirstNameTXT.Text, a.LastNameTXT.Text, a.CompanyNameTXT.Text, a.CityTXT.Text, a.STTXT.Text})
-                                a.ZipTXT.Text = "10001"
-                                got.AddRange({a.CityTXT.Text, a.STTXT.Text})
-                                a.Close()
+                                Try
+                                    a.IDTXT.Text = "555667777"   ' CHEN: in the index, no return: nothing to fill
+                                    got.Add(a.FirstNameTXT.Text)
+                                    a.IDTXT.Text = "222334444"
+                                    got.AddRange({a.FirstNameTXT.Text, a.LastNameTXT.Text, a.CompanyNameTXT.Text, a.CityTXT.Text, a.STTXT.Text})
+                                    a.ZipTXT.Text = "10001"
+                                    got.AddRange({a.CityTXT.Text, a.STTXT.Text})
+                                Finally
+                                    a.Close()   ' also when a look-up throws
+                                End Try
                             End Sub)
-            Assert.Equal({"BOB", "BAKER", "BAKER BAKERY", "CHICAGO", "IL", "NEW YORK", "NY"}, got)
+            Assert.Equal({"", "BOB", "BAKER", "BAKER BAKERY", "CHICAGO", "IL", "NEW YORK", "NY"}, got)
         Finally
             Sched.Close(f)
         End Try

@@ -99,7 +99,7 @@ Public Class PushPullTests
             Sched.Answering(Sub() f.SendApptsBTN.PerformClick(), Answers())
             Assert.Equal({"KIM KING"}, subjects())
 
-            ' A new appointment saved with "Send to external calendar on save" ticked.
+            ' A new appointment saved with "Send to external calendar on save" ticked, its time picked with milliseconds as Now has them.
             Dim start = Today.AddDays(3).AddHours(15)
             Sched.Answering(Sub() f.NewApptBTN.PerformClick(),
                             Sub(d)
@@ -113,7 +113,7 @@ Public Class PushPullTests
                                 a.PrepsLB.ClearSelected()
                                 a.PrepsLB.SelectedItems.Add("pat")
                                 a.ApptDateDTP.Value = start.Date
-                                a.StartTimeDTP.Value = start
+                                a.StartTimeDTP.Value = start.AddMilliseconds(814)
                                 a.EndTimeDTP.Value = start.AddMinutes(45)
                                 a.PushCHK.Checked = True
                                 a.TBSaveAppt.PerformClick()
@@ -121,6 +121,10 @@ Public Class PushPullTests
             Assert.Equal({"GINA GRAY", "KIM KING"}, subjects())
             Assert.True(Records(t.Item1)(3).exported)
 
+            ' After a restart the pull offers only what the schedule does not hold.
+            Sched.Close(f)
+            f = t.Item1.Open({"pat", "START"})
+            f.settings.ExportCal = 2
             Call New XElement("Appointment", New XElement("Subject", "Outlook review"), New XElement("Location", "Room 2"),
                               New XElement("Start", start.AddDays(1)), New XElement("End", start.AddDays(1).AddMinutes(30))).Save(Path.Combine(t.Item3, "review.xml"))
             Sched.Answering(Sub() f.PullApptsBTN.PerformClick(), Answers())

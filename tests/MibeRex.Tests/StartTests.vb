@@ -28,6 +28,20 @@ Public Class StartTests
         End Try
     End Sub
 
+    ' A second start hands its arguments over: "<preparer> <ID>" opens a new appointment, a later "START" none.
+    <Fact>
+    Public Sub HandedOverStartOpensNoAppointmentForTheEarlierClient()
+        Dim s As New Sched()
+        Dim f = s.Open({"pat", "START"})
+        Try
+            Dim handOver = Function(args As String()) Sched.Answering(Sub() f.StartupNextInstance(New ApplicationServices.StartupNextInstanceEventArgs(Array.AsReadOnly(args), False)), AddressOf Sched.No)
+            Assert.Contains(handOver({"lee", "222334444"}), Function(t) t.StartsWith("MibeRex - Appointment Detail"))
+            Assert.Empty(handOver({"pat", "START"}))
+        Finally
+            Sched.Close(f)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub LoginScreenRefusesWrongPasswordAndNoAccessThenLetsIn()
         Dim s As New Sched()

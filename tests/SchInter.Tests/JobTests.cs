@@ -95,10 +95,11 @@ namespace SchInter.Tests
             GoogleEvent("c", "canceled", "Called off", "2027-03-12T10:00:00", "2027-03-12T11:00:00");
             GoogleEvent("d", "confirmed", "April", "2027-04-01T09:00:00", "2027-04-01T10:00:00");
             GoogleEvent("e", "confirmed", "February", "2027-02-28T09:00:00", "2027-02-28T10:00:00");
+            GoogleEvent("f", "confirmed", "Two days", "2027-03-28T09:00:00", "2027-03-29T17:00:00");
 
             Run("2", "1", "", "", "", "0000", "03012027", "0000", "03312027", User, Password, belritecUser);
 
-            Assert.Equal("Early||Early notes||||0805||03012027||15!!\r\nLate||Late notes||Room 2||1600||03312027||90!!\r\n", Output(".DWN"));
+            Assert.Equal("Early||Early notes||||0805||03012027||15!!\r\nTwo days||Two days notes||||0900||03282027||1920!!\r\nLate||Late notes||Room 2||1600||03312027||90!!\r\n", Output(".DWN"));
         }
 
         [Fact]

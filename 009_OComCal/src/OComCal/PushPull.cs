@@ -220,7 +220,7 @@ namespace OComCal
 
                 Dictionary<String, object> parameters = new Dictionary<String, object>();
 
-                LiveOperationResult opResult = this.liveConnectClient.GetAsync("me/events").Result;
+                LiveOperationResult opResult = this.liveConnectClient.GetAsync("me/events?start_time=" + this.startdate.ToUniversalTime().ToString("s") + "Z&end_time=" + this.enddate.ToUniversalTime().ToString("s") + "Z").Result;
                 // The events arrive under the "data" key of the response dictionary.
                 dynamic projectList = opResult.Result as IDictionary<string, object>;
                 ICollection<object> events = projectList.data;
@@ -457,11 +457,11 @@ namespace OComCal
                 Dictionary<String, object> parameters = new Dictionary<String, object>();
                 parameters.Add("name", this.title);
                 parameters.Add("description", this.description);
-                // Converts local times to UTC with the offset of the current moment. At UTC-05:00,
+                // Converts local times to UTC with the offset of their own moment. At UTC-05:00,
                 // 09:00 becomes 14:00. The fields are rewritten in place, so they hold UTC
                 // afterwards.
-                this.startdate = this.startdate.Subtract(TimeZone.CurrentTimeZone.GetUtcOffset(System.DateTime.Now));
-                this.enddate = this.enddate.Subtract(TimeZone.CurrentTimeZone.GetUtcOffset(System.DateTime.Now));
+                this.startdate = this.startdate.Subtract(TimeZone.CurrentTimeZone.GetUtcOffset(this.startdate));
+                this.enddate = this.enddate.Subtract(TimeZone.CurrentTimeZone.GetUtcOffset(this.enddate));
                 // Format "u" writes "yyyy-MM-dd HH:mm:ssZ" and appends Z without converting, which
                 // is why the subtraction above comes first.
                 parameters.Add("start_time", this.startdate.ToString("u"));
