@@ -295,6 +295,7 @@ Public Class DocumentJobTests
         ddm.HelpSystemF1ToolStripMenuItem.PerformClick()
         Assert.Equal({Path.Combine(cab.Prog, "DMS.CHM")}, Opened())
     End Sub
+
     ' Job 36: Help > Video Tutorials opens the video in the browser.
     <Fact>
     Public Sub VideoLinkOpensInTheBrowser()

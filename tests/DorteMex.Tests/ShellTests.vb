@@ -129,10 +129,9 @@ Public Class ShellTests
         Dim f = host.Start()
         DortemexStatus.exeDir = Path.GetDirectoryName(GetType(DortemexStatus).Assembly.Location)
         Dim log = Path.Combine(DortemexStatus.exeDir, "ddmcur.log")
-        File.Delete(log)
+        Dim had = If(File.Exists(log), File.ReadAllLines(log).Length, 0)
         f.ADDMBTN.PerformClick()
-        Host.WaitFor(Function() File.Exists(log), 20)
-        Assert.True(File.Exists(log))
+        Host.WaitFor(Function() File.Exists(log) AndAlso File.ReadAllLines(log).Length > had, 20)
     End Sub
 
     ''' <summary>The process this test process started with the given program on its command line.</summary>

@@ -69,15 +69,16 @@ Public Class DialogJobTests
                         End Sub)
         Sched.Close(f)
         Dim log = Path.Combine(Sched.Out, "Reminder.log")
-        File.Delete(log)
+        Dim had = If(File.Exists(log), File.ReadAllLines(log).Length, 0)
         f = s.Open({"pat", "START"})
         Try
-            Pump(Function() File.Exists(log))
-            Assert.Equal({"""pat|" & f.schedDir & """"}, File.ReadAllLines(log))
+            Pump(Function() File.Exists(log) AndAlso File.ReadAllLines(log).Length > had)
+            Assert.Equal({"""pat|" & f.schedDir & """"}, File.ReadAllLines(log).Skip(had))
         Finally
             Sched.Close(f)
         End Try
     End Sub
+
     <Fact>
     Public Sub SearchFindsAppointmentsButNotOthersPrivateOnesAndSortsByColumn()
         Dim s As New Sched()
