@@ -36,6 +36,15 @@ Public Module Dialogs
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(All(x)))
     End Function
 
+    ''' <summary>Drags with the left button (xdotool) from one screen point to another in steps, while the forms run.</summary>
+    Public Sub MouseDrag(from As Point, onto As Point)
+        Dim steps = String.Concat(Enumerable.Range(1, 8).Select(Function(i) $" mousemove {from.X + (onto.X - from.X) * i \ 8} {from.Y + (onto.Y - from.Y) * i \ 8} sleep 0.2"))
+        Using p = Process.Start(New ProcessStartInfo("xdotool", $"mousemove {from.X} {from.Y} mousedown 1{steps} sleep 0.5 mouseup 1") With {.UseShellExecute = False})
+            Pump(Function() p.HasExited)
+        End Using
+        Pump(Function() False, 1)
+    End Sub
+
     Public Sub Pump(until As Func(Of Boolean), Optional seconds As Integer = 20)
         Dim sw = Stopwatch.StartNew()
         While Not until() AndAlso sw.Elapsed.TotalSeconds < seconds

@@ -51,7 +51,7 @@ Partial Public Class DDM
         If My.Computer.FileSystem.FileExists(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName) Then
             MsgBox(strFileName & " already exists.", MsgBoxStyle.Exclamation, Me.dialogTitle)
             ' FindItemWithText matches the first item whose text starts with this string.
-            item = DdmListView1.FindItemWithText(strFileName.TrimEnd("."c))
+            item = DdmListView1.FindItemWithText(Path.GetFileNameWithoutExtension(strFileName))
             item.Selected = True
             DdmListView1.Select()
         Else
@@ -96,7 +96,7 @@ Partial Public Class DDM
         ' exists.
         If Not Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName) = "" Then
             MsgBox(strFileName & " already exists.", MsgBoxStyle.Exclamation, Me.dialogTitle)
-            item = DdmListView1.FindItemWithText(strFileName.TrimEnd("."c))
+            item = DdmListView1.FindItemWithText(Path.GetFileNameWithoutExtension(strFileName))
             item.Selected = True
             DdmListView1.Select()
         Else
@@ -135,7 +135,7 @@ Partial Public Class DDM
 
         If Not Dir(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & strFileName) = "" Then
             MsgBox(strFileName & " already exists.", MsgBoxStyle.Exclamation, Me.dialogTitle)
-            item = DdmListView1.FindItemWithText(strFileName.TrimEnd("."c))
+            item = DdmListView1.FindItemWithText(Path.GetFileNameWithoutExtension(strFileName))
             item.Selected = True
             DdmListView1.Select()
         Else
@@ -501,9 +501,14 @@ Partial Public Class DDM
             dlg.Title = "Import File"
             If dlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 For Each strFile In dlg.FileNames
-                    ' Each file keeps its own name in the selected folder. A .dat entry is logged
-                    ' for it even if no .dat existed before.
-                    My.Computer.FileSystem.CopyFile(strFile, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(strFile))
+                    ' Each file keeps its own name in the selected folder; a name already there is
+                    ' refused and the other files go on. A .dat entry is logged for it even if no
+                    ' .dat existed before.
+                    Try
+                        My.Computer.FileSystem.CopyFile(strFile, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(strFile))
+                    Catch ex As IOException
+                        Continue For
+                    End Try
                     ' Log DAT Info
                     Me.AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(strFile) & ".dat", 0, "Imported from " & strFile)
 

@@ -284,8 +284,8 @@ Public Class DDMListView
     Private Sub DDMListView_QueryContinueDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.QueryContinueDragEventArgs) Handles Me.QueryContinueDrag
         e.Action = DragAction.Drop
         ' Any set key or button bit keeps the drag going, so it drops only once everything is
-        ' released.
-        If (e.KeyState And -1) <> 0 Then
+        ' released. Mono's KeyState holds no mouse buttons, so a button still down is asked for.
+        If (e.KeyState And -1) <> 0 Or Control.MouseButtons <> Windows.Forms.MouseButtons.None Then
             e.Action = DragAction.Continue
         ElseIf (e.KeyState And 2) <> 0 Then
             e.Action = DragAction.Continue

@@ -563,10 +563,10 @@ foundNode:
             End If
         End If
         ' This undoes the drag highlight: a root takes the colors of the next visible node, and a
-        ' child takes its parent's.
+        ' child takes its parent's. The last root has no next node and takes the tree's own.
         If IsNothing(TargetNode.Parent) Then
-            TargetNode.BackColor = TargetNode.NextVisibleNode.BackColor
-            TargetNode.ForeColor = TargetNode.NextVisibleNode.ForeColor
+            TargetNode.BackColor = If(TargetNode.NextVisibleNode Is Nothing, BackColor, TargetNode.NextVisibleNode.BackColor)
+            TargetNode.ForeColor = If(TargetNode.NextVisibleNode Is Nothing, ForeColor, TargetNode.NextVisibleNode.ForeColor)
         Else
             TargetNode.BackColor = TargetNode.Parent.BackColor
             TargetNode.ForeColor = TargetNode.Parent.ForeColor
@@ -683,7 +683,8 @@ foundNode:
         e.Action = DragAction.Drop
         ' In Visual Basic &HFFFFFFFF is the Integer -1, so this test is true while any mouse
         ' button or modifier key is still down. The drop happens only once everything is released.
-        If (e.KeyState And &HFFFFFFFF) <> 0 Then
+        ' Mono's KeyState holds no mouse buttons, so a button still down is asked for.
+        If (e.KeyState And &HFFFFFFFF) <> 0 Or Control.MouseButtons <> Windows.Forms.MouseButtons.None Then
             e.Action = DragAction.Continue
         ElseIf (e.KeyState And &H2) Then
             e.Action = DragAction.Continue

@@ -274,8 +274,12 @@ Partial Public Class DDM
             ofile.Title = "Import File"
             If ofile.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 For Each fname As String In ofile.FileNames
-                    'Copy file(s)
-                    My.Computer.FileSystem.CopyFile(fname, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(fname))
+                    'Copy file(s); a name already there is refused and the other files go on.
+                    Try
+                        My.Computer.FileSystem.CopyFile(fname, DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileName(fname))
+                    Catch ex As IOException
+                        Continue For
+                    End Try
                     'Add info to new dat file.
                     AddDatInfo(DdmTree1.getPathFromNode(DdmTree1.SelectedNode) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(fname) & ".dat", 0, "Imported from " & fname)
                 Next

@@ -288,7 +288,9 @@ Partial Public Class DDM
 
         If Command() = "UPDATE" Then
             Dim updateform As New UpdateManager
-            updateform.ShowDialog()
+            ' Its Update ends it with OK. The close is posted: under Mono a Close made here, in
+            ' Shown, hides the window but leaves the program running.
+            If updateform.ShowDialog() = DialogResult.OK Then Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End If
     End Sub
 

@@ -356,7 +356,8 @@ Public Class DDMListView
 
     Private Sub DDMListView_QueryContinueDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.QueryContinueDragEventArgs) Handles Me.QueryContinueDrag
         e.Action = DragAction.Drop
-        If Not (e.KeyState And -1) = 0 Then
+        ' Mono's KeyState holds no mouse buttons, so a button still down is asked for.
+        If Not (e.KeyState And -1) = 0 Or Control.MouseButtons <> Windows.Forms.MouseButtons.None Then
             e.Action = DragAction.Continue
         ElseIf (e.KeyState And Keys.RButton) <> 0 Then
             e.Action = DragAction.Continue

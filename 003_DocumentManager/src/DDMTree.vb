@@ -616,10 +616,11 @@ Partial Public Class DDMTree
     Private Sub DDMTree_QueryContinueDrag(ByVal sender As System.Object, ByVal e As System.Windows.Forms.QueryContinueDragEventArgs) Handles Me.QueryContinueDrag
 
         ' Any set KeyState bit, from a mouse button or a modifier key, keeps the drag going. It
-        ' drops once all of them are released.
+        ' drops once all of them are released. Mono's KeyState holds no mouse buttons, so a button
+        ' still down is asked for.
         e.Action = DragAction.Drop
 
-        If (e.KeyState And -1) <> 0 Then
+        If (e.KeyState And -1) <> 0 Or Control.MouseButtons <> Windows.Forms.MouseButtons.None Then
             e.Action = DragAction.[Continue]
         ElseIf (e.KeyState And 2) <> 0 Then
             e.Action = DragAction.[Continue]

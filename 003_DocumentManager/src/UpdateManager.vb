@@ -42,7 +42,9 @@ Public Class UpdateManager
         Dim updateProcess As Process = Process.Start(Path.Combine(DDM.exeDir, "PTCHMGR2.EXE"), "MIRONIX.EXE UPDATE")
         If Not IsNothing(updateProcess) Then
             ' The main window closes only when a new updater process was started, since
-            ' Process.Start returns Nothing otherwise.
+            ' Process.Start returns Nothing otherwise. Opened modally (MIRONIX.EXE UPDATE), where
+            ' the window takes no Close, the Update Manager ends with OK and DDM_Shown closes it.
+            Me.DialogResult = DialogResult.OK
             DDM.Close()
         End If
     End Sub

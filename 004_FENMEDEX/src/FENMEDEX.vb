@@ -115,11 +115,11 @@ Public Class FENMEDEX
                 bkWorker.ReportProgress(currentFolder, tn)
                 Dim eSSN As String = decryptSSN(tn.Name)
                 Dim extPath As String = EDMMGR(eSSN)
-                ' Subfolders are only exported when the library returns a real path.
+                ' The client is only exported when the library returns a real path.
                 If tn.Nodes.Count > 0 And Not extPath = "No Path" Then
                     RecursiveDDMExport(tn, extPath)
                 End If
-                DDMFileExport(tn.Tag, extPath)
+                If Not extPath = "No Path" Then DDMFileExport(tn.Tag, extPath)
                 ' Cancellation is only seen between clients, so the current client always finishes
                 ' first.
                 If bkWorker.CancellationPending Then

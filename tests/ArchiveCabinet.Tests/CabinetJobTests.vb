@@ -188,6 +188,20 @@ Public Class CabinetJobTests
         Assert.False(Directory.Exists(Folder("OFFICE\Forms\Templates")))
     End Sub
 
+    ' Job 34 with the mouse: the drag goes on while the button is down, so a file dragged from the
+    ' list moves once, onto the folder it is dropped on.
+    <Fact>
+    Public Sub AFileDraggedWithTheMouseMovesWhereItIsDropped()
+        ddm.Width = 1600
+        Dim target = cab.Node(ddm, "CLIENTS\B\Baker, Bob (4444)")
+        cab.Node(ddm, "CLIENTS\A\Adams, Ann (1234)\Tax\2014")
+        ddm.TSB_Drag_Off.PerformClick()
+        Dim item = ddm.DdmListView1.FindItemWithText("1099-B Brokerage")
+        MouseDrag(ddm.DdmListView1.PointToScreen(item.Bounds.Location + New Size(5, 5)), ddm.DdmTree1.PointToScreen(target.Bounds.Location + New Size(5, 5)))
+        Assert.True(File.Exists(Path.Combine(Folder("CLIENTS\B\Baker, Bob (4444)"), "1099-B Brokerage.pdf")))
+        Assert.False(File.Exists(Path.Combine(Folder("CLIENTS\A\Adams, Ann (1234)\Tax\2014"), "1099-B Brokerage.pdf")))
+    End Sub
+
     ' Jobs 15 and 16: without SMTP (Setup > Email) the selected documents go to the mail program
     ' (Simple MAPI) as attachments, and each one's .dat logs it.
     <Fact>

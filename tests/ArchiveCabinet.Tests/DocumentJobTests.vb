@@ -109,6 +109,12 @@ Public Class DocumentJobTests
         Dialogs.WhileShowing(Sub() ddm.TSB_Import.PerformClick(), Choosing(outside))
         Assert.True(File.Exists(Path.Combine(Folder(Policies), "Scan 17.pdf")))
         Assert.Contains("Imported from " & outside, Dat(Policies, "Scan 17"))
+        ' Imported again beside a new file: the name already there is refused, the new one comes in.
+        Dim another = Path.Combine(cab.Root, "Scan 18.pdf")
+        MakePdf(another)
+        Dialogs.WhileShowing(Sub() ddm.TSB_Import.PerformClick(), Choosing("""" & outside & """ """ & another & """"))
+        Assert.True(File.Exists(Path.Combine(Folder(Policies), "Scan 18.pdf")))
+        Assert.Equal(2, Dat(Policies, "Scan 17").Split({"Imported from"}, StringSplitOptions.None).Length)
 
         cab.Node(ddm, Adams)
         Dialogs.WhileShowing(Sub() ddm.TSB_Link_File.PerformClick(), Choosing(outside))

@@ -55,18 +55,4 @@ Public Class ProgramTests
         End Using
         Assert.Equal(Folder, Program.Setting(cab, "SearchFolder"))
     End Sub
-
-    ' UPDATE on the command line opens the Update Manager, which lists the release notes.
-    <Fact>
-    Public Sub UpdateArgumentOpensTheUpdateManager()
-        Using p As New Program(cab, "UPDATE")
-            Dim found = ""
-            For i = 1 To 20
-                found = Program.XDoTool("search --onlyvisible --pid " & p.Proc.Id & " --name ""Update Manager""").Trim()
-                If found <> "" Then Exit For
-                Threading.Thread.Sleep(500)
-            Next
-            Assert.NotEqual("", found)
-        End Using
-    End Sub
 End Class

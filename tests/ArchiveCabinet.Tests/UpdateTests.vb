@@ -41,20 +41,35 @@ Public Class UpdateTests
     End Function
 
     ' Job 28: the notes of SERVPACK\NOTES are listed (name and release date); Automatic starts
-    ' DDMAUUP.EXE SHOW; Update starts PTCHMGR2.EXE "MIRONIX.EXE UPDATE" and closes the cabinet.
+    ' DDMAUUP.EXE SHOW.
     <Fact>
-    Public Sub UpdateManagerListsNotesAndStartsTheUpdaters()
-        Dim auto = Copy("DDMAUUP.EXE"), patcher = Copy("PTCHMGR2.EXE")
-        Dim ddm = cab.Open()
-        Using m As New UpdateManager()
+    Public Sub UpdateManagerListsNotesAndStartsTheAutomaticUpdater()
+        Dim auto = Copy("DDMAUUP.EXE")
+        Using ddm = cab.Open(), m As New UpdateManager()
             m.Show() ' its buttons click only when shown
             Dim note = m.UpdateNotes.Items.Cast(Of ListViewItem)().Single()
             Assert.Equal({"DDM 2014.1", "01/15/2015"}, {note.Text, note.SubItems(1).Text})
             m.Automatic.PerformClick()
             Assert.True(Ran(auto, "SHOW"), "DDMAUUP.EXE SHOW was not started")
-            m.UpdateButton.PerformClick()
+        End Using
+    End Sub
+
+    ' Job 28 as the patch manager starts it, MIRONIX.EXE UPDATE: the Update Manager opens, and its
+    ' Update starts PTCHMGR2.EXE "MIRONIX.EXE UPDATE" and ends the cabinet.
+    <Fact>
+    Public Sub UpdateArgumentOpensTheUpdateManagerWhoseUpdateEndsTheCabinet()
+        Dim patcher = Copy("PTCHMGR2.EXE")
+        Using p As New Program(cab, "UPDATE")
+            Dim w = ""
+            For i = 1 To 20
+                w = Program.XDoTool("search --onlyvisible --name ""Update Manager$""").Trim().Split(ControlChars.Lf).Last()
+                If w <> "" Then Exit For
+                Threading.Thread.Sleep(500)
+            Next
+            Program.XDoTool("windowraise " & w)
+            Program.XDoTool("windowfocus " & w & " key Return") ' Enter, with no note selected, is Update
             Assert.True(Ran(patcher, "MIRONIX.EXE", "UPDATE"), "PTCHMGR2.EXE was not started")
-            Assert.True(ddm.IsDisposed)
+            Assert.True(p.Proc.WaitForExit(20000), "the cabinet stayed open")
         End Using
     End Sub
 

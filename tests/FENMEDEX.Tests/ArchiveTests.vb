@@ -48,6 +48,8 @@ Public Class ArchiveTests
         Assert.Equal("&Close", dlg.CLOSEBTN.Text)
     End Sub
 
+    ' A ticked client with no map line (Baker) is not copied anywhere, an unticked one (Cole) not
+    ' archived.
     <Fact>
     Public Sub ArchivesTheTickedClientsFolderTree()
         Dim ann = ClientNode(123456789, "Adams (56789)")
@@ -57,22 +59,24 @@ Public Class ArchiveTests
         File.WriteAllText(Path.Combine(CStr(AddFolder(year, "W2").Tag), "w2.txt"), "w2")
         Dim bob = ClientNode(5, "Baker (00005)")
         File.WriteAllText(Path.Combine(CStr(bob.Tag), "bob.txt"), "bob")
-        Dim archive = MapArchive(123456789, 5)
+        Dim archive = MapArchive(123456789, 7)
         Dim tree As New TreeView
-        tree.Nodes.AddRange({ann, New TreeNode("GENERAL") With {.Tag = root}, bob})
+        tree.Nodes.AddRange({ann, New TreeNode("GENERAL") With {.Tag = root}, bob, ClientNode(7, "Cole (00007)")})
 
         Using dlg As New Global.FENMEDEX.FENMEDEX(tree.Nodes)
             dlg.Show()
             dlg.ClientTVW.Nodes(0).Checked = True
+            dlg.ClientTVW.Nodes(1).Checked = True
             RunArchive(dlg)
-            Assert.Equal("Archiving: 1 of: 1" & vbNewLine & "Process Complete", dlg.ProgressLBL.Text)
+            Assert.Equal("Archiving: 2 of: 2" & vbNewLine & "Process Complete", dlg.ProgressLBL.Text)
             Assert.False(dlg.ClientTVW.Nodes(0).Checked)
         End Using
         Dim annArchive = Path.Combine(archive, "123456789")
         Assert.Equal("top", File.ReadAllText(Path.Combine(annArchive, "letter.txt")))
         Assert.Equal("pdf", File.ReadAllText(Path.Combine(annArchive, "2023", "return.pdf")))
         Assert.Equal("w2", File.ReadAllText(Path.Combine(annArchive, "2023", "W2", "w2.txt")))
-        Assert.False(Directory.Exists(Path.Combine(archive, "5")))
+        Assert.False(Directory.Exists("No Path"))
+        Assert.False(Directory.Exists(Path.Combine(archive, "7")))
     End Sub
 
     ' A rerun skips a file whose name and date match the archived one, and keeps a changed file

@@ -57,6 +57,10 @@ Public Class DocumentTests
             GetType(DDM).GetMethod("DDM_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(Keys.F5)})
             Assert.Contains("Notes", Names(f))
             Dialogs.WhileShowing(Sub() f.NewWordFileToolStripMenuItem.PerformClick(), Typing("Memo"))
+            ' A second Memo, once listed, is refused and the list selects the first.
+            GetType(DDM).GetMethod("DDM_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(Keys.F5)})
+            Assert.Equal(2, Dialogs.WhileShowing(Sub() f.NewWordFileToolStripMenuItem.PerformClick(), Typing("Memo")).Count)
+            Assert.Equal({"Memo"}, f.DdmListView1.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text))
             Dialogs.WhileShowing(Sub() f.NewExcelFileToolStripMenuItem.PerformClick(), Typing("Budget"))
             Assert.Equal({"Budget", "Memo", "Notes"}, Directory.GetFiles(tax.Docs(Tax.Baker)).Select(Function(p) Path.GetFileNameWithoutExtension(p)).Where(Function(n) Not {"W2", "1099-B"}.Contains(n)).OrderBy(Function(n) n).ToArray())
         End Using
@@ -74,6 +78,12 @@ Public Class DocumentTests
             Dialogs.WhileShowing(Sub() f.TSB_Import.PerformClick(), Tax.Choosing(outside))
             Assert.True(File.Exists(Path.Combine(tax.Docs(Tax.Baker), "Scan 17.pdf")))
             Assert.Contains("Imported from " & outside, File.ReadAllText(Path.Combine(tax.Docs(Tax.Baker), "Scan 17.dat")))
+            ' Imported again beside a new file: the name already there is refused, the new one comes in.
+            Dim another = Path.Combine(tax.Root, "Scan 18.pdf")
+            File.Copy(outside, another)
+            Dialogs.WhileShowing(Sub() f.TSB_Import.PerformClick(), Tax.Choosing("""" & outside & """ """ & another & """"))
+            Assert.True(File.Exists(Path.Combine(tax.Docs(Tax.Baker), "Scan 18.pdf")))
+            Assert.Equal(2, File.ReadAllText(Path.Combine(tax.Docs(Tax.Baker), "Scan 17.dat")).Split({"Imported from"}, StringSplitOptions.None).Length)
 
             f.DdmTree1.SelectedNode = f.DdmTree1.Nodes(1)
             Dialogs.WhileShowing(Sub() f.TSB_Link_File.PerformClick(), Tax.Choosing(outside))

@@ -66,6 +66,24 @@ Public Class MoreJobsTests
         End Using
     End Sub
 
+    ' Job 6 with the mouse: the drag goes on while the button is down, so a file dragged from the
+    ' list moves once, onto the last client it is dropped on, whose highlight goes.
+    <Fact>
+    Public Sub AFileDraggedWithTheMouseMovesWhereItIsDropped()
+        Dim tax As New Tax()
+        File.WriteAllText(Path.Combine(tax.Docs(Tax.Adams), "Notes.txt"), "n")
+        Using f = tax.Open()
+            f.Width = 1600
+            f.TSB_Drag_Off.PerformClick()
+            f.DdmTree1.SelectedNode = f.DdmTree1.Nodes(1)
+            Dim item = f.DdmListView1.FindItemWithText("Notes"), chen = f.DdmTree1.Nodes(3)
+            MouseDrag(f.DdmListView1.PointToScreen(item.Bounds.Location + New Size(5, 5)), f.DdmTree1.PointToScreen(chen.Bounds.Location + New Size(5, 5)))
+            Assert.True(File.Exists(Path.Combine(CStr(chen.Tag), "Notes.txt")))
+            Assert.False(File.Exists(Path.Combine(tax.Docs(Tax.Adams), "Notes.txt")))
+            Assert.Equal(f.DdmTree1.BackColor, chen.BackColor)
+        End Using
+    End Sub
+
     ' Job 21: Archive opens the archive dialog on the tree's clients (not General), and the ticked
     ' client's folders are copied to the folder the EDMMGR stand-in names for its ID.
     <Fact>
