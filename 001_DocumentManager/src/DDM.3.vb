@@ -75,6 +75,7 @@ Partial Public Class DDM
                 MsgBox("Unable to create file: " & ex.Message & ".", MsgBoxStyle.Critical, "File Error")
 
             End Try
+            DdmListView1.ShowFiles(DdmTree1.getPathFromNode(DdmTree1.SelectedNode))
         End If
 
     End Sub
@@ -115,6 +116,7 @@ Partial Public Class DDM
                 MsgBox("Unable to create file: " & ex.Message & ".", MsgBoxStyle.Critical, "File Error")
 
             End Try
+            DdmListView1.ShowFiles(DdmTree1.getPathFromNode(DdmTree1.SelectedNode))
         End If
 
 
@@ -160,6 +162,7 @@ Partial Public Class DDM
             Catch ex As Exception
                 MsgBox("Unable to create file: " & ex.Message & ".", MsgBoxStyle.Critical, "File Error")
             End Try
+            DdmListView1.ShowFiles(DdmTree1.getPathFromNode(DdmTree1.SelectedNode))
 
         End If
 

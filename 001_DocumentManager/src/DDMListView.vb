@@ -282,7 +282,8 @@ Public Class DDMListView
     End Sub
 
     Private Sub DDMListView_QueryContinueDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.QueryContinueDragEventArgs) Handles Me.QueryContinueDrag
-        e.Action = DragAction.Drop
+        ' A drop the target took no effect for (dragging off) comes as Cancel, and stays one.
+        If e.Action <> DragAction.Cancel Then e.Action = DragAction.Drop
         ' Any set key or button bit keeps the drag going, so it drops only once everything is
         ' released. Mono's KeyState holds no mouse buttons, so a button still down is asked for.
         If (e.KeyState And -1) <> 0 Or Control.MouseButtons <> Windows.Forms.MouseButtons.None Then

@@ -680,7 +680,8 @@ foundNode:
     End Sub
 
     Private Sub DDMTree_QueryContinueDrag(sender As Object, e As System.Windows.Forms.QueryContinueDragEventArgs) Handles Me.QueryContinueDrag
-        e.Action = DragAction.Drop
+        ' A drop the target took no effect for (dragging off) comes as Cancel, and stays one.
+        If e.Action <> DragAction.Cancel Then e.Action = DragAction.Drop
         ' In Visual Basic &HFFFFFFFF is the Integer -1, so this test is true while any mouse
         ' button or modifier key is still down. The drop happens only once everything is released.
         ' Mono's KeyState holds no mouse buttons, so a button still down is asked for.

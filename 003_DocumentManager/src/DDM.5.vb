@@ -288,9 +288,7 @@ Partial Public Class DDM
 
         If Command() = "UPDATE" Then
             Dim updateform As New UpdateManager
-            ' Its Update ends it with OK. The close is posted: under Mono a Close made here, in
-            ' Shown, hides the window but leaves the program running.
-            If updateform.ShowDialog() = DialogResult.OK Then Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
+            updateform.ShowDialog()
         End If
     End Sub
 

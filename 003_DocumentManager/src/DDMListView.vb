@@ -355,7 +355,8 @@ Public Class DDMListView
     End Sub
 
     Private Sub DDMListView_QueryContinueDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.QueryContinueDragEventArgs) Handles Me.QueryContinueDrag
-        e.Action = DragAction.Drop
+        ' A drop the target took no effect for (dragging off) comes as Cancel, and stays one.
+        If e.Action <> DragAction.Cancel Then e.Action = DragAction.Drop
         ' Mono's KeyState holds no mouse buttons, so a button still down is asked for.
         If Not (e.KeyState And -1) = 0 Or Control.MouseButtons <> Windows.Forms.MouseButtons.None Then
             e.Action = DragAction.Continue

@@ -618,7 +618,8 @@ Partial Public Class DDMTree
         ' Any set KeyState bit, from a mouse button or a modifier key, keeps the drag going. It
         ' drops once all of them are released. Mono's KeyState holds no mouse buttons, so a button
         ' still down is asked for.
-        e.Action = DragAction.Drop
+        ' A drop the target took no effect for (dragging off) comes as Cancel, and stays one.
+        If e.Action <> DragAction.Cancel Then e.Action = DragAction.Drop
 
         If (e.KeyState And -1) <> 0 Or Control.MouseButtons <> Windows.Forms.MouseButtons.None Then
             e.Action = DragAction.[Continue]

@@ -340,7 +340,7 @@ Public Class SetupOptions
 
     Private Sub SecureIDBtn_Click(sender As Object, e As System.EventArgs) Handles SecureIDBtn.Click
 
-        Process.Start(DDM.exeDir.TrimEnd("\") & "\FLDRMGR.EXE", "OBFUSCATESSN " & DDM.dataPath & " 1  1")
+        Process.Start(IO.Path.Combine(DDM.exeDir, "FLDRMGR.EXE"), "OBFUSCATESSN " & DDM.dataPath & " 1  1")
 
     End Sub
 

@@ -42,10 +42,11 @@ Public Class UpdateManager
         Dim updateProcess As Process = Process.Start(Path.Combine(DDM.exeDir, "PTCHMGR2.EXE"), "MIRONIX.EXE UPDATE")
         If Not IsNothing(updateProcess) Then
             ' The main window closes only when a new updater process was started, since
-            ' Process.Start returns Nothing otherwise. Opened modally (MIRONIX.EXE UPDATE), where
-            ' the window takes no Close, the Update Manager ends with OK and DDM_Shown closes it.
+            ' Process.Start returns Nothing otherwise. The Update Manager is modal: it ends with OK
+            ' and the close is posted (under Mono a Close made while it is open destroys the main
+            ' window and leaves the program in its message loop).
             Me.DialogResult = DialogResult.OK
-            DDM.Close()
+            DDM.BeginInvoke(New MethodInvoker(AddressOf DDM.Close))
         End If
     End Sub
 

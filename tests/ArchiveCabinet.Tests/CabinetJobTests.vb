@@ -67,6 +67,22 @@ Public Class CabinetJobTests
         Assert.True(Directory.Exists(Path.Combine(cab.Data, "CLIENTS", "D", "Dune Trust (9012)", "Letters")))
     End Sub
 
+    ' Setup > Options > Secure IDs hands the data path to FLDRMGR.EXE beside the program, which
+    ' runs on.
+    <Fact>
+    Public Sub SecureIDs()
+        File.Copy(Path.Combine(Cabinet.Out, "FLDRMGR.EXE"), Path.Combine(cab.Prog, "FLDRMGR.EXE"))
+        Dialogs.WhileShowing(Sub() ddm.OptionToolStripMenuItem.PerformClick(),
+                             Sub(d)
+                                 DirectCast(d, SetupOptions).SecureIDBtn.PerformClick()
+                                 d.Close()
+                             End Sub)
+        Dim log = Path.Combine(cab.Prog, "FLDRMGR.log")
+        Pump(Function() File.Exists(log))
+        Assert.Equal({"""OBFUSCATESSN"" """ & cab.Data & "/"" ""1"" ""1"""}, File.ReadAllLines(log))
+        Assert.True(ddm.Visible)
+    End Sub
+
     ' Job 27: Setup > Options (menu clicks; Save) in the program: the account numbers and the
     ' scanner interface go back to their INI files, and the common names and the status list are
     ' rewritten beside the program with CrLf lines, which the lists split on.
@@ -188,16 +204,21 @@ Public Class CabinetJobTests
         Assert.False(Directory.Exists(Folder("OFFICE\Forms\Templates")))
     End Sub
 
-    ' Job 34 with the mouse: the drag goes on while the button is down, so a file dragged from the
-    ' list moves once, onto the folder it is dropped on.
+    ' Job 34 with the mouse: with dragging off (as the cabinet starts) nothing is dropped; with it
+    ' on the drag goes on while the button is down, so a file dragged from the list moves once,
+    ' onto the folder it is dropped on.
     <Fact>
     Public Sub AFileDraggedWithTheMouseMovesWhereItIsDropped()
         ddm.Width = 1600
         Dim target = cab.Node(ddm, "CLIENTS\B\Baker, Bob (4444)")
         cab.Node(ddm, "CLIENTS\A\Adams, Ann (1234)\Tax\2014")
-        ddm.TSB_Drag_Off.PerformClick()
         Dim item = ddm.DdmListView1.FindItemWithText("1099-B Brokerage")
-        MouseDrag(ddm.DdmListView1.PointToScreen(item.Bounds.Location + New Size(5, 5)), ddm.DdmTree1.PointToScreen(target.Bounds.Location + New Size(5, 5)))
+        Dim from = ddm.DdmListView1.PointToScreen(item.Bounds.Location + New Size(5, 5)), onto = ddm.DdmTree1.PointToScreen(target.Bounds.Location + New Size(5, 5))
+        MouseDrag(from, onto)
+        Assert.False(File.Exists(Path.Combine(Folder("CLIENTS\B\Baker, Bob (4444)"), "1099-B Brokerage.pdf")))
+        Assert.True(File.Exists(Path.Combine(Folder("CLIENTS\A\Adams, Ann (1234)\Tax\2014"), "1099-B Brokerage.pdf")))
+        ddm.TSB_Drag_Off.PerformClick()
+        MouseDrag(from, onto)
         Assert.True(File.Exists(Path.Combine(Folder("CLIENTS\B\Baker, Bob (4444)"), "1099-B Brokerage.pdf")))
         Assert.False(File.Exists(Path.Combine(Folder("CLIENTS\A\Adams, Ann (1234)\Tax\2014"), "1099-B Brokerage.pdf")))
     End Sub

@@ -55,22 +55,28 @@ Public Class UpdateTests
     End Sub
 
     ' Job 28 as the patch manager starts it, MIRONIX.EXE UPDATE: the Update Manager opens, and its
-    ' Update starts PTCHMGR2.EXE "MIRONIX.EXE UPDATE" and ends the cabinet.
+    ' Update, clicked, starts PTCHMGR2.EXE "MIRONIX.EXE UPDATE" and ends the cabinet with no error
+    ' in mironix.log.
     <Fact>
     Public Sub UpdateArgumentOpensTheUpdateManagerWhoseUpdateEndsTheCabinet()
         Dim patcher = Copy("PTCHMGR2.EXE")
+        Dim cwd = Environment.CurrentDirectory
+        Environment.CurrentDirectory = cab.Prog ' started in its own folder, as the patch manager and a shortcut start it
         Using p As New Program(cab, "UPDATE")
+            Environment.CurrentDirectory = cwd
             Dim w = ""
             For i = 1 To 20
                 w = Program.XDoTool("search --onlyvisible --name ""Update Manager$""").Trim().Split(ControlChars.Lf).Last()
                 If w <> "" Then Exit For
                 Threading.Thread.Sleep(500)
             Next
+            Threading.Thread.Sleep(1500) ' placed and drawn
             Program.XDoTool("windowraise " & w)
-            Program.XDoTool("windowfocus " & w & " key Return") ' Enter, with no note selected, is Update
+            Program.XDoTool("mousemove --window " & w & " 272 235 click 1") ' Update (the form is drawn larger than designed)
             Assert.True(Ran(patcher, "MIRONIX.EXE", "UPDATE"), "PTCHMGR2.EXE was not started")
             Assert.True(p.Proc.WaitForExit(20000), "the cabinet stayed open")
         End Using
+        Assert.False(File.Exists(Path.Combine(cab.Prog, "mironix.log")), "mironix.log was written")
     End Sub
 
     ' Job 38: PTCHMGR2.EXE, started as the Update Manager starts it, checks the update server with

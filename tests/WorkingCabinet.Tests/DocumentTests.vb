@@ -52,17 +52,18 @@ Public Class DocumentTests
             f.DdmTree1.SelectedNode = f.DdmTree1.Nodes(2)
             Dialogs.WhileShowing(Sub() f.NewTextFileToolStripMenuItem.PerformClick(), Typing("Notes"))
             Assert.True(File.Exists(Path.Combine(tax.Docs(Tax.Baker), "Notes.TXT")))
-            ' Job 34: F5 lists it.
-            Assert.DoesNotContain("Notes", Names(f))
-            GetType(DDM).GetMethod("DDM_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(Keys.F5)})
             Assert.Contains("Notes", Names(f))
             Dialogs.WhileShowing(Sub() f.NewWordFileToolStripMenuItem.PerformClick(), Typing("Memo"))
-            ' A second Memo, once listed, is refused and the list selects the first.
-            GetType(DDM).GetMethod("DDM_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(Keys.F5)})
+            ' A second Memo at once is refused and the list selects the first.
             Assert.Equal(2, Dialogs.WhileShowing(Sub() f.NewWordFileToolStripMenuItem.PerformClick(), Typing("Memo")).Count)
             Assert.Equal({"Memo"}, f.DdmListView1.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+            ' Job 34: F5 lists a file put there from outside.
+            File.WriteAllText(Path.Combine(tax.Docs(Tax.Baker), "Fax.txt"), "")
+            Assert.DoesNotContain("Fax", Names(f))
+            GetType(DDM).GetMethod("DDM_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(Keys.F5)})
+            Assert.Contains("Fax", Names(f))
             Dialogs.WhileShowing(Sub() f.NewExcelFileToolStripMenuItem.PerformClick(), Typing("Budget"))
-            Assert.Equal({"Budget", "Memo", "Notes"}, Directory.GetFiles(tax.Docs(Tax.Baker)).Select(Function(p) Path.GetFileNameWithoutExtension(p)).Where(Function(n) Not {"W2", "1099-B"}.Contains(n)).OrderBy(Function(n) n).ToArray())
+            Assert.Equal({"Budget", "Fax", "Memo", "Notes"}, Directory.GetFiles(tax.Docs(Tax.Baker)).Select(Function(p) Path.GetFileNameWithoutExtension(p)).Where(Function(n) Not {"W2", "1099-B"}.Contains(n)).OrderBy(Function(n) n).ToArray())
         End Using
     End Sub
 

@@ -66,18 +66,23 @@ Public Class MoreJobsTests
         End Using
     End Sub
 
-    ' Job 6 with the mouse: the drag goes on while the button is down, so a file dragged from the
-    ' list moves once, onto the last client it is dropped on, whose highlight goes.
+    ' Job 6 with the mouse: with dragging off (as the cabinet starts) nothing is dropped; with it on
+    ' the drag goes on while the button is down, so a file dragged from the list moves once, onto
+    ' the last client it is dropped on, whose highlight goes.
     <Fact>
     Public Sub AFileDraggedWithTheMouseMovesWhereItIsDropped()
         Dim tax As New Tax()
         File.WriteAllText(Path.Combine(tax.Docs(Tax.Adams), "Notes.txt"), "n")
         Using f = tax.Open()
             f.Width = 1600
-            f.TSB_Drag_Off.PerformClick()
             f.DdmTree1.SelectedNode = f.DdmTree1.Nodes(1)
             Dim item = f.DdmListView1.FindItemWithText("Notes"), chen = f.DdmTree1.Nodes(3)
-            MouseDrag(f.DdmListView1.PointToScreen(item.Bounds.Location + New Size(5, 5)), f.DdmTree1.PointToScreen(chen.Bounds.Location + New Size(5, 5)))
+            Dim from = f.DdmListView1.PointToScreen(item.Bounds.Location + New Size(5, 5)), onto = f.DdmTree1.PointToScreen(chen.Bounds.Location + New Size(5, 5))
+            MouseDrag(from, onto)
+            Assert.False(File.Exists(Path.Combine(CStr(chen.Tag), "Notes.txt")))
+            Assert.True(File.Exists(Path.Combine(tax.Docs(Tax.Adams), "Notes.txt")))
+            f.TSB_Drag_Off.PerformClick()
+            MouseDrag(from, onto)
             Assert.True(File.Exists(Path.Combine(CStr(chen.Tag), "Notes.txt")))
             Assert.False(File.Exists(Path.Combine(tax.Docs(Tax.Adams), "Notes.txt")))
             Assert.Equal(f.DdmTree1.BackColor, chen.BackColor)
