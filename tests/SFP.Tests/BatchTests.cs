@@ -36,6 +36,25 @@ namespace SFP.Tests
             }
         }
 
+        // Without a kept login the dialog asks; the typed login uploads the batch (its calls, after
+        // the dialog, on the thread that showed it) and is kept in SCODES.DAT.
+        [Fact]
+        public void WithoutAKeptLogin_TheTypedLoginUploadsAndIsKept()
+        {
+            using (var run = new SfpRun())
+            {
+                var logins = Path.Combine(run.App, "DDM", "SCODES.DAT");
+                File.Delete(logins);
+                var xml = run.UploadXml(Client("Ann", "Lee", "8080", "SSN-L", run.Input("lee.pdf", "Lee organizer")));
+
+                Assert.Equal(0, run.Run("1", Key, "1001", xml));
+
+                Assert.Equal(new[] { "Portal Login" }, run.Dialogs);
+                Assert.Equal("Lee organizer", File.ReadAllText(run.PortalFile("Lee, Ann (8080)", "lee.pdf")));
+                Assert.Equal("jdoe", new DDMPreparerXML(logins).LookupDDMPreparer("Jane Doe", 1001).login);
+            }
+        }
+
         [Fact]
         public void ClientCreate_CreatesNewClientsAndUpdatesFoundOnes()
         {

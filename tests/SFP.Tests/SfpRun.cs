@@ -78,7 +78,7 @@ namespace SFP.Tests
         public string UploadXml(params string[] clients) =>
             Input("upload.xml", "<Organizers><Preparer>Jane Doe</Preparer>" + string.Concat(clients) + "</Organizers>");
 
-        /// <summary>Runs SFP.exe and answers each error box it shows with OK, keeping the box's title.</summary>
+        /// <summary>Runs SFP.exe and answers each error box it shows with OK, keeping the box's title; the login dialog, once, with jdoe's login.</summary>
         public int Run(params string[] args)
         {
             var p = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(App, "BIN", "SFP.exe") + "\" " + string.Join(" ", args.Select(a => "\"" + a + "\"")))
@@ -86,6 +86,12 @@ namespace SFP.Tests
             var until = DateTime.Now.AddSeconds(90);
             while (!p.WaitForExit(300))
             {
+                foreach (var w in Xdotool("search --onlyvisible --name \"^Portal Login\"").Split('\n').Where(w => w.Trim().Length > 0 && !Dialogs.Contains("Portal Login")))
+                {
+                    Dialogs.Add("Portal Login");
+                    Xdotool("windowfocus --sync " + w + " type --delay 20 \"jdoe\tpw1001\"");
+                    Xdotool("key Return");
+                }
                 foreach (var w in Xdotool("search --name \"^Portal Error\"").Split('\n').Where(w => w.Trim().Length > 0))
                 {
                     var title = Xdotool("getwindowname " + w).Trim();
