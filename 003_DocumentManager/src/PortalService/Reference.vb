@@ -491,7 +491,7 @@ Namespace PortalService
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Public Function ServiceEntry(ByVal request As DocumentManager.PortalService.ServiceEntryRequest) As DocumentManager.PortalService.ServiceEntryResponse Implements DocumentManager.PortalService.PortalServiceSoap.ServiceEntry
             ' The channel opens on first use. A fault or transport failure is thrown from here.
-            Return MyBase.Channel.ServiceEntry(request)
+            Return WithoutContext(Function() Channel.ServiceEntry(request))
         End Function
         
         ''' <summary>
@@ -516,7 +516,7 @@ Namespace PortalService
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Public Function UploadFile(ByVal request As DocumentManager.PortalService.UploadFileRequest) As DocumentManager.PortalService.UploadFileResponse Implements DocumentManager.PortalService.PortalServiceSoap.UploadFile
-            Return MyBase.Channel.UploadFile(request)
+            Return WithoutContext(Function() Channel.UploadFile(request))
         End Function
         
         ''' <summary>
@@ -543,7 +543,7 @@ Namespace PortalService
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Public Function DownloadFileA(ByVal request As DocumentManager.PortalService.DownloadFileARequest) As DocumentManager.PortalService.DownloadFileAResponse Implements DocumentManager.PortalService.PortalServiceSoap.DownloadFileA
-            Return MyBase.Channel.DownloadFileA(request)
+            Return WithoutContext(Function() Channel.DownloadFileA(request))
         End Function
         
         ''' <summary>
@@ -574,7 +574,7 @@ Namespace PortalService
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Public Function DownloadFile(ByVal request As DocumentManager.PortalService.DownloadFileRequest) As DocumentManager.PortalService.DownloadFileResponse Implements DocumentManager.PortalService.PortalServiceSoap.DownloadFile
-            Return MyBase.Channel.DownloadFile(request)
+            Return WithoutContext(Function() Channel.DownloadFile(request))
         End Function
         
         ''' <summary>

@@ -23,7 +23,23 @@ Namespace PortalService
 
     Partial Public Class PortalServiceSoapClient
         Public Function UploadOrganizer(ByVal request As DocumentManager.PortalService.UploadOrganizerRequest) As DocumentManager.PortalService.UploadOrganizerResponse Implements DocumentManager.PortalService.PortalServiceSoap.UploadOrganizer
-            Return MyBase.Channel.UploadOrganizer(request)
+            Return WithoutContext(Function() Channel.UploadOrganizer(request))
+        End Function
+
+        ''' <summary>
+        ''' Makes a call with no synchronization context on the thread, then puts it back. The forms
+        ''' call the portal on their own thread, which waits for the reply: with its WinForms context
+        ''' in place, Mono's HTTP client now and then never completed the call, which then waited out
+        ''' the binding's sendTimeout.
+        ''' </summary>
+        Private Shared Function WithoutContext(Of T)(portalCall As Func(Of T)) As T
+            Dim context = Threading.SynchronizationContext.Current
+            Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+            Try
+                Return portalCall()
+            Finally
+                Threading.SynchronizationContext.SetSynchronizationContext(context)
+            End Try
         End Function
     End Class
 End Namespace
