@@ -25,8 +25,8 @@ namespace SFP
                 message = "The saved login was refused.";
             }
             // The portal calls after the dialog run on this thread, where no message loop runs: the
-            // form installs no WinForms synchronization context, to which Mono's HTTP client would
-            // post a call's completion (the call then waited out the binding's sendTimeout).
+            // form installs no WinForms synchronization context (with one in place Mono's HTTP client
+            // now and then never completed a call, which then waited out the binding's sendTimeout).
             WindowsFormsSynchronizationContext.AutoInstall = false;
             using (LoginForm form = new LoginForm(stored == null ? "" : stored.login))
             {
