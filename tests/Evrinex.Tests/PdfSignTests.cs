@@ -49,6 +49,17 @@ public class PdfSignTests
     }
 
     [Fact]
+    public void FieldIsPlacedFromTheCornerOfAPageBoxAwayFromTheOrigin()
+    {
+        var field = new PDFSignField(TestFiles.Pdf(new iTextSharp.text.Rectangle(100, 100, 712, 892))) { FieldName = "Sig1", PageNumber = 1 };
+        field.FieldMetadata.StartingX = 72; field.FieldMetadata.StartingY = 100;
+        field.FieldMetadata.Width = 200; field.FieldMetadata.Height = 60;
+        Assert.True(field.Add(), field.ErrorMessage);
+        float[] place = new iTextSharp.text.pdf.PdfReader(field.GetDocument()).AcroFields.GetFieldPositions("Sig1"); // page, llx, lly, urx, ury
+        Assert.Equal(new[] { 1f, 172f, 732f, 372f, 792f }, place);
+    }
+
+    [Fact]
     public void DuplicateFieldOrMissingPageIsRefused()
     {
         byte[] pdf = TestFiles.PdfWithField("Sig1");

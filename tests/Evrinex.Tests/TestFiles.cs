@@ -18,10 +18,10 @@ static class TestFiles
 {
     public const string Password = "test-pass";
 
-    public static byte[] Pdf()
+    public static byte[] Pdf(Rectangle page = null)
     {
         var ms = new MemoryStream();
-        var doc = new Document(PageSize.Letter);
+        var doc = new Document(page ?? PageSize.Letter);
         PdfWriter.GetInstance(doc, ms);
         doc.Open();
         doc.Add(new Paragraph("Engagement letter"));

@@ -206,9 +206,9 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner.SignatureFields
                 
                     pdfFormField = PdfFormField.CreateSignature(pdfStamper.Writer);
                     // PDF user space grows upward from the bottom, so the Y values are measured
-                    // down from the top. Example: page height 792, StartingY 100, height 50 gives
-                    // top 692 and bottom 642.
-                    Rectangle signRect = new Rectangle(startingX, pageHeight - startingY, ending_X, pageHeight - ending_Y);
+                    // down from the page box's top and the X values from its left edge. Example:
+                    // page height 792, StartingY 100, height 50 gives top 692 and bottom 642.
+                    Rectangle signRect = new Rectangle(pageSize.Left + startingX, pageSize.Top - startingY, pageSize.Left + ending_X, pageSize.Top - ending_Y);
 
                     pdfFormField.FieldName = _fieldName;
                     pdfFormField.SetWidget(signRect, PdfAnnotation.HighlightInvert);
