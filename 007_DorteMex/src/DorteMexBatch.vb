@@ -303,8 +303,7 @@ Public Class DorteMexBatch
         For Each folder In Split(fullPath, "\")
           strCurrentDir += folder
           'Removed check for Root Drive must add Directory Separator
-          '33610: Get DorteMex working in Windows 7
-          '72064: Get DorteMex working in Windows 7
+          'Get DorteMex working in Windows 7
           If Not strCurrentDir.EndsWith(":") And Not My.Computer.FileSystem.DirectoryExists(strCurrentDir) Then
             MkDir(strCurrentDir)
           End If
@@ -419,19 +418,19 @@ Public Class DorteMexBatch
   End Sub
 
   Private Sub ChangeType()
-    Dim flag1, flag2 As Integer
+    Dim oldTokens, newTokens As Integer
     Dim jtype As Long
     'get the current job type
     jtype = Val(BatchLVW.SelectedItems(0).SubItems(3).Text)
     Select Case jtype
       Case 0
-        flag1 = 1
+        oldTokens = 1
       Case 1
-        flag1 = 2
+        oldTokens = 2
       Case 2
-        flag1 = 2
+        oldTokens = 2
       Case 3
-        flag1 = 3
+        oldTokens = 3
     End Select
 
     Dim jt As New GWBatchJobType(jtype)
@@ -441,15 +440,15 @@ Public Class DorteMexBatch
     'now convert the new job type to tokens
     Select Case jtype
       Case 0
-        flag2 = 1
+        newTokens = 1
       Case 1
-        flag2 = 2
+        newTokens = 2
       Case 2
-        flag2 = 2
+        newTokens = 2
       Case 3
-        flag2 = 3
+        newTokens = 3
     End Select
-    TokensNeededLBL.Text = (Val(TokensNeededLBL.Text) - flag1 + flag2).ToString
+    TokensNeededLBL.Text = (Val(TokensNeededLBL.Text) - oldTokens + newTokens).ToString
     Dim sLV As ListViewItem = BatchLVW.SelectedItems(0)
     Select Case jtype
       Case 0
@@ -462,7 +461,7 @@ Public Class DorteMexBatch
         BatchLVW.SelectedItems(0).SubItems(1).Text = "POPULATE_TRADES"
     End Select
     BatchLVW.SelectedItems(0).SubItems(3).Text = jtype.ToString
-    BatchLVW.SelectedItems(0).SubItems(4).Text = flag2.ToString
+    BatchLVW.SelectedItems(0).SubItems(4).Text = newTokens.ToString
   End Sub
 
 End Class

@@ -9,7 +9,7 @@ Partial Public Class DortemexStatus
     Private Sub AddJobtoListview(ByVal savedJob As GWJobToSend)
         Dim jobSSLVItem As ListViewItem
         Dim lvIndex As Long = 0
-        Dim expenses As String = ""
+        Dim jobTypeName As String = ""
         Dim typeID = ""
         Dim gwJob As GWJobToSend = savedJob
         Dim jobLVItem As New ListViewItem
@@ -29,23 +29,23 @@ Partial Public Class DortemexStatus
         ' ORGANIZE is 1 and POPULATE_TRADES is 3.
         Select Case Val(gwJob.jobType)
             Case 0
-                expenses = "ORGANIZE"
+                jobTypeName = "ORGANIZE"
                 typeID = "1"
             Case 1
-                expenses = "ORGANIZE_TRADES"
+                jobTypeName = "ORGANIZE_TRADES"
                 typeID = "2"
             Case 2
-                expenses = "POPULATE"
+                jobTypeName = "POPULATE"
                 typeID = "2"
             Case 3
-                expenses = "POPULATE_TRADES"
+                jobTypeName = "POPULATE_TRADES"
                 typeID = "3"
             Case 4
-                expenses = "ORGANIZE_LITE"
+                jobTypeName = "ORGANIZE_LITE"
                 typeID = "0"
         End Select
 
-        jobLVItem.SubItems.Add(expenses)
+        jobLVItem.SubItems.Add(jobTypeName)
         jobLVItem.SubItems.Add(gwJob.createdDate)
         jobLVItem.SubItems.Add(gwJob.userName)
         jobLVItem.SubItems.Add(typeID)
@@ -190,10 +190,10 @@ returnOutofGetClientFolderFromPath:
     End Sub
 
     ''' <summary>
-    ''' Although named DropDown, this handles Enter, so the item to restore is captured when the
+    ''' This handles Enter, so the item to restore is captured when the
     ''' combo gains focus.
     ''' </summary>
-    Private Sub WhichClientCMB_DropDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WhichClientCMB.Enter
+    Private Sub WhichClientCMB_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WhichClientCMB.Enter
         previousCMBSelection = WhichClientCMB.SelectedItem
     End Sub
 

@@ -50,16 +50,16 @@ Partial Public Class DortemexStatus
                         ' GW.CFG lines are fields joined by "><". Field 0 is the job id and field
                         ' 2 is the status, so every line needs at least three fields.
                         If My.Computer.FileSystem.FileExists(Path.Combine(dbfPath, "GW.CFG")) Then
-                            Dim xx() As String = IO.File.ReadAllLines(Path.Combine(dbfPath, "GW.CFG"))
-                            For i As Integer = 0 To xx.GetUpperBound(0)
-                                Dim parts() As String = Strings.Split(xx(i), "><")
+                            Dim cfgLines() As String = IO.File.ReadAllLines(Path.Combine(dbfPath, "GW.CFG"))
+                            For i As Integer = 0 To cfgLines.GetUpperBound(0)
+                                Dim parts() As String = Strings.Split(cfgLines(i), "><")
                                 If parts(0).Trim = job.id.Trim Then
                                     parts(2) = job.status.ToString()
-                                    xx(i) = Strings.Join(parts, "><")
+                                    cfgLines(i) = Strings.Join(parts, "><")
                                 End If
                             Next
                             ' The whole file is rewritten once for each changed job.
-                            IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), xx)
+                            IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), cfgLines)
                         End If
                         retval = True
 
@@ -135,28 +135,28 @@ Partial Public Class DortemexStatus
         DLX = New GWDownload(done, login, pw)
 
         DLX.ShowDialog()
-        Dim xxx As Boolean = False
+        Dim anyDownloaded As Boolean = False
         ' Each downloaded entry is "jobId|jobType". The matching GW.CFG line needs at least seven
         ' fields, since fields 2, 4 and 6 are written.
         For Each d As String In DLX.downloaded
             If My.Computer.FileSystem.FileExists(Path.Combine(dbfPath, "GW.CFG")) Then
-                Dim xx() As String = IO.File.ReadAllLines(Path.Combine(dbfPath, "GW.CFG"))
-                For i As Integer = 0 To xx.GetUpperBound(0)
-                    Dim parts() As String = Strings.Split(xx(i), "><")
+                Dim cfgLines() As String = IO.File.ReadAllLines(Path.Combine(dbfPath, "GW.CFG"))
+                For i As Integer = 0 To cfgLines.GetUpperBound(0)
+                    Dim parts() As String = Strings.Split(cfgLines(i), "><")
                     If parts(0).Trim = d.Split("|"c)(0).Trim Then
                         parts(2) = "Downloaded"
                         ' The date is written in the current culture's short format.
                         parts(4) = Date.Now.Date.ToString
                         parts(6) = d.Split("|"c)(1).Trim
-                        xx(i) = Strings.Join(parts, "><")
+                        cfgLines(i) = Strings.Join(parts, "><")
                     End If
                 Next
 
-                IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), xx)
+                IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), cfgLines)
             End If
-            xxx = True
+            anyDownloaded = True
         Next
-        If xxx Then LoadListView()
+        If anyDownloaded Then LoadListView()
 
     End Sub
 
@@ -177,25 +177,24 @@ Partial Public Class DortemexStatus
         Dim DLX As New GWDownload(done, login, pw)
 
         DLX.ShowDialog()
-        Dim xxx As Boolean = False
+        Dim anyDownloaded As Boolean = False
         For Each d As String In DLX.downloaded
             If My.Computer.FileSystem.FileExists(Path.Combine(dbfPath, "GW.CFG")) Then
-                Dim xx() As String = IO.File.ReadAllLines(Path.Combine(dbfPath, "GW.CFG"))
-                For i As Integer = 0 To xx.GetUpperBound(0)
-                    Dim parts() As String = Strings.Split(xx(i), "><")
+                Dim cfgLines() As String = IO.File.ReadAllLines(Path.Combine(dbfPath, "GW.CFG"))
+                For i As Integer = 0 To cfgLines.GetUpperBound(0)
+                    Dim parts() As String = Strings.Split(cfgLines(i), "><")
                     If parts(0).Trim = d.Split("|"c)(0).Trim Then
                         parts(2) = "Downloaded"
                         parts(4) = Date.Now.Date.ToString
-                        Dim jobType As String = d.Split("|"c)(1)
-                        parts(6) = jobType
-                        xx(i) = Strings.Join(parts, "><")
+                        parts(6) = d.Split("|"c)(1)
+                        cfgLines(i) = Strings.Join(parts, "><")
                     End If
                 Next
-                IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), xx)
+                IO.File.WriteAllLines(Path.Combine(dbfPath, "GW.CFG"), cfgLines)
             End If
-            xxx = True
+            anyDownloaded = True
         Next
-        If xxx Then LoadListView()
+        If anyDownloaded Then LoadListView()
     End Sub
 
     Private Sub ReDownloadStrip_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ReDownloadStrip.Opening
@@ -315,15 +314,15 @@ Partial Public Class DortemexStatus
             root = root.TrimEnd("#"c)
         End If
 
-        Dim whop As String = Path.Combine(dbfPath, "name14.ndx")
+        Dim indexPath As String = Path.Combine(dbfPath, "name14.ndx")
 
 
-        If My.Computer.FileSystem.FileExists(whop) Then
+        If My.Computer.FileSystem.FileExists(indexPath) Then
             Dim fs As FileStream = Nothing
             Dim outString As String = ""
 
             Try
-                fs = New FileStream(whop,
+                fs = New FileStream(indexPath,
                                     FileMode.Open,
                                     FileAccess.Read,
                                     FileShare.ReadWrite)
@@ -454,29 +453,29 @@ Partial Public Class DortemexStatus
 
         Dim FLN As String
 
-        Dim xta As String
-        Dim derp As String
+        Dim sentStamp As String
+        Dim savedJobName As String
         Dim FIL As String
         Try
             FLN = My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"), FileIO.SearchOption.SearchTopLevelOnly, encSSN & "*")(0)
-            derp = System.IO.Path.GetFileName(FLN)
-            xta = Date.Now.ToString("MdyyHmm")
+            savedJobName = System.IO.Path.GetFileName(FLN)
+            sentStamp = Date.Now.ToString("MdyyHmm")
 
-            xta = xta.Replace("/", "-")
-            My.Computer.FileSystem.RenameFile(FLN, "SENT" & xta & derp)
+            sentStamp = sentStamp.Replace("/", "-")
+            My.Computer.FileSystem.RenameFile(FLN, "SENT" & sentStamp & savedJobName)
         Catch ex As Exception
             'do nothing
         End Try
 
         ClearJobScreen(False)
-        Dim buh As String
+        Dim jobFileName As String
         ' loaded existing jobs
 
         For Each fil In My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"))
-            buh = IO.Path.GetFileName(fil)
+            jobFileName = IO.Path.GetFileName(fil)
 
-            If Not buh.ToUpper.StartsWith("SENT") Then
-                Dim test As New GWJobToSend(buh)
+            If Not jobFileName.ToUpper.StartsWith("SENT") Then
+                Dim test As New GWJobToSend(jobFileName)
                 AddJobtoListview(test)
             End If
 
@@ -504,12 +503,12 @@ Partial Public Class DortemexStatus
         FilestosubmitLBX.Items.Clear()
 
         ' loaded existing jobs
-        Dim buh As String
+        Dim jobFileName As String
         For Each fil In My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"))
-            buh = IO.Path.GetFileName(fil)
+            jobFileName = IO.Path.GetFileName(fil)
 
-            If Not buh.ToUpper.StartsWith("SENT") Then
-                Dim test As New GWJobToSend(buh)
+            If Not jobFileName.ToUpper.StartsWith("SENT") Then
+                Dim test As New GWJobToSend(jobFileName)
                 AddJobtoListview(test)
             End If
 

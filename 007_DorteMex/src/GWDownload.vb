@@ -49,7 +49,7 @@ Public Class GWDownload
         GWClient.ClientCredentials.UserName.Password() = pw 'Pwd
 
         Dim i As Integer = 0
-        Dim procFile As String
+        Dim folderPath As String
 
         For Each job In checkedlvi
             Dim GWJob As New DorteMex.job
@@ -84,17 +84,17 @@ Public Class GWDownload
                     If Not My.Computer.FileSystem.DirectoryExists(target_dir) Then
                         Dim j As Long = 0
                         For Each subdir As String In target_dir.Split(Path.DirectorySeparatorChar)
-                            procFile = procFile & subdir & Path.DirectorySeparatorChar
+                            folderPath = folderPath & subdir & Path.DirectorySeparatorChar
                             If j > 3 Then
                                 Try
-                                    MkDir(procFile.TrimEnd(Path.DirectorySeparatorChar))
+                                    MkDir(folderPath.TrimEnd(Path.DirectorySeparatorChar))
                                 Catch ex As Exception
                                     'directory already there.
                                 End Try
                             End If
                             j += 1
                         Next
-                        procFile = ""
+                        folderPath = ""
                     End If
 
                     Dim gwr_doc As String = Path.Combine(target_dir, "gwreturn.zip")
@@ -260,7 +260,7 @@ Public Class GWDownload
         End If
     End Sub
 
-    Private Function readXLS(ByVal xmlFile As String, ByVal clientFolder As String) As String
+    Private Function readXLS(ByVal xlsFile As String, ByVal clientFolder As String) As String
         'Read xls
         'http://support.microsoft.com/kb/306022
 
@@ -268,7 +268,7 @@ Public Class GWDownload
 
             'open spreadsheet
             Dim ExcelApp As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application
-            Dim xlsDoc As Microsoft.Office.Interop.Excel.Workbook = ExcelApp.Workbooks.Open(xmlFile)
+            Dim xlsDoc As Microsoft.Office.Interop.Excel.Workbook = ExcelApp.Workbooks.Open(xlsFile)
             Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = DirectCast(xlsDoc.Worksheets("Trades"), Microsoft.Office.Interop.Excel.Worksheet)
             Dim returnSS As String = ""
             Dim testSSN As String = ""
@@ -371,14 +371,14 @@ Public Class GWDownload
 
         ' The first sheet, every row (no header row), every cell as text in quotes. ExcelDataReader
         ' reads the sheet here, where the Jet OLE DB provider is not to be had.
-        Dim objConn As ExcelDataReader.IExcelDataReader = Nothing
+        Dim excelReader As ExcelDataReader.IExcelDataReader = Nothing
         Try
-            objConn = ExcelDataReader.ExcelReaderFactory.CreateReader(File.OpenRead(xlsIn))
+            excelReader = ExcelDataReader.ExcelReaderFactory.CreateReader(File.OpenRead(xlsIn))
             Using sw As New IO.StreamWriter(csvOut)
-                While objConn.Read()
-                    For col As Integer = 0 To objConn.FieldCount - 1
+                While excelReader.Read()
+                    For col As Integer = 0 To excelReader.FieldCount - 1
                         If col > 0 Then sw.Write(",")
-                        Dim value As String = If(objConn.GetValue(col), "").ToString()
+                        Dim value As String = If(excelReader.GetValue(col), "").ToString()
                         sw.Write("""" & value & """")
                     Next
                     sw.WriteLine()
@@ -387,7 +387,7 @@ Public Class GWDownload
         Catch ex As Exception
             MsgBox("An error occurd: " & ex.Message)
         Finally
-            If objConn IsNot Nothing Then objConn.Close()
+            If excelReader IsNot Nothing Then excelReader.Close()
         End Try
     End Sub
 

@@ -162,9 +162,9 @@ Public Class GWUpload
     End Sub
 
     ''' <summary>
-    ''' This handles Shown rather than Load, so the dialog is visible before the upload starts.
+    ''' This handles Shown, so the dialog is visible before the upload starts.
     ''' </summary>
-    Private Sub GWUpload_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub GWUpload_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         If True Then
             Try

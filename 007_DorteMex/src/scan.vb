@@ -111,10 +111,10 @@ Public Class Scan
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKBTN.Click
 
-        Dim fileText As String
+        Dim duplexFlag As String
         Dim fileName As String
         Dim fileExt As String = ""
-        Dim prefix As String
+        Dim addNameFlag As String
         Dim commonStr As String
         Dim writeCommon As StreamWriter
         Dim scanResult As Long
@@ -122,15 +122,15 @@ Public Class Scan
         Dim i As Boolean = True
 
         If AddNameCHK.Checked Then
-            prefix = "1"
+            addNameFlag = "1"
         Else
-            prefix = "0"
+            addNameFlag = "0"
         End If
 
         If CheckBox1.Checked Then
-            fileText = "1"
+            duplexFlag = "1"
         Else
-            fileText = "0"
+            duplexFlag = "0"
         End If
 
         ' i is True, so the first checked radio button supplies the extension. For example, "W2"
@@ -169,23 +169,23 @@ Public Class Scan
             ' Registry write failures are ignored, so the INI write below still records the
             ' choices.
             Try
-                Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\Belritec Software\Belritec DDM\Scanners", "Duplex", fileText)
-                Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\Belritec Software\Belritec DDM\Scanners", "AddName", prefix)
+                Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\Belritec Software\Belritec DDM\Scanners", "Duplex", duplexFlag)
+                Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\Belritec Software\Belritec DDM\Scanners", "AddName", addNameFlag)
             Catch errReply
             End Try
 
-            If Not fileText = 0 Then
-                fileText = 1
+            If Not duplexFlag = 0 Then
+                duplexFlag = 1
             End If
 
-            If Not prefix = 0 Then
-                prefix = 1
+            If Not addNameFlag = 0 Then
+                addNameFlag = 1
             End If
 
-            WritePrivateProfileString("Belritec Document Manager", "Duplex", fileText, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
-            WritePrivateProfileString("Belritec Document Manager", "AddName", prefix, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
+            WritePrivateProfileString("Belritec Document Manager", "Duplex", duplexFlag, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
+            WritePrivateProfileString("Belritec Document Manager", "AddName", addNameFlag, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
 
-            scanResult = StartScan(scanFrom, fileName, fileText)
+            scanResult = StartScan(scanFrom, fileName, duplexFlag)
 
             ' A nonzero result keeps the dialog open for another try.
             If scanResult = 0 Then
@@ -208,7 +208,7 @@ Public Class Scan
 
         Dim scanVer As Long
         Dim reply As StringBuilder = New StringBuilder(512)
-        Dim scanFound As Long
+        Dim hideUI As Long
         Dim defaultScanner As String = ""
         Dim keyY As RegistryKey
         Dim errReply As Exception
@@ -252,17 +252,17 @@ Public Class Scan
 
         ' A blank value, "1" or "True" passes -1 to SetHideUI; any other value passes 0.
         If reply.ToString().Trim() = "" Then
-            scanFound = -1
+            hideUI = -1
         Else
             If reply.ToString() = "1" Or reply.ToString() = "True" Then
-                scanFound = -1
+                hideUI = -1
             Else
-                scanFound = False
+                hideUI = False
             End If
         End If
 
         EZTwain.LogFile(1)
-        EZTwain.SetHideUI(scanFound)
+        EZTwain.SetHideUI(hideUI)
 
         If defaultScanner = "" Then
             scanVer = -1 And EZTwain.OpenDefaultSource()
