@@ -49,11 +49,11 @@ Public Class AddNewClient
 
     Private Sub AddClient(ByVal clientFolderName As String, ByVal letterFolder As String)
 
-        Dim DDM As String = DocumentManager.DDM.dataPath
+        Dim dataRoot As String = DocumentManager.DDM.dataPath
 
-        Dim sBaseFolder As String = IO.Path.Combine(DDM, "Clients")
+        Dim sBaseFolder As String = IO.Path.Combine(dataRoot, "Clients")
         ' Windows finds the cabinet in any case; Linux only in the case it has on disk.
-        If IO.Directory.Exists(DDM) Then sBaseFolder = If(IO.Directory.GetDirectories(DDM).FirstOrDefault(Function(d) IO.Path.GetFileName(d).ToUpper = "CLIENTS"), sBaseFolder)
+        If IO.Directory.Exists(dataRoot) Then sBaseFolder = If(IO.Directory.GetDirectories(dataRoot).FirstOrDefault(Function(d) IO.Path.GetFileName(d).ToUpper = "CLIENTS"), sBaseFolder)
 
         ' If the Clients folder is missing, nothing is created and addPath stays unset.
         If My.Computer.FileSystem.DirectoryExists(sBaseFolder) Then
@@ -82,8 +82,8 @@ Public Class AddNewClient
             sBaseFolder = sBaseFolder & IO.Path.DirectorySeparatorChar
 
             'If DDMFLDRS doesn't exist, create one
-            If Not My.Computer.FileSystem.FileExists(IO.Path.Combine(DDM, "DDMFLDRS.CFG")) Then
-                With My.Computer.FileSystem.OpenTextFileWriter(IO.Path.Combine(DDM, "DDMFLDRS.CFG"), False, Encoding.ASCII)
+            If Not My.Computer.FileSystem.FileExists(IO.Path.Combine(dataRoot, "DDMFLDRS.CFG")) Then
+                With My.Computer.FileSystem.OpenTextFileWriter(IO.Path.Combine(dataRoot, "DDMFLDRS.CFG"), False, Encoding.ASCII)
                     .WriteLine("DDMROOTCLIENTNAMEDDM")
                     .WriteLine("DDMROOTCLIENTNAMEDDM\Tax")
                     .WriteLine("DDMROOTCLIENTNAMEDDM\Tax\<CURYEAR>")
@@ -96,7 +96,7 @@ Public Class AddNewClient
             ' "DDMROOTCLIENTNAMEDDM\Tax" maps to "<client folder>\Tax".
             Dim sreplaceroop As String = "DDMROOTCLIENTNAMEDDM\"
 
-            Dim sFoldersFile As String = My.Computer.FileSystem.ReadAllText(IO.Path.Combine(DDM, "DDMFLDRS.CFG"))
+            Dim sFoldersFile As String = My.Computer.FileSystem.ReadAllText(IO.Path.Combine(dataRoot, "DDMFLDRS.CFG"))
             Dim saFolders() As String = Split(sFoldersFile, vbCrLf, , vbBinaryCompare)
             ' Index 0 is skipped because the first template line is the client folder itself,
             ' which was created above.

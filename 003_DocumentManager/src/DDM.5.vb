@@ -324,7 +324,7 @@ Partial Public Class DDM
         End If
 
         Select Case datAction
-            Case 1
+            Case DAT_DESCRIPTION
                 ff = FreeFile()
                 FileOpen(ff, datFile, OpenMode.Input)
                 Do While Not EOF(ff)
@@ -342,7 +342,7 @@ Partial Public Class DDM
                     PrintLine(ff, datLines(lineNumber))
                 Next
                 FileClose(ff)
-            Case 2
+            Case DAT_STATUS
                 ff = FreeFile()
                 FileOpen(ff, datFile, OpenMode.Input)
                 Do While Not EOF(ff)
@@ -367,7 +367,7 @@ Partial Public Class DDM
                     PrintLine(ff, datLines(lineNumber))
                 Next
                 FileClose(ff)
-            Case 3
+            Case DAT_VERIFY
             Case Else
                 ff = FreeFile()
                 FileOpen(ff, datFile, OpenMode.Append)
@@ -388,7 +388,7 @@ Partial Public Class DDM
             If passwordResult > 0 Then
                 Exit Sub
             End If
-            AddDatInfo(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), 3, "")
+            AddDatInfo(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), DAT_VERIFY, "")
             propertiesForm = New DisplayProperties(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"))
             propertiesForm.ShowDialog()
             ReDim statusList(0)
@@ -410,7 +410,7 @@ Partial Public Class DDM
 
     Private Sub StatusToolStripMenuItem_DropDownItemClicked(sender As Object, e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles StatusToolStripMenuItem.DropDownItemClicked
         If DdmListView1.SelectedItems.Count <> 0 Then
-            AddDatInfo(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), 2, CStr(StatusToolStripMenuItem.DropDownItems.IndexOf(e.ClickedItem)))
+            AddDatInfo(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), DAT_STATUS, CStr(StatusToolStripMenuItem.DropDownItems.IndexOf(e.ClickedItem)))
         End If
         DdmListView1.ShowFiles(DdmTree1.getPathFromNode(DdmTree1.SelectedNode))
     End Sub

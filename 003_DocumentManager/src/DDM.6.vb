@@ -400,7 +400,7 @@ Partial Public Class DDM
         Dim secondary As String
 
         Dim result As Integer
-        Dim GROUT As Integer = 0
+        Dim swapped As Integer = 0
 
         Dim q8 As New PDFLibrary(Application.StartupPath.TrimEnd("\") & "\QuickPDF10.dll")
         Dim unlockStatus As Long
@@ -424,7 +424,7 @@ Partial Public Class DDM
             If numBookmarksSecondary > 0 Then
                 primary = secondPDF
                 secondary = firstPDF
-                GROUT = 1
+                swapped = 1
             Else
                 primary = firstPDF
                 secondary = secondPDF
@@ -434,7 +434,7 @@ Partial Public Class DDM
         ' Execute the merge function (uses primary bookmarks)
         result = q8.MergeFiles(primary, secondary, primary.Replace(System.IO.Path.GetExtension(primary), "2.PDF"))
         If result = 0 Then MsgBox("An error occured during Merge Files.  Error: " & q8.LastErrorCode().ToString(), vbExclamation, "Invalid Selection")
-        If result = 1 And GROUT = 1 Then result = 2
+        If result = 1 And swapped = 1 Then result = 2
         Return result
     End Function
 

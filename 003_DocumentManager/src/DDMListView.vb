@@ -153,7 +153,7 @@ Public Class DDMListView
         End If
         Me.EndUpdate()
     End Sub
-    Private Sub DDMTree_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragEnter
+    Private Sub DDMListView_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragEnter
         'Purpose:   Accepts the dragged items when dragging is switched on
         'Inputs:    sender - Control that this code resides in
         '           e - the drag and drop information
@@ -249,7 +249,7 @@ Public Class DDMListView
         ' Reload afterwards, since a move out may have removed listed files.
         ShowFiles(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode))
     End Sub
-    Private Sub DDMListView_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub DDMListView_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         'Purpose:   Performs the function that the associated Ctrl Keys matches to
         'Inputs:    sender - Control that this code resides in
         '           e - the keyboard information

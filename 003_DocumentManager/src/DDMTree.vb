@@ -652,25 +652,23 @@ Partial Public Class DDMTree
 
     Public Function selectedClientFolder() As String
         Dim path As String
-        Dim ctr As String
+        Dim clientFolder As String
         path = SelectedNode.FullPath
         ' Segment 2 is the client folder: "CLIENTS\A\Smith\Taxes" gives "Smith". The selected node
         ' must be at level 2 or deeper.
-        ctr = Split(path, "\")(2)
+        clientFolder = Split(path, "\")(2)
 
-        selectedClientFolder = ctr
+        selectedClientFolder = clientFolder
     End Function
 
     Public Function GetClientFolderFromPath(ByVal path As String) As String
         Dim path2 As String
-        Dim ctr As String
-        Dim ctr2 As String
+        Dim clientFolder As String
         ' Replace is case-sensitive, so the path must carry ddmPath exactly as stored.
         path2 = path.Replace(ddmPath, "")
-        ctr = Split(path2, "\")(2)
+        clientFolder = Split(path2, "\")(2)
 
-        ctr2 = ctr
-        Return ctr2
+        Return clientFolder
     End Function
 
     Public Function GetClientFoldersPathFromNode(ByVal tn As TreeNode) As String

@@ -26,11 +26,11 @@ Public Class DorteMexBatch
         GetPrivateProfileString("Belritec Document Manager", "Duplex", DirectDuplex, DuplexSetting, DuplexSetting.MaxCapacity, DDM.exeDir & "\DMSSetup.INI")
 
         ' checks the registry for last used setting
-        Dim todaydate As String = CType(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Belritec Software\Belritec DDM\Scanners", "Duplex", DuplexSetting.ToString), String)
-        If IsNothing(todaydate) Then
+        Dim duplexValue As String = CType(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Belritec Software\Belritec DDM\Scanners", "Duplex", DuplexSetting.ToString), String)
+        If IsNothing(duplexValue) Then
             DuplexCHK.Checked = False
         Else
-            If todaydate.Trim <> "0" Then DuplexCHK.Checked = True Else DuplexCHK.Checked = False
+            If duplexValue.Trim <> "0" Then DuplexCHK.Checked = True Else DuplexCHK.Checked = False
         End If
 
         'get login information
@@ -176,9 +176,9 @@ Public Class DorteMexBatch
             End While
             Rename(sPath, sPath.Replace("gwScan", "gwScan(" & i.ToString & ")"))
         End If
-        Dim noDialog As Long = CType(DuplexCHK.Checked, Integer)
+        Dim duplex As Long = CType(DuplexCHK.Checked, Integer)
         Dim thisScan As New Scan
-        Dim rtn As Long = thisScan.StartScan(1, sPath, noDialog)
+        Dim rtn As Long = thisScan.StartScan(1, sPath, duplex)
         If rtn = -1 Then
             Exit Sub
         End If

@@ -201,7 +201,7 @@ Public Class DorteMexJob
         Dim StrAnswer As New StringBuilder(512)
         Dim strPassword As String
         Dim objWS As GWAuthorize.WsOutput
-        Dim Base64Password As String
+        Dim encodedPassword As String
 
         ' The same buffer is reused for each read, and every call overwrites it.
         GetPrivateProfileString("PatchManager", "ACCT", "", StrAnswer, StrAnswer.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
@@ -231,8 +231,8 @@ Public Class DorteMexJob
         End If
         Try
             Dim client As New GWAuthorize.DorteMexAuthorizeServiceClient()
-            Base64Password = DorteMexBatch.Encode(strPassword)
-            objWS = client.GetGWAuthData(CInt(Val(strAccount)), Base64Password, "XML")
+            encodedPassword = DorteMexBatch.Encode(strPassword)
+            objWS = client.GetGWAuthData(CInt(Val(strAccount)), encodedPassword, "XML")
         Catch ex As Exception
             MsgBox("An error occured.  Unable to connect to DorteMex Authorization server.  Please check your netowrk connection and any security software that may be preventing communication.", MsgBoxStyle.Exclamation, "Login Error")
             ' The form stays open and login stays Nothing. Load treats this the same as an empty

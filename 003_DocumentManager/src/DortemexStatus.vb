@@ -70,15 +70,15 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
             Exit Sub
         End If
 
-        Dim Claws As GWAuthorize.DorteMexAuthorizeServiceClient
+        Dim authClient As GWAuthorize.DorteMexAuthorizeServiceClient
         Dim wsOut As GWAuthorize.WsOutput
         Dim gwPassCkec As String = pass
         Dim gwacctno As String = uId
 
         Try
-            Claws = New GWAuthorize.DorteMexAuthorizeServiceClient()
+            authClient = New GWAuthorize.DorteMexAuthorizeServiceClient()
             Dim pw As String = DorteMexBatch.Encode(gwPassCkec)
-            wsOut = Claws.GetGWAuthData(Val(gwacctno), pw, "XML")
+            wsOut = authClient.GetGWAuthData(Val(gwacctno), pw, "XML")
         Catch ex As Exception
             MsgBox("An error occured.  Unable to connect to DorteMex Authorization server.  Please check your netowrk connection and any security software that may be preventing communication.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Login Error")
             Exit Sub
@@ -119,7 +119,7 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
     Private Sub JobsLVW_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles JobsLVW.ColumnClick
 
-        Dim clickedCol As ColumnHeader = CType(Me.JobsLVW.Columns(e.Column), ColumnHeader)
+        Dim clickedCol As ColumnHeader = Me.JobsLVW.Columns(e.Column)
 
         Dim newSortOrder As SortOrder
 
@@ -246,12 +246,12 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
             Exit Sub
         End If
         ' An empty jobQueryCriteria asks the service for every job on the account.
-        Dim Claws As New DorteMex.DorteMex.PrimaryServicesClient
-        Claws.ClientCredentials.UserName.UserName = login 'UserID
-        Claws.ClientCredentials.UserName.Password = pw 'Password
+        Dim gwClient As New DorteMex.DorteMex.PrimaryServicesClient
+        gwClient.ClientCredentials.UserName.UserName = login 'UserID
+        gwClient.ClientCredentials.UserName.Password = pw 'Password
         Dim inpQuery As New jobQueryCriteria
 
-        Dim gwStatus As jobStatusQueryRsp = Claws.getJobStatus(inpQuery)
+        Dim gwStatus As jobStatusQueryRsp = gwClient.getJobStatus(inpQuery)
 
         If gwStatus.error Then
             MsgBox("Error code: " & gwStatus.errorCode.ToString & " Error Summary: " & gwStatus.errorSummary.ToString & " Error Detail: " & gwStatus.errorDetails.ToString)
@@ -290,9 +290,9 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
         Dim clientName As String
 
-        Dim Claws As New DorteMex.DorteMex.PrimaryServicesClient
-        Claws.ClientCredentials.UserName.UserName = login 'UserID
-        Claws.ClientCredentials.UserName.Password = pw 'Password
+        Dim gwClient As New DorteMex.DorteMex.PrimaryServicesClient
+        gwClient.ClientCredentials.UserName.UserName = login 'UserID
+        gwClient.ClientCredentials.UserName.Password = pw 'Password
 
         ' Each argument entry is "id|client name". The client name is used only in the error
         ' message.
@@ -300,7 +300,7 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
             Dim qc As New jobQueryCriteria
             clientName = job.Split("|")(1)
             qc.jobId = job.Split("|")(0)
-            Dim jobStatus As jobStatusQueryRsp = Claws.getJobStatus(qc)
+            Dim jobStatus As jobStatusQueryRsp = gwClient.getJobStatus(qc)
 
             If jobStatus.error Then
                 MsgBox("Error code: " & jobStatus.errorCode.ToString & " Summary: " & jobStatus.errorSummary.ToString & " Detail: " & qc.jobId & " " & clientName & " " & jobStatus.errorDetails.ToString)
@@ -423,12 +423,12 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
         Dim tokenRet As tokenInventoryRsp
         Dim tokenInv As tokenInventory
-        Dim Claws As New DorteMex.DorteMex.PrimaryServicesClient
-        Claws.ClientCredentials.UserName.UserName = login 'UserID
-        Claws.ClientCredentials.UserName.Password = pw 'Password
+        Dim gwClient As New DorteMex.DorteMex.PrimaryServicesClient
+        gwClient.ClientCredentials.UserName.UserName = login 'UserID
+        gwClient.ClientCredentials.UserName.Password = pw 'Password
 
         Try
-            tokenRet = Claws.getTokenInfo()
+            tokenRet = gwClient.getTokenInfo()
         Catch ex As Exception
             MsgBox("Unable to connect to DorteMex server.", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Connection Error")
             Exit Sub

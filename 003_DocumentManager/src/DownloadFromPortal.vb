@@ -87,7 +87,7 @@ Public Class DownloadFromPortal
     End Sub
 
     Public Function CallLoginService(ByVal suggestPath As String) As String
-        Dim response = New PortalService.PortalServiceSoapClient
+        Dim portalClient = New PortalService.PortalServiceSoapClient
         Dim responseText As String
 
         Dim serviceList As String = ""
@@ -119,7 +119,7 @@ Public Class DownloadFromPortal
         responseText = ""
 
         Try
-            responseText = response.ServiceEntry(serviceList, acctNumber, username, pwd, suggestPath)
+            responseText = portalClient.ServiceEntry(serviceList, acctNumber, username, pwd, suggestPath)
             xmlB = New PortalXML(responseText)
 
         Catch ex As System.ServiceModel.EndpointNotFoundException
@@ -302,7 +302,7 @@ Public Class DownloadFromPortal
 
     Private Function DownloadFile(ByVal filePath() As String, ByVal domainName As String) As UploadData
         Dim dlUpload As UploadData
-        Dim isOK, tFilePath As String
+        Dim fileName, tFilePath As String
         Dim fileBuffer() As Byte
         Dim adjName As String
         Dim vCpy As Integer
@@ -310,29 +310,29 @@ Public Class DownloadFromPortal
         'comb thru each file selsected for download
         For Each tFilePath In filePath
             'get just the file name
-            isOK = Path.GetFileName(tFilePath.Replace("\", Path.DirectorySeparatorChar)) ' a portal path, joined with \
+            fileName = Path.GetFileName(tFilePath.Replace("\", Path.DirectorySeparatorChar)) ' a portal path, joined with \
 
             'if file exists in client folder rename it.
-            Dim response = New PortalService.PortalServiceSoapClient
+            Dim portalClient = New PortalService.PortalServiceSoapClient
 
             ' The server path is split into folder and file name, e.g. "a/b/report.pdf" is sent as
             ' "a/b/" and "report.pdf".
-            Dim retStatus As String = response.DownloadFile(domainName, username, pwd, tFilePath.Replace(isOK, ""), isOK, fileBuffer, "YOUR_SERVICE_KEY")
+            Dim retStatus As String = portalClient.DownloadFile(domainName, username, pwd, tFilePath.Replace(fileName, ""), fileName, fileBuffer, "YOUR_SERVICE_KEY")
             vCpy = 0
-            adjName = isOK
+            adjName = fileName
 
             ' An existing name gets a counter before the extension: report.pdf, then
             ' report(0).pdf, report(1).pdf, until a free name is found, so no file in the folder
             ' is overwritten.
             Do While My.Computer.FileSystem.FileExists(Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), adjName))
-                adjName = isOK.Replace(Path.GetExtension(isOK), "(" & vCpy.ToString & ")" & Path.GetExtension(isOK))
+                adjName = fileName.Replace(Path.GetExtension(fileName), "(" & vCpy.ToString & ")" & Path.GetExtension(fileName))
                 vCpy = vCpy + 1
             Loop
 
             File.WriteAllBytes(Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), adjName), fileBuffer)
             ' Only the last file's status is returned, so the success message reflects that file
             ' alone.
-            dlUpload = New UploadData(retStatus, isOK, tFilePath, DlFileValues.DOWNLOAD_FILES)
+            dlUpload = New UploadData(retStatus, fileName, tFilePath, DlFileValues.DOWNLOAD_FILES)
         Next
 
         Return dlUpload

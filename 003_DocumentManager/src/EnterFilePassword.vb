@@ -21,11 +21,11 @@ Public Class EnterFilePassword
             End If
         End If
     End Sub
-    Public Sub New(p2 As String, passed As String)
+    Public Sub New(fileName As String, passed As String)
 
         ' This call is required by the designer.
         InitializeComponent()
-        FileNameTXT.Text = My.Computer.FileSystem.GetName(p2)
+        FileNameTXT.Text = My.Computer.FileSystem.GetName(fileName)
         ' Add any initialization after the InitializeComponent() call.
         lResult = 2
         compare = decryptLine(passed)
@@ -34,8 +34,8 @@ Public Class EnterFilePassword
         Return lResult
     End Function
     Public Function decryptLine(passed As String) As String
-        Dim encodingAscii As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252) ' the writer's ANSI (CreateFilePassword)
-        Dim result As Byte() = encodingAscii.GetBytes(Mid(passed, 9, 8))
+        Dim ansi As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252) ' the writer's ANSI (CreateFilePassword)
+        Dim result As Byte() = ansi.GetBytes(Mid(passed, 9, 8))
 
         Dim intArray(0 To 8) As Long
         Dim p As Long
@@ -45,6 +45,6 @@ Public Class EnterFilePassword
         For p = 0 To 7
             result(p) = result(p) - intArray(p)
         Next
-        decryptLine = encodingAscii.GetString(result)
+        decryptLine = ansi.GetString(result)
     End Function
 End Class

@@ -38,10 +38,10 @@ Public Class PortalClientList
     End Sub
 
 
-    Private Sub StorePortalName(ByVal p1 As String)
+    Private Sub StorePortalName(ByVal portalName As String)
         ' Existing .ddmpsp link files in the selected folder are removed first, so at most one
         ' remains; choosing the current client leaves none.
-        If p1 = DDM.DdmTree1.selectedClientFolder Then
+        If portalName = DDM.DdmTree1.selectedClientFolder Then
             'same client - remove any file that has a link to this client
             Try
                 Dim sPath As String = DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode)
@@ -57,7 +57,7 @@ Public Class PortalClientList
 
             ' The file name carries the link and its content is filler. For example,
             ' "C:\Clients\Acme\" and "Acme" give "C:\Clients\Acme\Acme.ddmpsp".
-            Dim sFN As String = IO.Path.Combine(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode), p1 & ".ddmpsp")
+            Dim sFN As String = IO.Path.Combine(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode), portalName & ".ddmpsp")
             Using sw As New IO.StreamWriter(sFN)
                 sw.Write("buffer")
             End Using

@@ -11,9 +11,7 @@ Public Class PortalPublicFolders
 
         Dim currentNode As Windows.Forms.TreeNode
 
-        Dim newNode As String = folderList(0)
-
-        currentNode = FoldersTVW.Nodes.Add(newNode.Split("\")(0))
+        currentNode = FoldersTVW.Nodes.Add(folderList(0).Split("\")(0))
         flist = folderList
 
         For Each folder As String In folderList

@@ -26,14 +26,14 @@ Public Class UnvPtchM
     Private Declare Function RTPatchApply32 Lib "patchw32.dll" Alias "RTPatchApply32@12" (ByVal cmdline As String, ByVal callback As callBackDelegate, ByVal WaitFlag As Integer) As Integer
     Private Declare Auto Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileString" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
     Private Sub GetGlobals()
-        Dim ini12Path, tempExpiration, tmpString As String
+        Dim ini12Path, defaultValue, tmpString As String
         Dim strReturn As New System.Text.StringBuilder(255)
         Dim message As String = ""
         ini12Path = Path.Combine(Application.StartupPath, "PtchMgr12.INI")
 
         If My.Computer.FileSystem.FileExists(ini12Path) Then
-            tempExpiration = ""
-            GetPrivateProfileString("PatchManager", "WindowTitle", tempExpiration, strReturn, strReturn.Capacity, ini12Path)
+            defaultValue = ""
+            GetPrivateProfileString("PatchManager", "WindowTitle", defaultValue, strReturn, strReturn.Capacity, ini12Path)
             If strReturn.ToString <> "" Then
                 tmpString = strReturn.ToString
                 Me.Text = tmpString
@@ -42,7 +42,7 @@ Public Class UnvPtchM
                 message = "Missing WindowTitle"
             End If
 
-            GetPrivateProfileString("PatchManager", "HostEXEName", tempExpiration, strReturn, strReturn.Capacity, ini12Path)
+            GetPrivateProfileString("PatchManager", "HostEXEName", defaultValue, strReturn, strReturn.Capacity, ini12Path)
             If strReturn.ToString <> "" Then
                 tmpString = strReturn.ToString
                 hostEXEName = tmpString
@@ -50,42 +50,42 @@ Public Class UnvPtchM
                 message = "Missing HostEXEName"
 
             End If
-            GetPrivateProfileString("PatchManager", "Components", tempExpiration, strReturn, strReturn.Capacity, ini12Path)
+            GetPrivateProfileString("PatchManager", "Components", defaultValue, strReturn, strReturn.Capacity, ini12Path)
             If strReturn.ToString <> "" Then
                 tmpString = strReturn.ToString
                 comp = tmpString.Split(","c)
             Else
                 message = "Missing Components"
             End If
-            GetPrivateProfileString("PatchManager", "ServerApp", tempExpiration, strReturn, strReturn.Capacity, ini12Path)
+            GetPrivateProfileString("PatchManager", "ServerApp", defaultValue, strReturn, strReturn.Capacity, ini12Path)
             If strReturn.ToString <> "" Then
                 tmpString = strReturn.ToString
                 connectInfo.serverApp = tmpString
             Else
                 message = "Missing ServerApp"
             End If
-            GetPrivateProfileString("PatchManager", "ServerDir", tempExpiration, strReturn, strReturn.Capacity, ini12Path)
+            GetPrivateProfileString("PatchManager", "ServerDir", defaultValue, strReturn, strReturn.Capacity, ini12Path)
             If strReturn.ToString <> "" Then
                 tmpString = strReturn.ToString
                 connectInfo.serverDir = tmpString
             Else
                 message = "Missing ServerDir"
             End If
-            GetPrivateProfileString("PatchManager", "ServerLog", tempExpiration, strReturn, strReturn.Capacity, ini12Path)
+            GetPrivateProfileString("PatchManager", "ServerLog", defaultValue, strReturn, strReturn.Capacity, ini12Path)
             If strReturn.ToString <> "" Then
                 tmpString = strReturn.ToString
                 connectInfo.serverLog = tmpString
             Else
                 message = "Missing ServerLog"
             End If
-            GetPrivateProfileString("PatchManager", "EFIN", tempExpiration, strReturn, strReturn.Capacity, ini12Path)
+            GetPrivateProfileString("PatchManager", "EFIN", defaultValue, strReturn, strReturn.Capacity, ini12Path)
             If strReturn.ToString <> "" Then
                 tmpString = strReturn.ToString
                 connectInfo.efin = tmpString
             Else
                 message = "Missing EFIN"
             End If
-            GetPrivateProfileString("PatchManager", "PWD", tempExpiration, strReturn, strReturn.Capacity, ini12Path)
+            GetPrivateProfileString("PatchManager", "PWD", defaultValue, strReturn, strReturn.Capacity, ini12Path)
             If strReturn.ToString <> "" Then
                 tmpString = strReturn.ToString
                 connectInfo.encPass = tmpString

@@ -73,16 +73,16 @@ Public Class UpdateManager
         Dim fileName As String
         notesDir = Path.Combine(notesDir, "SERVPACK", "NOTES")
         Dim lstSort As ListViewItem
-        Dim strName As StreamReader
+        Dim reader As StreamReader
         Try
             files = My.Computer.FileSystem.GetFiles(notesDir, FileIO.SearchOption.SearchTopLevelOnly, "*.txt")
             For Each fileName In files
                 lstSort = New ListViewItem()
-                strName = My.Computer.FileSystem.OpenTextFileReader(fileName)
-                sLine = strName.ReadLine()
+                reader = My.Computer.FileSystem.OpenTextFileReader(fileName)
+                sLine = reader.ReadLine()
                 ' The note's first line names it; only its file name without extension is shown.
                 lstSort.Text = Path.GetFileNameWithoutExtension(sLine)
-                sLine = strName.ReadLine()
+                sLine = reader.ReadLine()
                 ' The second line must begin with "Release Date: "; those 14 characters are cut
                 ' and the rest shown in the Date column.
                 lstSort.SubItems.Add(sLine.Remove(0, "Release Date: ".Length))
