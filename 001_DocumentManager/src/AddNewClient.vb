@@ -59,7 +59,7 @@ Public Class AddNewClient
         Dim possibleSubTypeFolder As String
         Dim possibleSubTypeFolderAndPath As String
         Dim DirectoryTXTFile As StreamWriter
-        Dim doc As Integer
+        Dim lineIndex As Integer
 
         ' Nothing is created when the Clients folder is missing.
         If My.Computer.FileSystem.DirectoryExists(aPath) Then
@@ -105,8 +105,8 @@ Public Class AddNewClient
             possibleSubTypeFolders = Split(possibleSubTypeFoldersLines, vbCrLf)
             ' Index 0 is skipped because the first template line is the client folder itself,
             ' created above. Parents must come before children in the template.
-            For doc = 1 To UBound(possibleSubTypeFolders)
-                possibleSubTypeFolder = possibleSubTypeFolders(doc)
+            For lineIndex = 1 To UBound(possibleSubTypeFolders)
+                possibleSubTypeFolder = possibleSubTypeFolders(lineIndex)
 
                 possibleSubTypeFolder = possibleSubTypeFolder.Replace("<CURYEAR>", "2014")
                 Try

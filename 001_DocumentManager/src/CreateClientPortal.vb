@@ -15,26 +15,26 @@ Public Class CreateClientPortal
         End If
 
         cFolder = clientFolder
-        Dim le As String = ""
-        Dim fi As String = ""
-        Dim ss As String = ""
+        Dim lastName As String = ""
+        Dim firstName As String = ""
+        Dim idDigits As String = ""
         If InStr(clientFolder, ", ") Then
-            le = clientFolder.Split(",")(0).Trim
-            clientFolder = clientFolder.Replace(le & ",", "")
-            fi = clientFolder.Split("(")(0).Trim
-            clientFolder = clientFolder.Replace(fi, "")
-            ' Example: "Doe, Jane (1234)" gives le "Doe", fi "Jane", ss "1234". A name without "("
+            lastName = clientFolder.Split(",")(0).Trim
+            clientFolder = clientFolder.Replace(lastName & ",", "")
+            firstName = clientFolder.Split("(")(0).Trim
+            clientFolder = clientFolder.Replace(firstName, "")
+            ' Example: "Doe, Jane (1234)" gives lastName "Doe", firstName "Jane", idDigits "1234". A name without "("
             ' or fewer than four characters after it throws here.
-            ss = clientFolder.Split("(")(1).Substring(0, 4)
+            idDigits = clientFolder.Split("(")(1).Substring(0, 4)
         Else
             ' Without ", " the folder is read as "First (1234...)" and the last name stays empty.
-            fi = clientFolder.Split("(")(0).Trim
-            clientFolder = clientFolder.Replace(fi & " (", "")
-            ss = clientFolder.Substring(0, 4)
+            firstName = clientFolder.Split("(")(0).Trim
+            clientFolder = clientFolder.Replace(firstName & " (", "")
+            idDigits = clientFolder.Substring(0, 4)
         End If
-        LastTXT.Text = le
-        FirstTXT.Text = fi
-        SSNTXT.Text = ss
+        LastTXT.Text = lastName
+        FirstTXT.Text = firstName
+        SSNTXT.Text = idDigits
     End Sub
     Public ReadOnly Property getResult() As String
         Get

@@ -10,7 +10,7 @@ Partial Public Class DDM
     ''' Window handle of the one Backup form allowed open at a time; it starts as zero, which
     ''' matches no window.
     ''' </summary>
-    Private k As IntPtr
+    Private childBackup As IntPtr
 
     Private Sub DeleteDocumentToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles DeleteDocumentToolStripMenuItem.Click
 
@@ -22,12 +22,12 @@ Partial Public Class DDM
 
         ' The password is checked against the first selected file only, and that result covers
         ' every file in the selection.
-        Dim filetype As String = DdmListView1.SelectedItems(0).SubItems(5).Text
+        Dim selectedFile As String = DdmListView1.SelectedItems(0).SubItems(5).Text
 
-        Dim passed As Long = CheckPassword(filetype)
+        Dim passwordResult As Long = CheckPassword(selectedFile)
 
         ' Any positive result cancels the whole delete before any file is touched.
-        If passed > 0 Then Exit Sub
+        If passwordResult > 0 Then Exit Sub
 
         For Each item As ListViewItem In DdmListView1.SelectedItems
             Dim dmsFileName As String = item.SubItems(5).Text
@@ -185,8 +185,8 @@ Partial Public Class DDM
     Private Sub GetSettings(ByVal onOpen As Boolean)
         Dim records(0) As String
 
-        Dim maxi As Long
-        Dim ProDir As New StringBuilder(512)
+        Dim savedSize As Long
+        Dim maximizedValue As New StringBuilder(512)
 
 
         ' Each line of the file becomes a status choice, with an empty entry first. The last split
@@ -208,22 +208,22 @@ Partial Public Class DDM
 
             ' GetValue returns Nothing when the key itself is missing, which converts to 0; zero
             ' keeps the designer size.
-            maxi = CType(Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Fabrikam Labs\DDM", "Width", 800), Long)
-            If maxi <> 0 Then Width = maxi
+            savedSize = CType(Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Fabrikam Labs\DDM", "Width", 800), Long)
+            If savedSize <> 0 Then Width = savedSize
 
-            maxi = CType(Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Fabrikam Labs\DDM", "Height", 600), Long)
+            savedSize = CType(Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Fabrikam Labs\DDM", "Height", 600), Long)
 
-            If maxi <> 0 Then Height = maxi
+            If savedSize <> 0 Then Height = savedSize
             ' The restored size is clamped to at least 700 x 400.
             If Me.Width < 700 Then Me.Width = 700
 
             If Me.Height < 400 Then Me.Height = 400
 
-            GetPrivateProfileString("Dimensions", "Maximized", "0", ProDir, ProDir.MaxCapacity, Path.Combine(exeDir, "DMSSetup.INI"))
+            GetPrivateProfileString("Dimensions", "Maximized", "0", maximizedValue, maximizedValue.MaxCapacity, Path.Combine(exeDir, "DMSSetup.INI"))
 
             ' Val of "-1" is nonzero and counts as True; "0" or an unreadable value keeps the
             ' normal state.
-            If CDbl(Val(ProDir.ToString.Trim)) Then WindowState = FormWindowState.Maximized
+            If CDbl(Val(maximizedValue.ToString.Trim)) Then WindowState = FormWindowState.Maximized
 
 
         End If
@@ -282,11 +282,11 @@ Partial Public Class DDM
     End Sub
 
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
-        Dim sSteering As String = TextBox1.Text
+        Dim searchText As String = TextBox1.Text
 
-        If IsNothing(sSteering) = False Then
-            If sSteering <> "" Then
-                DdmTree1.Search(sSteering)
+        If IsNothing(searchText) = False Then
+            If searchText <> "" Then
+                DdmTree1.Search(searchText)
             End If
 
         End If
@@ -302,11 +302,11 @@ Partial Public Class DDM
         Dim myBackup As New Backup(DdmTree1.SelectedNode.FullPath)
         ' FromHandle returns Nothing once the previous Backup window is gone, so a new one is
         ' opened. Otherwise the existing one is brought forward.
-        If Control.FromHandle(k) Is Nothing Then
-            k = myBackup.Handle
+        If Control.FromHandle(childBackup) Is Nothing Then
+            childBackup = myBackup.Handle
             myBackup.Show()
         Else
-            Control.FromHandle(k).BringToFront()
+            Control.FromHandle(childBackup).BringToFront()
         End If
 
     End Sub

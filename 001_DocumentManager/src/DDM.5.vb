@@ -32,9 +32,9 @@ Partial Public Class DDM
         dLine = 0
         ReDim dLines(-1)
         Select Case datAction
-            Case 1 To 3
+            Case DAT_DESCRIPTION To DAT_VERIFY
                 Select Case datAction
-                    Case 1
+                    Case DAT_DESCRIPTION
                         datFileNum = FreeFile()
                         FileOpen(datFileNum, datFile, OpenMode.Input)
                         Do Until EOF(datFileNum)
@@ -52,7 +52,7 @@ Partial Public Class DDM
                             PrintLine(datFileNum, dLines(i))
                         Next i
                         FileClose(datFileNum)
-                    Case 2
+                    Case DAT_STATUS
                         'ADD DESCRIPTION
                         datFileNum = FreeFile()
                         FileOpen(datFileNum, datFile, OpenMode.Input)
@@ -78,7 +78,7 @@ Partial Public Class DDM
                             PrintLine(datFileNum, dLines(i))
                         Next i
                         FileClose(datFileNum)
-                    Case 3
+                    Case DAT_VERIFY
                 End Select
             Case Else
                 datFileNum = FreeFile()
@@ -106,7 +106,7 @@ Partial Public Class DDM
             End If
 
             AddDatInfo(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace( _
-                System.IO.Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), 3, "")
+                System.IO.Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), DAT_VERIFY, "")
             propertiesScreen = New DisplayProperties(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace(System.IO.Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"))
             propertiesScreen.ShowDialog()
             ReDim statusList(0)
@@ -134,7 +134,7 @@ Partial Public Class DDM
                                                                             DropDownItemClicked
         If Not (DdmListView1.SelectedItems.Count = 0) Then
             AddDatInfo(DdmListView1.SelectedItems(0).SubItems(5).Text.Replace( _
-               System.IO.Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), 2, _
+               System.IO.Path.GetExtension(DdmListView1.SelectedItems(0).SubItems(5).Text), ".dat"), DAT_STATUS, _
                StatusToolStripMenuItem.DropDownItems.IndexOf(e.ClickedItem()))
         End If
         Me.DdmListView1.ShowFiles(Me.DdmTree1.getPathFromNode(Me.DdmTree1.SelectedNode))

@@ -114,7 +114,7 @@ Partial Public Class DDM
 
       Try
 
-         strB = portal.ServiceEntry(dataB, CInt(accountNumber.ToString), "", "", "")
+         strB = portal.ServiceEntry(dataB, accountNumber, "", "", "")
          expXML = New PortalXML(strB)
 
 
@@ -256,7 +256,7 @@ Partial Public Class DDM
 
       Try
 
-         strB = portal.ServiceEntry(dataB, CInt(accountNumber.ToString), "", "", "")
+         strB = portal.ServiceEntry(dataB, accountNumber, "", "", "")
          expXML = New PortalXML(strB)
 
 

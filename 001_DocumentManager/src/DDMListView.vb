@@ -36,7 +36,7 @@ Public Class DDMListView
         Me.BeginUpdate()
         ' The data folder's CLIENTS folder, compared case-insensitively and with any trailing
         ' backslash ignored, is left as an empty list, since the items were already cleared above.
-        If passedFolder.ToUpper <> CStr(DDM.dataPath.ToUpper.TrimEnd("\"c) & "\CLIENTS") Then
+        If passedFolder.ToUpper <> DDM.dataPath.ToUpper.TrimEnd("\"c) & "\CLIENTS" Then
             Dim dirInfo As New DirectoryInfo(passedFolder)
             Dim fileInfo As FileInfo
             Dim fileInfoArrayBP() As FileInfo
@@ -53,7 +53,7 @@ Public Class DDMListView
                 Dim extension As String
                 Dim desc As String = ""
                 Dim descrip As String = ""
-                Dim dateCreated As String = ""
+                Dim statusIndex As String = ""
                 Dim status As String = ""
                 ' A name ending in DLF is a link file. Its type shows the first three characters
                 ' of its first line, e.g. "Linked - doc File".
@@ -81,7 +81,7 @@ Public Class DDMListView
                             Do While EOF(f) = False
                                 Input(f, desc)
                                 Input(f, descrip)
-                                Input(f, dateCreated)
+                                Input(f, statusIndex)
                                 If desc = "Description" Then Exit Do
                             Loop
                         Catch ex As Exception
@@ -94,21 +94,21 @@ Public Class DDMListView
 
                     End If
                 End If
-                Dim dateFile As New ListViewItem(Path.GetFileNameWithoutExtension(fileInfo.Name))
-                dateFile.SubItems.Add(extension & " File")
-                dateFile.SubItems.Add(fileInfo.LastWriteTime.ToString)
-                dateFile.SubItems.Add(descrip)
+                Dim fileItem As New ListViewItem(Path.GetFileNameWithoutExtension(fileInfo.Name))
+                fileItem.SubItems.Add(extension & " File")
+                fileItem.SubItems.Add(fileInfo.LastWriteTime.ToString)
+                fileItem.SubItems.Add(descrip)
                 ' The third field is used as an index into the status menu's items. "2" shows the
                 ' third item's text. With no companion file it stays "", Val gives 0, and the
                 ' first item shows whenever the menu has any items.
-                If DDM.StatusToolStripMenuItem.DropDownItems.Count > CInt(Val(dateCreated)) And Val(dateCreated) >= 0 Then
-                    status = DDM.StatusToolStripMenuItem.DropDownItems(CInt(Val(dateCreated))).Text
+                If DDM.StatusToolStripMenuItem.DropDownItems.Count > CInt(Val(statusIndex)) And Val(statusIndex) >= 0 Then
+                    status = DDM.StatusToolStripMenuItem.DropDownItems(CInt(Val(statusIndex))).Text
                 End If
-                dateFile.SubItems.Add(status)
+                fileItem.SubItems.Add(status)
                 ' The full path goes in column 5, which is hidden below and read back by ItemDrag.
-                dateFile.SubItems.Add(fileInfo.FullName)
+                fileItem.SubItems.Add(fileInfo.FullName)
 
-                Me.Items.Add(dateFile)
+                Me.Items.Add(fileItem)
             Next fileInfo
             dirInfo = Nothing
             fileInfo = Nothing
@@ -128,7 +128,7 @@ Public Class DDMListView
         Me.EndUpdate()
     End Sub
 
-    Private Sub DDMTree_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
+    Private Sub DDMListView_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         ' While this button is hidden the effect stays None, so nothing can be dropped.
         If DDM.TSB_Drag_On.Visible Then
             ' KeyState bit 2 is the right mouse button. A right-button drop opens the Copy/Move
@@ -196,10 +196,7 @@ Public Class DDMListView
         moveFlag = False
         ShowFiles(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode))
     End Sub
-    ''' <summary>
-    ''' This handles KeyDown despite its name.
-    ''' </summary>
-    Private Sub DDMListView_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub DDMListView_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Enter

@@ -491,9 +491,7 @@ foundNode:
     ''' Every node's Tag holds its absolute folder path.
     ''' </summary>
     Public Function getPathFromNode(ByVal tn As TreeNode) As String
-        Dim path As String
-        path = tn.Tag.ToString
-        Return path
+        Return tn.Tag.ToString
     End Function
 #End Region
 
@@ -649,11 +647,11 @@ foundNode:
     End Sub
     Private Sub MoveDragItem_Click(sender As Object, e As System.EventArgs) Handles MoveDragMenuItem.Click
         Dim TargetNode As TreeNode = DragDropContext1.destinationNode
-        For Each screenShot As String In DragDropContext1.files
+        For Each droppedFile As String In DragDropContext1.files
             Try
-                My.Computer.FileSystem.MoveFile(screenShot, Path.Combine(getPathFromNode(DragDropContext1.destinationNode), System.IO.Path.GetFileName(screenShot)))
+                My.Computer.FileSystem.MoveFile(droppedFile, Path.Combine(getPathFromNode(DragDropContext1.destinationNode), System.IO.Path.GetFileName(droppedFile)))
             Catch ex As Exception
-                MsgBox("An error occured trying to copy " & screenShot & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
+                MsgBox("An error occured trying to copy " & droppedFile & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
             End Try
         Next
         TargetNode.BackColor = If(TargetNode.Parent Is Nothing, BackColor, TargetNode.Parent.BackColor) ' a client's root has no parent
@@ -665,11 +663,11 @@ foundNode:
 
     Private Sub CopyDragItem_Click(sender As Object, e As System.EventArgs) Handles CopyDragMenuItem.Click
         Dim TargetNode As TreeNode = DragDropContext1.destinationNode
-        For Each screenShot As String In DragDropContext1.files
+        For Each droppedFile As String In DragDropContext1.files
             Try
-                My.Computer.FileSystem.CopyFile(screenShot, Path.Combine(getPathFromNode(DragDropContext1.destinationNode), System.IO.Path.GetFileName(screenShot)))
+                My.Computer.FileSystem.CopyFile(droppedFile, Path.Combine(getPathFromNode(DragDropContext1.destinationNode), System.IO.Path.GetFileName(droppedFile)))
             Catch ex As Exception
-                MsgBox("An error occured trying to copy " & screenShot & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
+                MsgBox("An error occured trying to copy " & droppedFile & " to " & DDM.DdmTree1.SelectedNode.Text & ".  " & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "Drag and Drop Error")
             End Try
         Next
         TargetNode.BackColor = If(TargetNode.Parent Is Nothing, BackColor, TargetNode.Parent.BackColor) ' a client's root has no parent

@@ -184,14 +184,14 @@ Public Class DorteMexJob
 
     Private Sub getLoginInfo()
         Dim sb As New StringBuilder(512)
-        Dim encString As String = ""
+        Dim strAccount As String = ""
         Dim pwString As String = ""
         ' The same buffer is reused for each read. A missing key yields the "" default.
         GetPrivateProfileString("PatchManager", "ACCT", "", sb, sb.MaxCapacity, DDM.exeDir & "\PatchManager.INI")
         If sb.ToString.Trim = "" Then
-            encString = ""
+            strAccount = ""
         Else
-            encString = sb.ToString.Trim
+            strAccount = sb.ToString.Trim
         End If
         GetPrivateProfileString("PatchManager", "PWD", "", sb, sb.MaxCapacity, DDM.exeDir & "\PatchManager.INI")
         If sb.ToString.Trim = "" Then
@@ -201,7 +201,7 @@ Public Class DorteMexJob
         End If
 
         ' Val of a non-numeric account gives 0, so such an account is rejected like a missing one.
-        If pwString = "" Or encString = "" Or Val(encString) = 0 Then
+        If pwString = "" Or strAccount = "" Or Val(strAccount) = 0 Then
             MsgBox("Missing login information.  Please go to Setup>Options and enter a valid account number and password.", MsgBoxStyle.Exclamation, "Login Error")
             Me.Close()
             Exit Sub
@@ -216,12 +216,12 @@ Public Class DorteMexJob
 
 
         Dim theClient As GWAuthorize.DorteMexAuthorizeServiceClient
-        Dim encustring As String
+        Dim encodedPassword As String
         Dim theResult As GWAuthorize.WsOutput
         Try
             theClient = New GWAuthorize.DorteMexAuthorizeServiceClient
-            encustring = DorteMexBatch.Encode(pwString)
-            theResult = theClient.GetGWAuthData(CInt(Val(encString)), encustring, "XML")
+            encodedPassword = DorteMexBatch.Encode(pwString)
+            theResult = theClient.GetGWAuthData(CInt(Val(strAccount)), encodedPassword, "XML")
         Catch ex As Exception
             MsgBox("An error occured.  Unable to connect to DorteMex Authorization server.  Please check your netowrk connection and any security software that may be preventing communication.", MsgBoxStyle.Exclamation, "Login Error")
             Exit Sub

@@ -148,9 +148,9 @@ Class DortemexStatus
         'Get job parameters.  (SSN, type, email, filename, user, readyToSend, createdDate)
         'Does this combination exist?
         Dim gw As GWJobToSend           'Stores the parsed GWSaved ID and type from the filename
-        If My.Computer.FileSystem.GetFiles(DirectCast(DDM.dbfPath.TrimEnd("\"c) & "\DorteMex", String), FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*").Count > 0 Then
+        If My.Computer.FileSystem.GetFiles(DDM.dbfPath.TrimEnd("\"c) & "\DorteMex", FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*").Count > 0 Then
             'build new gwjob object from existing file
-            gw = New GWJobToSend(Path.GetFileName(My.Computer.FileSystem.GetFiles(DirectCast(DDM.dbfPath.TrimEnd("\"c) & "\DorteMex", String), FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*")(0)))
+            gw = New GWJobToSend(Path.GetFileName(My.Computer.FileSystem.GetFiles(DDM.dbfPath.TrimEnd("\"c) & "\DorteMex", FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*")(0)))
         End If
 
 
@@ -354,10 +354,10 @@ Class DortemexStatus
     End Sub
 
     ''' <summary>
-    ''' This handles Enter, not DropDown, so the selection restored on "No" is the one held when the
+    ''' Handles Enter, so the selection restored on "No" is the one held when the
     ''' combobox got focus.
     ''' </summary>
-    Private Sub WhichClientCMB_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles WhichClientCMB.Enter
+    Private Sub WhichClientCMB_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles WhichClientCMB.Enter
         previousCMBSelection = WhichClientCMB.SelectedItem
     End Sub
 
@@ -634,12 +634,12 @@ Class DortemexStatus
                 'Add the ZipFilePath to the GWJobTosend (need the job SSN)
                 'Create one zip file called gwtosend.zip.  This will combine all the listed files and upload them to the server.
 
-                Dim clientname As WhichClientCMBItem = DirectCast(WhichClientCMB.Items(WhichClientCMB.FindString(item.SubItems(1).Text)), WhichClientCMBItem)
+                Dim clientItem As WhichClientCMBItem = DirectCast(WhichClientCMB.Items(WhichClientCMB.FindString(item.SubItems(1).Text)), WhichClientCMBItem)
 
                 'Make sure directory path exists
-                If My.Computer.FileSystem.DirectoryExists(clientname.Path & "\DorteMex") = False Then
+                If My.Computer.FileSystem.DirectoryExists(clientItem.Path & "\DorteMex") = False Then
                     Try
-                        My.Computer.FileSystem.CreateDirectory(clientname.Path & "\DorteMex")
+                        My.Computer.FileSystem.CreateDirectory(clientItem.Path & "\DorteMex")
                     Catch ex As Exception
                         MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
                         Exit Sub
@@ -647,7 +647,7 @@ Class DortemexStatus
                 End If
 
                 'Create file
-                Dim zipFilePath As String = clientname.Path & "\DorteMex" & "\gwtosend.zip"
+                Dim zipFilePath As String = clientItem.Path & "\DorteMex" & "\gwtosend.zip"
                 Try
                     Using zip As ZipFile = New ZipFile
                         'Add files to zip
@@ -714,7 +714,7 @@ Class DortemexStatus
         sortedColumn = clickedColumn
         sortingOrder = sortDirection
 
-        Me.JobsLVW.ListViewItemSorter = New GWLVWSort(CInt(e.Column), sortDirection)
+        Me.JobsLVW.ListViewItemSorter = New GWLVWSort(e.Column, sortDirection)
         Me.JobsLVW.Sort()
     End Sub
 
@@ -757,7 +757,7 @@ Class DortemexStatus
         JobsLVW.Items.Clear()
         Dim jobListasString As String
         ' The box reads "Hide downloaded jobs", so Checked means hide.
-        Dim x As Boolean = Me.ShowCompleteCHK.Checked
+        Dim hideDownloaded As Boolean = Me.ShowCompleteCHK.Checked
         If My.Computer.FileSystem.FileExists(DDM.dbfPath.TrimEnd("\"c) & "\GW.CFG") Then
             jobListasString = My.Computer.FileSystem.ReadAllText(DDM.dbfPath.TrimEnd("\"c) & "\GW.CFG")
             ' A trailing CRLF leaves an empty last element, which the Trim test skips.
@@ -768,7 +768,7 @@ Class DortemexStatus
                 If line.Trim <> "" Then
                     ' A non-blank line needs at least three fields, or reading the status fails.
                     Dim splitline() As String = Split(line, "><")
-                    If (splitline(2) = "Downloaded" And x) Then
+                    If (splitline(2) = "Downloaded" And hideDownloaded) Then
                         Continue For
                     End If
                     Dim LVI As New ListViewItem
@@ -843,15 +843,15 @@ Class DortemexStatus
         Dim pc As New DorteMex.DorteMex.PrimaryServicesClient
         pc.ClientCredentials.UserName.UserName = login
         pc.ClientCredentials.UserName.Password = pw
-        Dim Jobname As String
+        Dim clientFolder As String
         For Each jobitm As String In e.Argument
 
             Dim listcriteria As New DorteMex.DorteMex.jobQueryCriteria
-            Jobname = jobitm.Split("|"c)(1)
+            clientFolder = jobitm.Split("|"c)(1)
             listcriteria.jobId = jobitm.Split("|"c)(0)
             Dim jobstatusrsp As DorteMex.DorteMex.jobStatusQueryRsp = pc.getJobStatus(listcriteria)
             If jobstatusrsp.error Then
-                MsgBox("Error code: " & jobstatusrsp.errorCode.ToString & " Summary: " & jobstatusrsp.errorSummary.ToString & " Detail: " & listcriteria.jobId & " " & Jobname & " " & jobstatusrsp.errorDetails.ToString)
+                MsgBox("Error code: " & jobstatusrsp.errorCode.ToString & " Summary: " & jobstatusrsp.errorSummary.ToString & " Detail: " & listcriteria.jobId & " " & clientFolder & " " & jobstatusrsp.errorDetails.ToString)
             Else
                 Dim ar As DorteMex.DorteMex.job() = jobstatusrsp.jobs
                 For Each job As DorteMex.DorteMex.job In ar
@@ -930,13 +930,13 @@ Class DortemexStatus
                     lvItmArray(lvItmArray.GetUpperBound(0)) = lvItm
                 End If
             Next
-            Dim GWpath As New GWDownload(lvItmArray, login, pw)
-            GWpath.ShowDialog()
+            Dim downloadForm As New GWDownload(lvItmArray, login, pw)
+            downloadForm.ShowDialog()
             Dim loopHit As Boolean = False
             ' Each entry is "jobId|downloadPath". The matching GW.CFG line gets status Downloaded,
             ' field 4 today's date and field 6 the path, so it needs at least seven fields. The
             ' file is rewritten once per entry.
-            For Each downloadedItem As String In GWpath.downloaded
+            For Each downloadedItem As String In downloadForm.downloaded
                 ' find the item in the GW.cfg file - replace the status, completed date and path in the GW.CFG file.
                 If My.Computer.FileSystem.FileExists(DDM.dbfPath.TrimEnd("\"c) & "\GW.CFG") Then
                     Dim lines() As String = System.IO.File.ReadAllLines(DDM.dbfPath.TrimEnd("\"c) & "\GW.CFG")
@@ -972,10 +972,10 @@ Class DortemexStatus
                 lvItmArray(lvItmArray.GetUpperBound(0)) = lvItm
             End If
         Next
-        Dim GWpath As New GWDownload(lvItmArray, login, pw)
-        GWpath.ShowDialog()
+        Dim downloadForm As New GWDownload(lvItmArray, login, pw)
+        downloadForm.ShowDialog()
         Dim loopHit As Boolean = False
-        For Each downloadedItem As String In GWpath.downloaded
+        For Each downloadedItem As String In downloadForm.downloaded
             ' find the item in the GW.cfg file - replace the status, completed date and path in the GW.CFG file.
             If My.Computer.FileSystem.FileExists(DDM.dbfPath.TrimEnd("\"c) & "\GW.CFG") Then
                 Dim lines() As String = System.IO.File.ReadAllLines(DDM.dbfPath.TrimEnd("\"c) & "\GW.CFG")
@@ -985,8 +985,7 @@ Class DortemexStatus
                     If t1(0).Trim = downloadedItem.Split("|"c)(0).Trim Then
                         t1(2) = "Downloaded"
                         t1(4) = Date.Now.Date.ToString
-                        Dim pathx As String = downloadedItem.Split("|"c)(1)
-                        t1(6) = pathx
+                        t1(6) = downloadedItem.Split("|"c)(1)
                         lines(i) = Join(t1, "><")
                     End If
                 Next
@@ -1120,12 +1119,12 @@ Class DortemexStatus
     End Sub
 
     Private Sub BackgroundWorker2_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
-        Dim DrvLetter As String = DDM.dataPath
-        If DrvLetter.Contains("#") Then
+        Dim dataRoot As String = DDM.dataPath
+        If dataRoot.Contains("#") Then
             ' A data path ending in "#" is reduced to a plain folder. For example, "X:\DATA#\"
             ' becomes "X:\DATA".
-            DrvLetter = DrvLetter.TrimEnd("\"c)
-            DrvLetter = DrvLetter.TrimEnd("#"c)
+            dataRoot = dataRoot.TrimEnd("\"c)
+            dataRoot = dataRoot.TrimEnd("#"c)
         End If
         ' Substring(2) drops the first two characters, so a four-character tax year gives its last
         ' two digits.
@@ -1150,8 +1149,8 @@ Class DortemexStatus
                 ' characters that is 50+1+4+50+22 = 127 bytes per record. The field order must
                 ' match the file exactly, or every later record is misread.
                 Dim partialstr As Char() = New Char(49) {}
-                Dim tmpID As Char() = New Char(49) {}
-                Dim gw As Char() = New Char(21) {}
+                Dim streetChars As Char() = New Char(49) {}
+                Dim trailerChars As Char() = New Char(21) {}
                 Dim lastName As String
                 Dim street As String
                 Dim filingStatus As Char
@@ -1164,15 +1163,15 @@ Class DortemexStatus
                     lastName = New String(partialstr)
                     filingStatus = br.ReadChar ' Take the 1st character (8th element) ;; filing status
                     ssnfromdisk = br.ReadUInt32 ' Take the next 8 Characters (9-16)  ; id Num
-                    tmpID = br.ReadChars(50) 'Take the next 50 characters (17-68)  ;; street
-                    street = New String(tmpID)
-                    gw = br.ReadChars(22) 'Take the last 22 characters DND -5
+                    streetChars = br.ReadChars(50) 'Take the next 50 characters (17-68)  ;; street
+                    street = New String(streetChars)
+                    trailerChars = br.ReadChars(22) 'Take the last 22 characters DND -5
                     ssn = GWDownload.encryptSSN(ssnfromdisk.ToString)
                     If DDM.intOrExt = False Then 'Internal
                         ' The id is padded to nine digits and its last digit picks the subfolder.
                         ' For example, 12345 becomes "000012345", so the path is
-                        ' DrvLetter\5\<encSSN>\documents.
-                        clientPath = DrvLetter.TrimEnd("\"c) & "\" & ssnfromdisk.ToString("000000000").Last & "\" & ssn & "\documents"
+                        ' dataRoot\5\<encSSN>\documents.
+                        clientPath = dataRoot.TrimEnd("\"c) & "\" & ssnfromdisk.ToString("000000000").Last & "\" & ssn & "\documents"
                     Else
                         clientPath = EDMMGR(ssnfromdisk.ToString)
                     End If

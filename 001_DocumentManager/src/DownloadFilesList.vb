@@ -16,20 +16,20 @@ Public Class DownloadFilesList
         Me.Text = "Folder List For " & clientName
         ' Add any initialization after the InitializeComponent() call.
         flist = folderList
-        Dim i1 As String 'the actual string
-        Dim i2, i3 As Long 'number of folder layers to strip from the start of the path, loop counter
+        Dim displayPath As String 'the actual string
+        Dim segmentsToDrop, i3 As Long 'number of folder layers to strip from the start of the path, loop counter
         For Each tmpStr As String In folderList
-            i1 = tmpStr
-            i2 = 1
-            If i1.ToUpper.StartsWith("USERS") = True Then
-                i2 = 3
+            displayPath = tmpStr
+            segmentsToDrop = 1
+            If displayPath.ToUpper.StartsWith("USERS") = True Then
+                segmentsToDrop = 3
             End If
             ' Drops the leading path segments: "Smith\Tax\a.pdf" shows as "Tax\a.pdf"; paths
             ' starting with USERS drop three segments.
-            For i3 = 1 To i2
-                i1 = Mid(i1, i1.ToUpper.IndexOf("\") + Len("\") + 1)
+            For i3 = 1 To segmentsToDrop
+                displayPath = Mid(displayPath, displayPath.ToUpper.IndexOf("\") + Len("\") + 1)
             Next
-            FolderLVW.Items.Add(i1)
+            FolderLVW.Items.Add(displayPath)
         Next
 
         FolderLVW.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)

@@ -189,7 +189,7 @@ nextjob:
     ''' <summary>
     ''' Handles Shown, so the worker starts only after the form is visible.
     ''' </summary>
-    Private Sub GWUpload_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub GWUpload_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
         If True Then
             Try
 

@@ -41,10 +41,10 @@ Public Class PortalClientList
     End Sub
     ''' <summary>
     ''' Removes every .ddmpsp marker in the selected node's client folder. A new marker named after
-    ''' p1 is written only when p1 differs from selectedClientFolder.
+    ''' portalName is written only when portalName differs from selectedClientFolder.
     ''' </summary>
-    Private Sub StorePortalName(ByVal p1 As String)
-        If p1 = DDM.DdmTree1.selectedClientFolder Then
+    Private Sub StorePortalName(ByVal portalName As String)
+        If portalName = DDM.DdmTree1.selectedClientFolder Then
             'same client, delete portal.ddmpsp file in folder.ddmp
             Try
                 ' Kill throws when no file matches the pattern, so an already-empty folder is
@@ -54,12 +54,12 @@ Public Class PortalClientList
             End Try
         Else
             'different client then angle type, delete portal.ddmpsp file in old folder.ddmp and
-            'create new one in new folder.ddmp with p1 portal name
+            'create new one in new folder.ddmp with portalName portal name
             Try
                 Kill(IO.Path.Combine(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode), "*.ddmpsp"))
             Catch ex As Exception
             End Try
-            Dim str As String = IO.Path.Combine(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode), p1 & ".ddmpsp")
+            Dim str As String = IO.Path.Combine(DDM.DdmTree1.GetClientFoldersPathFromNode(DDM.DdmTree1.SelectedNode), portalName & ".ddmpsp")
 
             ' Only the file name carries the portal name. The "buffer" content is never read here.
             Using sw As New IO.StreamWriter(str)

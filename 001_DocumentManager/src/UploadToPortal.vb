@@ -145,9 +145,9 @@ Public Class UploadToPortal
             Return "\DONTCALL\"
         End If
 
-        Dim empty As String() = PXML.FolderList
+        Dim fileFolders As String() = PXML.FolderList
         Dim retValue As Long
-        If empty IsNot Nothing Then
+        If fileFolders IsNot Nothing Then
             retValue = 1
         Else
             retValue = 2
@@ -164,7 +164,7 @@ Public Class UploadToPortal
                 End If
                 Return "\DONTCALL\"
             Case 1 'Get the folder names and select
-                Dim pfl As New PortalFolderList(empty)
+                Dim pfl As New PortalFolderList(fileFolders)
                 pfl.ShowDialog()
                 Dim sendEmail As Boolean = pfl.SendEmailCHK.Checked
                 uploadPath = pfl.sResult
