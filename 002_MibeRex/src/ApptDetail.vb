@@ -455,7 +455,7 @@ Public Class ApptDetail
         Dim checkTempID1 As String
         Dim checkTempID2 As String
         Dim checkTempID3 As String
-        Dim checkPrep As String
+        Dim checkRecurGUID As String
         Dim checkApptNumber As Int32
         Dim newPrepBatchID As System.Guid
         Dim checkApptStartDate As Date
@@ -580,8 +580,8 @@ Public Class ApptDetail
                 SetSaveProperties()
                 oSaveAppointment.SaveSingleRow()
                 checkTempID1 = oSaveAppointment.oldAppt.groupGUID
-                checkPrep = oSaveAppointment.oldAppt.recurrenceGUID
-                oSaveAppointment.saveRecurGUIDToExistGroupRows(checkTempID1, checkPrep)
+                checkRecurGUID = oSaveAppointment.oldAppt.recurrenceGUID
+                oSaveAppointment.saveRecurGUIDToExistGroupRows(checkTempID1, checkRecurGUID)
                 oSaveAppointment.SaveRecurRows()
                 ' SaveGroupRows starts from the first occurrence, so the dates and preparer
                 ' captured by SetSaveProperties are copied back over whatever SaveRecurRows left
@@ -600,8 +600,8 @@ Public Class ApptDetail
                 checkApptStartDate = oSaveAppointment.oldAppt.StartDate
                 ' Val of a blank box is 0. The number is used as an index into mainWindow.items.
                 checkApptNumber = Val(RecordNumberTXT.Text)
-                checkPrep = mainWindow.items.Item(checkApptNumber).recurrenceGUID
-                oSaveAppointment.saveRecurGUIDToExistGroupRows(checkTempID1, checkPrep)
+                checkRecurGUID = mainWindow.items.Item(checkApptNumber).recurrenceGUID
+                oSaveAppointment.saveRecurGUIDToExistGroupRows(checkTempID1, checkRecurGUID)
                 oSaveAppointment.SaveRecurRows()
                 oSaveAppointment.tempStartDate = oSaveAppointment.SavedStartDate
                 oSaveAppointment.tempEndDate = oSaveAppointment.SavedEndDate
@@ -1106,14 +1106,14 @@ Public Class ApptDetail
                     End Select
                 Case MibeRex.SaveAppointment.UpdateType.DeleteGroupAppointment
                     'This has a Group
-                    Dim groupMessage As String = ""
+                    Dim groupPrep As String = ""
                     Dim result As MibeRex.SaveAppointment.ShowMessage
-                    result = oSaveAppointment.GroupMessage(MibeRex.SaveAppointment.ShowMessage.Delete, groupMessage)
+                    result = oSaveAppointment.GroupMessage(MibeRex.SaveAppointment.ShowMessage.Delete, groupPrep)
                     Select Case result
                         Case MibeRex.SaveAppointment.ShowMessage.AllRecur
                             Dim apptStartDate As Date
                             apptStartDate = cItem.StartDate
-                            mainWindow.DeleteAppointment(Val(RecordNumberTXT.Text), apptStartDate, groupMessage)
+                            mainWindow.DeleteAppointment(Val(RecordNumberTXT.Text), apptStartDate, groupPrep)
                             bOnSave = True
                         Case MibeRex.SaveAppointment.ShowMessage.SingleOnly
                             Dim updateAllItems As Int64
@@ -1132,9 +1132,9 @@ Public Class ApptDetail
                     End Select
                 Case MibeRex.SaveAppointment.UpdateType.DeleteRecurGroup
                     'This has a Recurrence and a Group
-                    Dim groupMessage As String = ""
+                    Dim groupPrep As String = ""
                     Dim result As MibeRex.SaveAppointment.ShowMessage
-                    result = oSaveAppointment.RecurGroupMessage(MibeRex.SaveAppointment.ShowMessage.Delete, groupMessage)
+                    result = oSaveAppointment.RecurGroupMessage(MibeRex.SaveAppointment.ShowMessage.Delete, groupPrep)
                     Select Case result
                         Case MibeRex.SaveAppointment.ShowMessage.AllRecurGroup
                             Dim updateAllItems As Int64
@@ -1153,9 +1153,9 @@ Public Class ApptDetail
                             ' Without a BatchID nothing is deleted, but the form still closes.
                             If Not apptOldBatchID.Trim = "" Then
                                 'there is a BatchID on the group
-                                oSaveAppointment.FindSetPrepGroupItem(groupMessage, apptStartDate, apptOldBatchID)
+                                oSaveAppointment.FindSetPrepGroupItem(groupPrep, apptStartDate, apptOldBatchID)
 
-                                mainWindow.DeleteAppointment(Val(RecordNumberTXT.Text), apptStartDate, groupMessage)
+                                mainWindow.DeleteAppointment(Val(RecordNumberTXT.Text), apptStartDate, groupPrep)
 
                             End If
                             bOnSave = True

@@ -316,18 +316,18 @@ Public Class CreateExcelFile
     ''' </summary>
     Public Shared Function OpenExcelDocument(excelFilename As String) As Boolean
         Dim bolOK As Boolean = True
-        Dim objWorksheet As Microsoft.Office.Interop.Excel.Application = Nothing
+        Dim excelApp As Microsoft.Office.Interop.Excel.Application = Nothing
         Dim objBook As Microsoft.Office.Interop.Excel.Workbook = Nothing
 
         Try
             Dim excelClsid As New Guid("00024500-0000-0000-C000-000000000046")
             Dim typ As Type = Type.GetTypeFromCLSID(excelClsid)
 
-            objWorksheet = Activator.CreateInstance(typ)
-            objBook = objWorksheet.Workbooks.Open(excelFilename)
+            excelApp = Activator.CreateInstance(typ)
+            objBook = excelApp.Workbooks.Open(excelFilename)
             ' Excel is shown before the dialog so the workbook can be seen while a location is
             ' chosen.
-            objWorksheet.Visible = True
+            excelApp.Visible = True
 
             'Ask for file location and SaveAs excel document
             Using dialogSaveFile = New SaveFileDialog()
@@ -371,7 +371,7 @@ Public Class CreateExcelFile
             ' Only the references are dropped; Excel is not closed, so the user can keep working
             ' in it.
             objBook = Nothing
-            objWorksheet = Nothing
+            excelApp = Nothing
         End Try
     End Function
 

@@ -1211,7 +1211,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Calendar1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Calendar1.MouseMove
+    Private Sub Calendar1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Calendar1.MouseMove
         If Not IsNothing(priorLoc) Then
 
             If priorLoc.X <> 0 And priorLoc.Y <> 0 And priorLoc <> e.Location Then
@@ -1628,7 +1628,7 @@ Partial Public Class Form1
 
         'change number of preparers between scroll view
 
-        Select Case CInt(Me.Calendar1.Width)
+        Select Case Me.Calendar1.Width
             Case 1 To 400
                 Calendar1.prepsInView = 2
                 If Calendar1.PreparerMode = Windows.Forms.Calendar.Calendar.CalendarPreparerMode.CheckedList Then

@@ -323,7 +323,7 @@ Public Class FrmFindAvailableAppt
 
         ' Index 0 is Sunday through 6 Saturday, in the same order as DayOfWeek; it is -1 when no
         ' day is picked, even if ckDay is checked.
-        Dim iStartTime As Integer = Me.cbDay.SelectedIndex
+        Dim iDay As Integer = Me.cbDay.SelectedIndex
 
         Dim dtMinTimeStartFrom As DateTime
         Dim dtMinTimeStartTo As DateTime
@@ -371,7 +371,7 @@ Public Class FrmFindAvailableAppt
             PrepName = Me.PrepsLB.SelectedItem
 
             Me.myItemsMainLV.Clear()
-            myItemsMainLV = findNext.findNextAppt(False, False, bUseDayOfWeek, dtBeginDate, dtEndDate, dtMinTimeStartFrom, dtMinTimeStartTo, iStartTime, PrepName, preparerList)
+            myItemsMainLV = findNext.findNextAppt(False, False, bUseDayOfWeek, dtBeginDate, dtEndDate, dtMinTimeStartFrom, dtMinTimeStartTo, iDay, PrepName, preparerList)
 
             setTimeSlotsMain()
             ' This always passes column 0, so a second Find on the same dialog sorts descending, a

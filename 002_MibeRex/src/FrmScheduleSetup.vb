@@ -438,7 +438,7 @@ Public Class FrmScheduleSetup
 
     Private Sub DeleteBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteBTN.Click
         Dim rowDetail As New DataGridViewRow
-        Dim iSelRow As DialogResult
+        Dim answer As DialogResult
         Dim rowCount As Integer
         Dim dateString As String
         Dim inString As String
@@ -458,18 +458,18 @@ Public Class FrmScheduleSetup
             For lpp = 0 To rowCount - 1
 
 
-                dateString = CStr(dgPrepDetail.Rows(CInt(dgPrepDetail.SelectedRows.Item(lpp).Index)).Cells(InOutCol.TheDate).Value)
+                dateString = CStr(dgPrepDetail.Rows(dgPrepDetail.SelectedRows.Item(lpp).Index).Cells(InOutCol.TheDate).Value)
                 sb.Append("Date: " & dateString)
                 sb.Append(" - In Time(1): ")
-                inString = CStr(dgPrepDetail.Rows(CInt(dgPrepDetail.SelectedRows.Item(lpp).Index)).Cells(InOutCol.In1).Value)
+                inString = CStr(dgPrepDetail.Rows(dgPrepDetail.SelectedRows.Item(lpp).Index).Cells(InOutCol.In1).Value)
                 sb.Append(inString)
                 sb.Append(".")
                 sb.Append(vbNewLine)
             Next
 
-            iSelRow = MessageBox.Show(sb.ToString, "Delete Detail Dates", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+            answer = MessageBox.Show(sb.ToString, "Delete Detail Dates", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
 
-            Select Case iSelRow
+            Select Case answer
                 Case DialogResult.No
                     Exit Sub
                 Case DialogResult.Cancel
@@ -832,7 +832,7 @@ Public Class FrmScheduleSetup
         Dim iRow As Int32 = 0
         Dim theDate As Date = CDate("01/01/1900")
         Dim schedSettings(0) As PrepSchedule
-        Dim schedType As String = PrepScheduleFile
+        Dim scheduleFile As String = PrepScheduleFile
         Dim preRet As Boolean = False
         Dim ret As Boolean
 
@@ -840,7 +840,7 @@ Public Class FrmScheduleSetup
         Dim regularSchedule As List(Of PrepDayAvailable) = Nothing
         Dim specialSchedule As List(Of PrepDayAvailable) = Nothing
 
-        bSuccess = readWork.ReadPrepScheduleSettings(schedSettings, schedType, preRet, ret)
+        bSuccess = readWork.ReadPrepScheduleSettings(schedSettings, scheduleFile, preRet, ret)
 
         If bSuccess Then
 
@@ -1388,7 +1388,7 @@ Public Class FrmScheduleSetup
     ''' </summary>
     Private Function LoadPrepListFileCheck() As List(Of PrepFileList)
         Dim sFile As String = ""
-        Dim athread As PrepFileList
+        Dim prepFile As PrepFileList
         Dim prepFileCheck As New List(Of PrepFileList)
 
         For Each s In mainWindow.SelectedPrepCMB.Items
@@ -1396,19 +1396,19 @@ Public Class FrmScheduleSetup
             ' The name is trimmed for the file path, but Prep keeps the untrimmed text.
             sFile = mainWindow.ItemsFile.DirectoryName & "\" & s.ToString.Trim & ".dsh"
 
-            athread = New PrepFileList
+            prepFile = New PrepFileList
 
             ' Does the file exist.
             If My.Computer.FileSystem.FileExists(sFile) Then
-                athread.Prep = s.ToString
-                athread.PrepFileName = sFile
-                athread.PrepFileExist = True
-                prepFileCheck.Add(athread)
+                prepFile.Prep = s.ToString
+                prepFile.PrepFileName = sFile
+                prepFile.PrepFileExist = True
+                prepFileCheck.Add(prepFile)
             Else
-                athread.Prep = s.ToString
-                athread.PrepFileName = sFile
-                athread.PrepFileExist = False
-                prepFileCheck.Add(athread)
+                prepFile.Prep = s.ToString
+                prepFile.PrepFileName = sFile
+                prepFile.PrepFileExist = False
+                prepFileCheck.Add(prepFile)
 
             End If
 

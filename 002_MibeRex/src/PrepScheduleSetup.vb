@@ -533,36 +533,36 @@ Module PrepScheduleSetup
 
         Dim rowNum As Integer = 0
         Dim detailDtTm As DateTime = "01/01/1900"
-        Dim failedDays As List(Of PrepDayAvailable) = Nothing
+        Dim regularDays As List(Of PrepDayAvailable) = Nothing
         Dim detailDateDays As List(Of PrepDayAvailable) = Nothing
 
         If preper.ReadPrepScheduleSettings(schedules, sPrepScheduleFile, False, False) Then
             If schedules.Count > -1 Then
 
-                failedDays = preper.GetRegularSchedule(schedules)
+                regularDays = preper.GetRegularSchedule(schedules)
                 detailDateDays = preper.GetSpecialSchedule(schedules)
 
             End If
 
-            For Each failedDayObj As PrepDayAvailable In failedDays
+            For Each regularDay As PrepDayAvailable In regularDays
 
-                Select Case failedDayObj.InNum
+                Select Case regularDay.InNum
                     Case 1
                         ' The "t" format matches the combo list entries only for times on a
                         ' quarter hour.
-                        sf.dgPrepStandard.Rows(failedDayObj.Day - 1).Cells(1).Value = failedDayObj.InTime.ToString("t")
-                        sf.dgPrepStandard.Rows(failedDayObj.Day - 1).Cells(2).Value = failedDayObj.OutTime.ToString("t")
+                        sf.dgPrepStandard.Rows(regularDay.Day - 1).Cells(1).Value = regularDay.InTime.ToString("t")
+                        sf.dgPrepStandard.Rows(regularDay.Day - 1).Cells(2).Value = regularDay.OutTime.ToString("t")
                     Case 2
-                        sf.dgPrepStandard.Rows(failedDayObj.Day - 1).Cells(3).Value = failedDayObj.InTime.ToString("t")
-                        sf.dgPrepStandard.Rows(failedDayObj.Day - 1).Cells(4).Value = failedDayObj.OutTime.ToString("t")
+                        sf.dgPrepStandard.Rows(regularDay.Day - 1).Cells(3).Value = regularDay.InTime.ToString("t")
+                        sf.dgPrepStandard.Rows(regularDay.Day - 1).Cells(4).Value = regularDay.OutTime.ToString("t")
 
                     Case 3
-                        sf.dgPrepStandard.Rows(failedDayObj.Day - 1).Cells(5).Value = failedDayObj.InTime.ToString("t")
-                        sf.dgPrepStandard.Rows(failedDayObj.Day - 1).Cells(6).Value = failedDayObj.OutTime.ToString("t")
+                        sf.dgPrepStandard.Rows(regularDay.Day - 1).Cells(5).Value = regularDay.InTime.ToString("t")
+                        sf.dgPrepStandard.Rows(regularDay.Day - 1).Cells(6).Value = regularDay.OutTime.ToString("t")
 
                     Case 4
-                        sf.dgPrepStandard.Rows(failedDayObj.Day - 1).Cells(7).Value = failedDayObj.InTime.ToString("t")
-                        sf.dgPrepStandard.Rows(failedDayObj.Day - 1).Cells(8).Value = failedDayObj.OutTime.ToString("t")
+                        sf.dgPrepStandard.Rows(regularDay.Day - 1).Cells(7).Value = regularDay.InTime.ToString("t")
+                        sf.dgPrepStandard.Rows(regularDay.Day - 1).Cells(8).Value = regularDay.OutTime.ToString("t")
 
 
                 End Select

@@ -83,7 +83,7 @@ Public Class PrepScheduleWork
         Dim iCurrentLine As Integer = 0
         Dim schedRecDate As PrepDayAvailable
         Dim schedRec As PrepDayAvailable
-        Dim dues As New List(Of PrepDayAvailable)
+        Dim daysAvailable As New List(Of PrepDayAvailable)
         For Each rec As PrepSchedule In schedSettings
             schedRecDate = New PrepDayAvailable
             schedRec = New PrepDayAvailable
@@ -135,7 +135,7 @@ Public Class PrepScheduleWork
                     schedRec.InTime = rec.in2
                     schedRec.OutTime = rec.out2
                     schedRec.InNum = 2
-                    dues.Add(schedRec)
+                    daysAvailable.Add(schedRec)
                 End If
                 If Val(rec.in3) > 0 Then
                     schedRec = New PrepDayAvailable
@@ -143,7 +143,7 @@ Public Class PrepScheduleWork
                     schedRec.InTime = rec.in3
                     schedRec.OutTime = rec.out3
                     schedRec.InNum = 3
-                    dues.Add(schedRec)
+                    daysAvailable.Add(schedRec)
                 End If
 
                 If Val(rec.in4) > 0 Then
@@ -152,17 +152,17 @@ Public Class PrepScheduleWork
                     schedRec.InTime = rec.in4
                     schedRec.OutTime = rec.out4
                     schedRec.InNum = 4
-                    dues.Add(schedRec)
+                    daysAvailable.Add(schedRec)
                 End If
                 ' The first pair is appended after pairs 2 to 4, so each row adds entries in the
                 ' order 2, 3, 4, 1.
-                dues.Add(schedRecDate)
+                daysAvailable.Add(schedRecDate)
 
             End If
             iLineCount = iLineCount + 1
         Next
 
-        Return dues
+        Return daysAvailable
     End Function
     ''' <summary>
     ''' Uses only rows whose theDate parses as a date, and takes Day from that date's weekday. A
@@ -180,7 +180,7 @@ Public Class PrepScheduleWork
         Dim iCurrentLine As Integer = 0
         Dim schedRecDate As PrepDayAvailable
         Dim schedRec As PrepDayAvailable
-        Dim dues As New List(Of PrepDayAvailable)
+        Dim daysAvailable As New List(Of PrepDayAvailable)
         For Each rec As PrepSchedule In schedSettings
             schedRecDate = New PrepDayAvailable
             schedRec = New PrepDayAvailable
@@ -215,7 +215,7 @@ Public Class PrepScheduleWork
                     schedRec.InTime = rec.in2
                     schedRec.OutTime = rec.out2
                     schedRec.InNum = 2
-                    dues.Add(schedRec)
+                    daysAvailable.Add(schedRec)
                 End If
                 If Val(rec.in3) > 0 Then
                     schedRec = New PrepDayAvailable
@@ -224,7 +224,7 @@ Public Class PrepScheduleWork
                     schedRec.InTime = rec.in3
                     schedRec.OutTime = rec.out3
                     schedRec.InNum = 3
-                    dues.Add(schedRec)
+                    daysAvailable.Add(schedRec)
                 End If
 
                 If Val(rec.in4) > 0 Then
@@ -234,16 +234,16 @@ Public Class PrepScheduleWork
                     schedRec.InTime = rec.in4
                     schedRec.OutTime = rec.out4
                     schedRec.InNum = 4
-                    dues.Add(schedRec)
+                    daysAvailable.Add(schedRec)
                 End If
-                dues.Add(schedRecDate)
+                daysAvailable.Add(schedRecDate)
             Else
 
             End If
             iLineCount = iLineCount + 1
         Next
 
-        Return dues
+        Return daysAvailable
     End Function
     ''' <summary>
     ''' True for Nothing, empty, or all-whitespace text.

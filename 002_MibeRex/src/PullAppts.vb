@@ -76,12 +76,12 @@ Public Class PullAppts
                     Me.Close()
                     Exit Sub
                 End If
-                Dim cmdLine As Process
+                Dim helperProcess As Process
                 ' The helper does the whole Outlook.com pull itself. The dialog blocks until it
                 ' exits, then closes without listing anything.
-                cmdLine = Process.Start(System.IO.Path.Combine(mainWindow.exeDir, "DorriRen.exe"), mainWindow.loggedUser & " 2")
-                If Not IsNothing(cmdLine) Then
-                    cmdLine.WaitForExit()
+                helperProcess = Process.Start(System.IO.Path.Combine(mainWindow.exeDir, "DorriRen.exe"), mainWindow.loggedUser & " 2")
+                If Not IsNothing(helperProcess) Then
+                    helperProcess.WaitForExit()
                 Else
                     MsgBox("Could not start Outlook.com process.", MsgBoxStyle.Information, "Scheduler")
                 End If
@@ -114,7 +114,7 @@ Public Class PullAppts
 
         apptsInLV = New List(Of PushPull)
         For i = 0 To apptsToImport.Count - 1
-            Dim appt As PushPull = DirectCast(apptsToImport.Item(CInt(i)), PushPull)
+            Dim appt As PushPull = apptsToImport.Item(CInt(i))
             Dim addIt As Boolean = True
             ' Items with a blank title are never listed.
             If Not appt.title = "" Then 'filter out already imported
@@ -157,18 +157,18 @@ Public Class PullAppts
 
         For Each chkItm As ListViewItem In ListView1.CheckedItems
             ' Reads back the apptsInLV index from the zero-width column.
-            Dim [return] As Long = CLng(Val(chkItm.SubItems(3).Text))
+            Dim apptIndex As Long = CLng(Val(chkItm.SubItems(3).Text))
             Dim Delimter(0) As String
             Delimter(0) = "||"
             ' Taken before the Add, so the record number equals the new item's position, which
             ' SaveRecord receives.
             Dim newRecNum As Integer = mainWindow.items.Count
             Dim eciItem As New CalendarItem(mainWindow.Calendar1)
-            eciItem.StartDate = apptsInLV.Item(CInt([return])).startdate
-            eciItem.EndDate = apptsInLV.Item(CInt([return])).enddate
-            eciItem.companyName = apptsInLV.Item(CInt([return])).title
-            eciItem.comment = apptsInLV.Item(CInt([return])).description
-            eciItem.street = apptsInLV.Item(CInt([return])).location
+            eciItem.StartDate = apptsInLV.Item(CInt(apptIndex)).startdate
+            eciItem.EndDate = apptsInLV.Item(CInt(apptIndex)).enddate
+            eciItem.companyName = apptsInLV.Item(CInt(apptIndex)).title
+            eciItem.comment = apptsInLV.Item(CInt(apptIndex)).description
+            eciItem.street = apptsInLV.Item(CInt(apptIndex)).location
             eciItem.preparer = mainWindow.loggedUser
             eciItem.imported = True
             eciItem.recordNumber = newRecNum

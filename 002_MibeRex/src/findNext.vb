@@ -45,7 +45,7 @@ Module findNext
         PrepTimeSlots = New List(Of PreparerTimeSlots)
         ' Passed as the running slot counter, so ItemCount numbers slots across all days and
         ' preparers.
-        Dim timeScale As Integer = 1
+        Dim slotCounter As Integer = 1
         Dim SchedRegular As List(Of PrepDayAvailable) = Nothing
         Dim SchedSpecial As List(Of PrepDayAvailable) = Nothing
 
@@ -136,14 +136,14 @@ Module findNext
 
                 'stage the starting date and time using the current date and time
                 Dim dtCurrent As Date = Now
-                Dim StartType As Date = StartDate
+                Dim savedStartDate As Date = StartDate
                 ' For today, start from the current time so past slots are never offered.
                 If CDate(StartDate.ToShortDateString()) = CDate(dtCurrent.ToShortDateString()) Then StartDate = StartDate.ToShortDateString & " " & dtCurrent.ToShortTimeString
                 Dim dtRoundedDate As Date = swork.RoundDateTime(StartDate, iScale, PrepScheduleWork.eRoundingDirection.up)
                 Dim iDay As Integer = dtRoundedDate.DayOfWeek
 
                 For i As Integer = 1 To iDurationSpan
-                    BuildDayTimeSlot(iDay, PrepTimeSlots, dtRoundedDate, bFirstDate, SchedRegular, SchedSpecial, timeScale, iScale, Preparer)
+                    BuildDayTimeSlot(iDay, PrepTimeSlots, dtRoundedDate, bFirstDate, SchedRegular, SchedSpecial, slotCounter, iScale, Preparer)
                     bFirstDate = False
                     dtRoundedDate = dtRoundedDate.AddDays(1)
                     ' Only the first day begins at the rounded start; every later day is built
@@ -153,7 +153,7 @@ Module findNext
                 Next
 
                 'reset the startdate
-                If CDate(StartDate.ToShortDateString()) = CDate(dtCurrent.ToShortDateString()) Then StartDate = StartType
+                If CDate(StartDate.ToShortDateString()) = CDate(dtCurrent.ToShortDateString()) Then StartDate = savedStartDate
                 Dim dtDTMatch As Date = StartDate
 
                 For Each z In ExistingAppts

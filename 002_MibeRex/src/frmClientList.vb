@@ -69,10 +69,10 @@ Public Class FrmClientList
     End Sub
 
     Private Sub FrmClientList_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
-        Dim iYear As New ListDrives
-        Dim pDefaultYear = iYear.GetDefaultYear(LCase(mainWindow.schedDir))
+        Dim drives As New ListDrives
+        Dim pDefaultYear = drives.GetDefaultYear(LCase(mainWindow.schedDir))
 
-        With iYear
+        With drives
             .BelritecPrevYear = "Belritec13"
             .BelritecCurrentYear = "Belritec14"
             .BelritecPrevYearFile = "\dbf\name13.ndx"
@@ -80,7 +80,7 @@ Public Class FrmClientList
         End With
 
         sDrivesList = Nothing
-        sDrivesList = iYear.ListAllDrives()
+        sDrivesList = drives.ListAllDrives()
 
         Dim sBelritecPath As New System.IO.DirectoryInfo(mainWindow.pdataPath)
         ' The location that is preselected is the parent folder of the main window's data path.
@@ -97,12 +97,12 @@ Public Class FrmClientList
         If DriveCMB.SelectedIndex = -1 Then DriveCMB.SelectedIndex = 0
         ' This relies on the combo items being added in the same order as sDrivesList, so a combo
         ' index is also a list index.
-        Dim m_pdatapath As String = sDrivesList.ElementAt(DriveCMB.SelectedIndex).DrivePathFile
+        Dim nameFilePath As String = sDrivesList.ElementAt(DriveCMB.SelectedIndex).DrivePathFile
 
         ' Read record strucure from file, and
         ' populate listview control.
 
-        LoadClientList(m_pdatapath)
+        LoadClientList(nameFilePath)
 
         ' Set focus to client listview.
         Me.ActiveControl = Me.lvwItemsFound
@@ -134,23 +134,23 @@ Public Class FrmClientList
                         Dim bData() As Byte
                         ReDim bData(127)
                         Dim idxStart As Integer = 0 'this one holds the offset into the buffer (data already read)
-                        Dim site As Integer = 127   'just to hold the length later on
+                        Dim recordLength As Integer = 127   'just to hold the length later on
 
                         ' Each record is 127 bytes. For a 254-byte file this gives Round(2 - 1) =
                         ' 1, so records 0 and 1 are read. An empty file gives -1, so the loop does
                         ' not run.
-                        Dim intMax As Integer = System.Math.Round((mFile.Length / site) - 1)
+                        Dim intMax As Integer = System.Math.Round((mFile.Length / recordLength) - 1)
                         Dim sYY As String
 
                         For ii As Integer = 0 To intMax
                             itemd = New ClientList
 
                             ' Copy record to buffer variable, byte by byte, for the length of the record.
-                            Array.ConstrainedCopy(bBuffer, idxStart, bData, 0, site)
+                            Array.ConstrainedCopy(bBuffer, idxStart, bData, 0, recordLength)
                             sYY = System.Text.Encoding.ASCII.GetString(bData)
 
                             ' Client name.
-                            Array.ConstrainedCopy(bData, 0, cc, 0, 50)
+                            Array.ConstrainedCopy(bData, 0, cc, 0, CHAR_ARRAY_LENGTH)
                             ' Fields are decoded at full width and are not trimmed, so names and
                             ' emails keep any padding bytes from the file.
                             itemd.ClientName = System.Text.Encoding.ASCII.GetString(cc)
@@ -162,7 +162,7 @@ Public Class FrmClientList
                             itemd.Recordtype = System.Text.Encoding.ASCII.GetString(cc).Substring(0, 1)
 
                             ' SSN/EIN.  NOTE: encrypted number!
-                            Array.ConstrainedCopy(bData, 51, ve, 0, 4)
+                            Array.ConstrainedCopy(bData, 51, ve, 0, BYTE_ARRAY_LENGTH)
                             ' Bytes 51-54 hold the ID as a 4-byte unsigned integer, read in
                             ' machine byte order, so the result is 0 to 4294967295. ClientSSN is
                             ' its plain decimal text, with no leading zeros.
@@ -179,7 +179,7 @@ Public Class FrmClientList
                             End If
 
                             ' Email address.
-                            Array.ConstrainedCopy(bData, 55, cc, 0, 50)
+                            Array.ConstrainedCopy(bData, 55, cc, 0, CHAR_ARRAY_LENGTH)
                             itemd.Email = System.Text.Encoding.ASCII.GetString(cc)
 
                             ' Extra Data: other info.
@@ -189,7 +189,7 @@ Public Class FrmClientList
 
                             ' Add record to List<> object.
                             tempList.Add(itemd)
-                            idxStart = idxStart + site
+                            idxStart = idxStart + recordLength
 
                         Next
 
@@ -400,8 +400,8 @@ Public Class FrmClientList
 
     Private Sub DriveCMB_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DriveCMB.SelectedIndexChanged
         ' Retrieve selected drive/file consatant.
-        Dim m_pdatapath As String = sDrivesList.ElementAt(sender.selectedindex).DrivePathFile
-        LoadClientList(m_pdatapath)
+        Dim nameFilePath As String = sDrivesList.ElementAt(sender.selectedindex).DrivePathFile
+        LoadClientList(nameFilePath)
 
         ' Set focus to client listview.
         Me.ActiveControl = Me.lvwItemsFound
