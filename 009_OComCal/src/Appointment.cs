@@ -143,7 +143,7 @@ public class Appointment
     {
         public override object StringToField(string from)
         {
-            string fromClean = from.Replace(Environment.NewLine.ToString(), "");
+            string fromClean = from.Replace(Environment.NewLine, "");
             return fromClean;
         }
 

@@ -123,11 +123,11 @@ Public Class OComPP
     End Sub
     Public Sub ReadTaxSetupFile(ByVal taxsetupPath As String)
         Dim sr As StreamReader = FileIO.FileSystem.OpenTextFileReader(taxsetupPath)
-        Dim sdf = sr.ReadToEnd
+        Dim taxSetup = sr.ReadToEnd
         sr.Close()
         ' The first 256 characters hold the data path. The file must be at least 1226 characters
         ' long, or Substring throws.
-        pdataPath = sdf.Substring(0, 256).Trim()
+        pdataPath = taxSetup.Substring(0, 256).Trim()
         If pdataPath.Contains("#") Then
             pdataPath = pdataPath.TrimEnd("\"c)
             pdataPath = pdataPath.TrimEnd("#"c)
@@ -137,7 +137,7 @@ Public Class OComPP
             ' "C:\data".
             pdataPath = System.IO.Path.GetPathRoot(exeDir).TrimEnd("\"c) & pdataPath
         End If
-        schedDir = (sdf.Substring(1224, 2).Trim & "\BELRITEC14\SCHEDULE\").Replace("\"c, Path.DirectorySeparatorChar)
+        schedDir = (taxSetup.Substring(1224, 2).Trim & "\BELRITEC14\SCHEDULE\").Replace("\"c, Path.DirectorySeparatorChar)
         If schedDir.StartsWith("\") Then
             schedDir = System.IO.Path.GetPathRoot(exeDir).TrimEnd("\"c) & schedDir
         End If
@@ -145,31 +145,31 @@ Public Class OComPP
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim apptnum As Long
+        Dim runMode As Long
         Dim guser As Integer = 0
         Dim username As String = ""
-        Dim sharedDB As String = ""
+        Dim userArg As String = ""
         Dim args As String() = Environment.GetCommandLineArgs
         If args.Count > 1 Then
             If args(1) <> "" Then
-                sharedDB = args(1).ToLower
+                userArg = args(1).ToLower
             End If
             If args.Count > 2 Then
                 If args(2) <> "" Then
-                    apptnum = Val(args(2).ToLower)
+                    runMode = Val(args(2).ToLower)
                 End If
             End If
         End If
 
-        If sharedDB.ToUpper = "SHUTDOWN" Then
+        If userArg.ToUpper = "SHUTDOWN" Then
             Me.Close()
             Return
         End If
 
 
         exeDir = Windows.Forms.Application.StartupPath
-        If sharedDB <> "" Then
-            loggedUser = sharedDB
+        If userArg <> "" Then
+            loggedUser = userArg
         End If
         ' schedDir is set only here, so ItemsFile needs this config file. The path is relative to
         ' the working directory.
@@ -182,7 +182,7 @@ Public Class OComPP
 
         ' Val gives 0 for text that is not a number, so any mode except 1 pulls. args(3) is an
         ' index into items.
-        If apptnum = 1 Then
+        If runMode = 1 Then
             If args.Count > 3 Then
                 If args(3) <> "" Then
                     Dim i As Long = Val(args(3).Trim)

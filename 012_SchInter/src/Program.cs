@@ -450,33 +450,33 @@ namespace SchInter
             {
 
                 Microsoft.Office.Interop.Outlook.Application objApp = null;
-                Microsoft.Office.Interop.Outlook.AppointmentItem myApp = null;
+                Microsoft.Office.Interop.Outlook.AppointmentItem apptItem = null;
                 objApp = new Microsoft.Office.Interop.Outlook.Application();
-                myApp = objApp.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olAppointmentItem) as Microsoft.Office.Interop.Outlook.AppointmentItem;
+                apptItem = objApp.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olAppointmentItem) as Microsoft.Office.Interop.Outlook.AppointmentItem;
 
-                myApp.Subject = title;
+                apptItem.Subject = title;
 
-                myApp.Body = description;
+                apptItem.Body = description;
 
-                myApp.Location = location;
+                apptItem.Location = location;
 
                 string year, month, day;
 
                 year = startdate.Substring(4, 4);
                 month = startdate.Substring(0, 2);
                 day = startdate.Substring(2, 2);
-                myApp.Start = new DateTime(Convert.ToInt32(year), Convert.ToInt32(month), Convert.ToInt32(day), Convert.ToInt32(starttime.Substring(0, 2)), Convert.ToInt32(starttime.Substring(2, 2)), 0, 0);
+                apptItem.Start = new DateTime(Convert.ToInt32(year), Convert.ToInt32(month), Convert.ToInt32(day), Convert.ToInt32(starttime.Substring(0, 2)), Convert.ToInt32(starttime.Substring(2, 2)), 0, 0);
 
                 //Create the end date as end date is 
                 year = enddate.Substring(4, 4);
                 month = enddate.Substring(0, 2);
                 day = enddate.Substring(2, 2);
-                myApp.End = new DateTime(Convert.ToInt32(year), Convert.ToInt32(month), Convert.ToInt32(day), Convert.ToInt32(endtime.Substring(0, 2)), Convert.ToInt32(endtime.Substring(2, 2)), 0, 0);
+                apptItem.End = new DateTime(Convert.ToInt32(year), Convert.ToInt32(month), Convert.ToInt32(day), Convert.ToInt32(endtime.Substring(0, 2)), Convert.ToInt32(endtime.Substring(2, 2)), 0, 0);
 
                 // The item is saved to the calendar before it is sent.
-                myApp.Save();
+                apptItem.Save();
 
-                myApp.Send();
+                apptItem.Send();
 
                 Console.WriteLine("Done sending appt");
 

@@ -222,20 +222,20 @@ namespace OComCal
 
                 LiveOperationResult opResult = this.liveConnectClient.GetAsync("me/events?start_time=" + this.startdate.ToUniversalTime().ToString("s") + "Z&end_time=" + this.enddate.ToUniversalTime().ToString("s") + "Z").Result;
                 // The events arrive under the "data" key of the response dictionary.
-                dynamic projectList = opResult.Result as IDictionary<string, object>;
-                ICollection<object> events = projectList.data;
+                dynamic response = opResult.Result as IDictionary<string, object>;
+                ICollection<object> events = response.data;
 
-                // Display list with Title, Start time, and End time
-                foreach (dynamic list in events)
+                // Display liveEvent with Title, Start time, and End time
+                foreach (dynamic liveEvent in events)
                 {
                     PushPull pp = new PushPull(ppa, this.pCi);
-                    pp.title = list.name;    // put the actual calendar values into the PushPull variables.
-                    pp.description = list.description;
-                    pp.location = list.location;
+                    pp.title = liveEvent.name;    // put the actual calendar values into the PushPull variables.
+                    pp.description = liveEvent.description;
+                    pp.location = liveEvent.location;
                     // DateTime.Parse uses the current culture. A string carrying an offset is
                     // converted to local time.
-                    pp.startdate = DateTime.Parse((string)list.start_time);
-                    pp.enddate = DateTime.Parse((string)list.end_time);
+                    pp.startdate = DateTime.Parse((string)liveEvent.start_time);
+                    pp.enddate = DateTime.Parse((string)liveEvent.end_time);
 
                     ppalist.Add(pp);
                 }
@@ -447,11 +447,8 @@ namespace OComCal
                         recurring_event_id	                1.0		string	    -		        The ID of the series for the recurring event.
                  */
 
-                PushPull thisPP = this;
-                // thisPP is this object, so the defaults overwrite its own description and
-                // location.
-                if (this.description == null) { thisPP.description = "Required Description"; }
-                if (this.location == null) { thisPP.location = " "; }
+                if (this.description == null) { this.description = "Required Description"; }
+                if (this.location == null) { this.location = " "; }
                 
 
                 Dictionary<String, object> parameters = new Dictionary<String, object>();
@@ -691,16 +688,16 @@ namespace OComCal
             endTime = this.enddate;
 
             // End time now determined by looking for max appts allowed and no beyond then endTime.
-            Microsoft.Office.Interop.Outlook.Items fini = GetAppointmentsInRange(myNewFolder, startTime, endTime);
+            Microsoft.Office.Interop.Outlook.Items apptsInRange = GetAppointmentsInRange(myNewFolder, startTime, endTime);
 
             List<PushPull> appttimes = new List<PushPull>();
 
             // Null means no matches or a lookup error, and both give an empty list.
-            if (fini != null)
+            if (apptsInRange != null)
             {
                 PushPullArgs ppa = new PushPullArgs();
 
-                foreach (Microsoft.Office.Interop.Outlook._AppointmentItem appt in fini)
+                foreach (Microsoft.Office.Interop.Outlook._AppointmentItem appt in apptsInRange)
                 {
                     PushPull pp = new PushPull(ppa, this.pCi);    // put the actual calendar values into the PushPull variables.
 
