@@ -64,18 +64,18 @@ namespace SFP
             System.Security.Cryptography.RijndaelManaged RMCrypto =
             new System.Security.Cryptography.RijndaelManaged();
             // Create a Stream
-            System.Security.Cryptography.CryptoStream csEncrypt =
+            System.Security.Cryptography.CryptoStream csDecrypt =
             new System.Security.Cryptography.CryptoStream(
             msEncrypt
             ,RMCrypto.CreateDecryptor(bKey, bKey)
             ,System.Security.Cryptography.CryptoStreamMode.Read);
             System.IO.MemoryStream msOutput = new System.IO.MemoryStream();
             int lData;
-            while( (lData = csEncrypt.ReadByte()) != -1) msOutput.WriteByte((byte)lData);
+            while( (lData = csDecrypt.ReadByte()) != -1) msOutput.WriteByte((byte)lData);
             // close the output stream
             msOutput.Close();
             // close the crypto stream
-            csEncrypt.Close();
+            csDecrypt.Close();
             // close the memory stream
             msEncrypt.Close();
             // return the decrypted memory stream
@@ -85,14 +85,14 @@ namespace SFP
         public static void EncryptMemoryStream(System.IO.MemoryStream msInput, string fileOutput, string key)
         {
             // encrypt streams
-            System.IO.FileStream fsInput =
+            System.IO.FileStream fsOutput =
             new System.IO.FileStream(fileOutput, System.IO.FileMode.Create);
             System.IO.BinaryReader brInput = new System.IO.BinaryReader(msInput);
             byte[] bInput = brInput.ReadBytes((int)msInput.Length + 1);
             msInput.Close();
             byte[] bOutput = EncryptBytes(bInput, key);
-            fsInput.Write(bOutput, 0, bOutput.Length);
-            fsInput.Close();
+            fsOutput.Write(bOutput, 0, bOutput.Length);
+            fsOutput.Close();
         }
 
         public static void EncryptFileStream(System.IO.FileStream fsInput, System.IO.FileStream fsOutput, string key)
@@ -133,9 +133,9 @@ namespace SFP
             // Create n input FileStream
             System.IO.FileStream fsInput =
             new System.IO.FileStream(fileInput,System.IO.FileMode.Open);
-            System.IO.FileStream fsDecrypted =
+            System.IO.FileStream fsEncrypted =
             new System.IO.FileStream(fileOutput, System.IO.FileMode.Create);
-            EncryptFileStream(fsInput, fsDecrypted, key);
+            EncryptFileStream(fsInput, fsEncrypted, key);
         }
 
         public static void DecryptFile(string fileInput, string fileOutput, string key)
@@ -191,16 +191,16 @@ namespace SFP
 
         public DDMPreparer LookupDDMPreparer(string name, int acctnum)
         {
-            DDMPreparer addr = null;
+            DDMPreparer preparer = null;
             try
             {
-                addr = (from n in _DDMPreparerList
+                preparer = (from n in _DDMPreparerList
                         where n.name.Equals(name) && n.acctnum.Equals(acctnum)
                         select n).SingleOrDefault();
 
-                if (addr == null)
+                if (preparer == null)
                 {
-                    addr = (from a in _DDMPreparerList
+                    preparer = (from a in _DDMPreparerList
                             where a.name.Equals(name)
                             select a).SingleOrDefault();
                 }
@@ -209,17 +209,17 @@ namespace SFP
             {
                 try
                 {
-                    addr = (from a in _DDMPreparerList
+                    preparer = (from a in _DDMPreparerList
                             where a.name.Equals(name)
                             select a).SingleOrDefault();
                 }
                 catch
                 {
-                    addr = null;
+                    preparer = null;
                 }
             }
 
-            return addr;
+            return preparer;
         }
 
         public void AddDDMPreparer(DDMPreparer newPreparer)

@@ -181,9 +181,9 @@ namespace SFP
             try
             {
                 string path = AppDomain.CurrentDomain.BaseDirectory;
-                string sdc = "BELRITEC";
-                if (path.ToUpper().Contains(sdc))
-                    return path.Substring(0, path.ToUpper().IndexOf(sdc) + 11);
+                string productFolder = "BELRITEC";
+                if (path.ToUpper().Contains(productFolder))
+                    return path.Substring(0, path.ToUpper().IndexOf(productFolder) + 11);
                 return Path.Combine(Path.GetPathRoot(path), "BELRITEC12") + Path.DirectorySeparatorChar;
             }
             catch (Exception ex)

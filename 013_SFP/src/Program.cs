@@ -55,8 +55,8 @@ namespace SFP
                         catch (Exception)
                         {
                             PortalError.Execute("Please go to Setup->ERO and enter a valid account number.", ExitCode.InvalidInputParms);
-                            Logger.Instance.Log("Exiting with Error code: " + 5 + " (invalid or no account number)");
-                            Environment.Exit(5);
+                            Logger.Instance.Log("Exiting with Error code: " + (int)ExitCode.InvalidInputParms + " (invalid or no account number)");
+                            Environment.Exit((int)ExitCode.InvalidInputParms);
                         }
                         string filePath = null;
                         //did they pass the file path argument?
@@ -92,7 +92,7 @@ namespace SFP
                     catch (Exception excp)
                     {
                         Logger.Instance.Log("Exception:  " + excp.Message + " " + (excp.InnerException != null ? excp.InnerException.Message : ""));
-                        Environment.Exit(5);
+                        Environment.Exit((int)ExitCode.InvalidInputParms);
                     }
                         //render the forms so there is a nice look and feel
                     Application.EnableVisualStyles();
@@ -208,7 +208,7 @@ namespace SFP
                 // This runs only when no earlier path has called Environment.Exit, for example
                 // when fewer than two arguments make args[1] throw into the outer catch. The
                 // process then exits with 5.
-                Environment.Exit(5);
+                Environment.Exit((int)ExitCode.InvalidInputParms);
             }
         }
     }

@@ -423,13 +423,13 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     {
                         _appearanceInfo.SignatureImageOption = SignatureImageOptions.ImageOnly;
                     }
-                    MemoryStream png = new MemoryStream(); // the port reads images from encoded bytes
+                    MemoryStream png = new MemoryStream(); // iTextSharp.LGPLv2.Core reads images from encoded bytes
                     _appearanceInfo.SignatureImage.Save(png, System.Drawing.Imaging.ImageFormat.Png);
                     iTextSharp.text.Image img = iTextSharp.text.Image.GetInstance(png.ToArray());
                     switch (_appearanceInfo.SignatureImageOption)
                     {
                         case SignatureImageOptions.ImageOnly:
-                            pdfSignatureAppearance.Render = PdfSignatureAppearance.SignatureRender.Description; // the port has no Graphic: the image alone, no text
+                            pdfSignatureAppearance.Render = PdfSignatureAppearance.SignatureRender.Description; // iTextSharp.LGPLv2.Core has no Graphic render: the image alone, no text
                             pdfSignatureAppearance.Layer2Text = "";
                             pdfSignatureAppearance.Image = img;
                             pdfSignatureAppearance.ImageScale = -1;
@@ -655,13 +655,13 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                     {
                         _appearanceInfo.SignatureImageOption = SignatureImageOptions.ImageOnly;
                     }
-                    MemoryStream png = new MemoryStream(); // the port reads images from encoded bytes
+                    MemoryStream png = new MemoryStream(); // iTextSharp.LGPLv2.Core reads images from encoded bytes
                     _appearanceInfo.SignatureImage.Save(png, System.Drawing.Imaging.ImageFormat.Png);
                     iTextSharp.text.Image img = iTextSharp.text.Image.GetInstance(png.ToArray());
                     switch (_appearanceInfo.SignatureImageOption)
                     {
                         case SignatureImageOptions.ImageOnly:
-                            pdfSignatureAppearance.Render = PdfSignatureAppearance.SignatureRender.Description; // the port has no Graphic: the image alone, no text
+                            pdfSignatureAppearance.Render = PdfSignatureAppearance.SignatureRender.Description; // iTextSharp.LGPLv2.Core has no Graphic render: the image alone, no text
                             pdfSignatureAppearance.Layer2Text = "";
                             pdfSignatureAppearance.Image = img;
                             pdfSignatureAppearance.ImageScale = -1;
@@ -804,12 +804,12 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 }
                 PdfPkcs7 sgn = new PdfPkcs7(null, chain, null, "SHA1", true);
                 sgn.SetExternalDigest(signature, null, "RSA");
-                List<PdfObject> password = GetByteRange(_pdfDocument, fieldName);
-                if (password == null)
+                List<PdfObject> byteRange = GetByteRange(_pdfDocument, fieldName);
+                if (byteRange == null)
                 {
                     throw new Exception(_errorMessage);
                 }
-                long postSignReserved = Convert.ToInt64(password[1].ToString());
+                long postSignReserved = Convert.ToInt64(byteRange[1].ToString());
                 byte[] final = null;
                 byte[] ext = sgn.GetEncodedPkcs7();
                 var hexString = "";
