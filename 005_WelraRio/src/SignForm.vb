@@ -1,5 +1,5 @@
 ''' <summary>
-''' WelraRio.exe's start (its own form and Main are in no part): lists the signature fields of the
+''' WelraRio.exe's start: lists the signature fields of the
 ''' PDF named in its argument ("&lt;pdf&gt;||") and signs the chosen one with the preparer's
 ''' certificate and signature image.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Job 18: Backup (001's form, which the Archive Cabinet compiles) and its restore with
+''' Backup (001's form, which the Archive Cabinet compiles) and its restore with
 ''' BackupOverwrite, run in the program (mono MIRONIX.exe): the form's workers reach DDM's data path
 ''' through the default instance of their own thread, which the program makes from its own folder.
 ''' </summary>

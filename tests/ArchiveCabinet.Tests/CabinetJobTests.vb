@@ -2,7 +2,7 @@ Imports System.IO
 Imports DocumentManager
 
 ''' <summary>
-''' The cabinet jobs (parts/003.md §2: 14, 17, 25-27): scan, Copy to CD, add a client, the client
+''' The cabinet jobs: scan, Copy to CD, add a client, the client
 ''' folder template and Setup > Options, through DDM's menus with the stand-ins.
 ''' </summary>
 Public Class CabinetJobTests
@@ -24,7 +24,7 @@ Public Class CabinetJobTests
         Return All(d).OfType(Of T)().First(Function(c) c.Text.Replace("&", "") = text)
     End Function
 
-    ' Job 25: a client's folder goes under its letter in the CLIENTS cabinet, with the subfolders
+    ' A client's folder goes under its letter in the CLIENTS cabinet, with the subfolders
     ' DDMFLDRS.CFG lists, and is selected.
     <Fact>
     Public Sub AddAClient()
@@ -40,7 +40,7 @@ Public Class CabinetJobTests
         Assert.Equal("CLIENTS\C\Cole, Cy (5678)", ddm.DdmTree1.SelectedNode.FullPath)
     End Sub
 
-    ' Job 26: a folder added to the client template is saved in DDMFLDRS.CFG, and the next client
+    ' A folder added to the client template is saved in DDMFLDRS.CFG, and the next client
     ' gets it; "Add custom folders to each client now" hands the data path to fldrmgr.exe beside the program.
     <Fact>
     Public Sub ClientFolderTemplate()
@@ -83,7 +83,7 @@ Public Class CabinetJobTests
         Assert.True(ddm.Visible)
     End Sub
 
-    ' Job 27: Setup > Options (menu clicks; Save) in the program: the account numbers and the
+    ' Setup > Options (menu clicks; Save) in the program: the account numbers and the
     ' scanner interface go back to their INI files, and the common names and the status list are
     ' rewritten beside the program with CrLf lines, which the lists split on.
     <Fact>
@@ -117,7 +117,7 @@ Public Class CabinetJobTests
         Assert.Equal("Received" & vbCrLf & "In Progress" & vbCrLf & "Reviewed" & vbCrLf & "Signed" & vbCrLf & "Filed" & vbCrLf, File.ReadAllText(Path.Combine(cab.Prog, "DocumentStatus.txt")))
     End Sub
 
-    ' Job 17: Copy to CD puts the selected files on the disc (the IMAPI2 stand-in's folder) and
+    ' Copy to CD puts the selected files on the disc (the IMAPI2 stand-in's folder) and
     ' removes its burn folder.
     <Fact>
     Public Sub CopyToCD()
@@ -135,7 +135,7 @@ Public Class CabinetJobTests
         End Try
     End Sub
 
-    ' Job 14: a flatbed scan makes a new PDF in the folder; a feeder scan appended to a PDF adds
+    ' A flatbed scan makes a new PDF in the folder; a feeder scan appended to a PDF adds
     ' its pages.
     <Fact>
     Public Sub ScanToAFolderAndAppend()
@@ -176,7 +176,7 @@ Public Class CabinetJobTests
         Return e.Effect
     End Function
 
-    ' Job 34: with Drag On, files dragged from the list onto a tree folder move there, and a tree
+    ' With Drag On, files dragged from the list onto a tree folder move there, and a tree
     ' folder dragged onto another moves with its files; with Drag Off the tree takes nothing.
     ' (A tree selection shows again whichever drag button it finds visible, so the toggle comes
     ' after the selections.)
@@ -204,7 +204,7 @@ Public Class CabinetJobTests
         Assert.False(Directory.Exists(Folder("OFFICE\Forms\Templates")))
     End Sub
 
-    ' Job 34 with the mouse: with dragging off (as the cabinet starts) nothing is dropped; with it
+    ' With the mouse: with dragging off (as the cabinet starts) nothing is dropped; with it
     ' on the drag goes on while the button is down, so a file dragged from the list moves once,
     ' onto the folder it is dropped on.
     <Fact>
@@ -223,7 +223,7 @@ Public Class CabinetJobTests
         Assert.False(File.Exists(Path.Combine(Folder("CLIENTS\A\Adams, Ann (1234)\Tax\2014"), "1099-B Brokerage.pdf")))
     End Sub
 
-    ' Jobs 15 and 16: without SMTP (Setup > Email) the selected documents go to the mail program
+    ' Without SMTP (Setup > Email) the selected documents go to the mail program
     ' (Simple MAPI) as attachments, and each one's .dat logs it.
     <Fact>
     Public Sub EmailThroughTheMailProgram()

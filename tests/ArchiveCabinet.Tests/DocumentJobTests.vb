@@ -4,7 +4,7 @@ Imports DocumentManager
 Imports PdfSharp.Pdf
 
 ''' <summary>
-''' The document jobs (parts/003.md §2, 4-13) through DDM's own menus on a copy of the sample
+''' The document jobs through DDM's own menus on a copy of the sample
 ''' cabinets. Documents open through xdg-open; here a stand-in xdg-open first on PATH writes down
 ''' what it was given.
 ''' </summary>
@@ -75,7 +75,7 @@ Public Class DocumentJobTests
         End Using
     End Sub
 
-    ' Job 4: the File menu's new text file (then opened), Word document and Excel workbook land in
+    ' The File menu's new text file (then opened), Word document and Excel workbook land in
     ' the selected folder with the extension the code gives them.
     <Fact>
     Public Sub NewTextWordAndExcelFiles()
@@ -93,7 +93,7 @@ Public Class DocumentJobTests
         Assert.Contains("Belritec Document Manager", shown)
     End Sub
 
-    ' Job 5 and 8: open a document (its .dat logs it), import a file, link one (.DLF) and open the
+    ' Open a document (its .dat logs it), import a file, link one (.DLF) and open the
     ' file the link names.
     <Fact>
     Public Sub OpenImportAndLink()
@@ -125,7 +125,7 @@ Public Class DocumentJobTests
         Assert.Equal({outside}, Opened())
     End Sub
 
-    ' Job 6: copy to a location takes the document and its .dat, logging the export in one and
+    ' Copy to a location takes the document and its .dat, logging the export in one and
     ' the import in the other.
     <Fact>
     Public Sub CopyToLocation()
@@ -138,7 +138,7 @@ Public Class DocumentJobTests
         Assert.Contains("Exported to " & cab.Root, Dat(Adams, "W-2 Acme Corp"))
     End Sub
 
-    ' Job 7: copy and paste leaves the file where it was; cut and paste moves it, .dat and all.
+    ' Copy and paste leaves the file where it was; cut and paste moves it, .dat and all.
     <Fact>
     Public Sub ClipboardCopyCutAndPaste()
         cab.Node(ddm, Adams)
@@ -160,7 +160,7 @@ Public Class DocumentJobTests
         Assert.Contains("Cut from", Dat(Policies, "1099-B Brokerage"))
     End Sub
 
-    ' Job 9: rename takes the .dat along and logs it; delete removes the file (no Recycle Bin here).
+    ' Rename takes the .dat along and logs it; delete removes the file (no Recycle Bin here).
     <Fact>
     Public Sub RenameAndDeleteADocument()
         cab.Node(ddm, Adams)
@@ -175,7 +175,7 @@ Public Class DocumentJobTests
         Assert.Equal({"Form 8879 signed", "W-2 Acme 2014"}, Names())
     End Sub
 
-    ' Job 10: Properties shows the audit log and keeps a new description. (The statuses come from
+    ' Properties shows the audit log and keeps a new description. (The statuses come from
     ' DocumentStatus.txt beside the program, Application.StartupPath: here the test host's folder,
     ' which has none; the blank first item that file's list always has is given, so that OK adds
     ' no new status to that folder, and the status index is 0.)
@@ -198,7 +198,7 @@ Public Class DocumentJobTests
         Assert.Equal("Corrected W-2", Pick("W-2 Acme Corp").SubItems(3).Text)
     End Sub
 
-    ' Jobs 11 and 12: a text file's password goes into its .dat header, and then open, rename,
+    ' A text file's password goes into its .dat header, and then open, rename,
     ' delete and properties ask for it first; a wrong one three times stops them. A file whose .dat
     ' has no header opens without asking.
     <Fact>
@@ -252,7 +252,7 @@ Public Class DocumentJobTests
         Assert.Single(Opened())
     End Sub
 
-    ' Job 11: a PDF gets its password through Quick PDF (the list then says Encrypted), a Word
+    ' A PDF gets its password through Quick PDF (the list then says Encrypted), a Word
     ' document through Word.
     <Fact>
     Public Sub PdfAndWordPasswords()
@@ -276,7 +276,7 @@ Public Class DocumentJobTests
         Assert.True(TypePassword.hasPassword(Path.Combine(Folder(Policies), "Memo.DOC"), DDM.FileType.DOC))
     End Sub
 
-    ' Job 13: right-click a PDF, merge it with a second: the bookmarked one comes first and the
+    ' Right-click a PDF, merge it with a second: the bookmarked one comes first and the
     ' merged file takes its name; the other is gone.
     <Fact>
     Public Sub MergeTwoPdfs()
@@ -295,14 +295,14 @@ Public Class DocumentJobTests
         End Using
     End Sub
 
-    ' Job 36: Help > Help System hands the help file beside the program to the desktop's opener.
+    ' Help > Help System hands the help file beside the program to the desktop's opener.
     <Fact>
     Public Sub HelpOpensTheHelpFile()
         ddm.HelpSystemF1ToolStripMenuItem.PerformClick()
         Assert.Equal({Path.Combine(cab.Prog, "DMS.CHM")}, Opened())
     End Sub
 
-    ' Job 36: Help > Video Tutorials opens the video in the browser.
+    ' Help > Video Tutorials opens the video in the browser.
     <Fact>
     Public Sub VideoLinkOpensInTheBrowser()
         ddm.PrintingReturnsToDDMToolStripMenuItem.PerformClick()

@@ -2,11 +2,11 @@ Imports System.IO
 Imports System.Net
 Imports DocumentManager
 
-''' <summary>Job 15: e-mail the selected documents, over SMTP (tests/Mail.vb's server) and the Gmail API (its stand-in).</summary>
+''' <summary>E-mail the selected documents, over SMTP (tests/Mail.vb's server) and the Gmail API (its stand-in).</summary>
 Public Class EmailTests
     Private ReadOnly cab As New Cabinet()
 
-    ' Job 15: with SMTP set, E-mail opens the message form with the selected documents attached
+    ' With SMTP set, E-mail opens the message form with the selected documents attached
     ' and Send hands it to the server over TLS with the login from the settings; the .dat logs it.
     <Fact>
     Public Sub EmailThroughSmtp()
@@ -49,7 +49,7 @@ Public Class EmailTests
         End Try
     End Sub
 
-    ' Job 15 with a Gmail server set: the message goes through the Gmail API as its whole MIME
+    ' With a Gmail server set: the message goes through the Gmail API as its whole MIME
     ' text, attachment included.
     <Fact>
     Public Sub EmailThroughGmail()

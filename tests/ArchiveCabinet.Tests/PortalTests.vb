@@ -4,7 +4,7 @@ Imports System.Xml.Linq
 Imports DocumentManager
 
 ''' <summary>
-''' The portal jobs (parts/003.md §2, 20-24) through DDM's own menus against the service stand-in
+''' The portal jobs through DDM's own menus against the service stand-in
 ''' on this project's port (app.config): account 1001 (portal "harbortax", login jdoe) and 1002
 ''' without a portal. Web addresses go to a stand-in xdg-open first on PATH that writes them down.
 ''' </summary>
@@ -126,7 +126,7 @@ Public Class PortalTests
         End Using
     End Function
 
-    ' Job 20: a wrong login is refused and nothing is kept; the right one logs in and is kept in
+    ' A wrong login is refused and nothing is kept; the right one logs in and is kept in
     ' SCODES.DAT (with the account from PtchMgr12.INI) for SFP.exe; after Log Out, Log In takes
     ' the kept login without asking.
     <Fact>
@@ -147,7 +147,7 @@ Public Class PortalTests
         Assert.Equal("Logged In", ddm.PortalLoginStatusLBL.Text)
     End Sub
 
-    ' Job 20's checks: account 0 asks for a valid one; a service that does not answer is named.
+    ' The login's checks: account 0 asks for a valid one; a service that does not answer is named.
     <Fact>
     Public Sub NoAccountNumberAndServiceDown()
         File.WriteAllText(Path.Combine(cab.Prog, "PtchMgr12.INI"), "[PatchManager]" & vbCrLf & "ACCT=0" & vbCrLf)
@@ -159,7 +159,7 @@ Public Class PortalTests
         Assert.Equal("Logged out", ddm.PortalLoginStatusLBL.Text)
     End Sub
 
-    ' Job 21: upload to a client that has no portal yet: Create New makes it, the file goes to the
+    ' Upload to a client that has no portal yet: Create New makes it, the file goes to the
     ' folder picked, the results show, the .dat logs it.
     ' A type the portal refuses is not sent.
     <Fact>
@@ -200,7 +200,7 @@ Public Class PortalTests
         Assert.False(File.Exists(Path.Combine(clientDir, "From Preparer", "memo.mp3")))
     End Sub
 
-    ' Job 22: upload to a public folder (after the warning) and to a private one.
+    ' Upload to a public folder (after the warning) and to a private one.
     <Fact>
     Public Sub UploadToPublicAndPrivateFolders()
         ClickLogIn(Typing("jdoe", "pw1001"))
@@ -231,7 +231,7 @@ Public Class PortalTests
         Assert.True(File.Exists(Path.Combine(portal, "harbortax", "Private", "Staff", "1099-B Brokerage.pdf")))
     End Sub
 
-    ' Job 23: download a client's files, and a public and a private file, into the selected
+    ' Download a client's files, and a public and a private file, into the selected
     ' folder; the saved login logs in on its own.
     <Fact>
     Public Sub DownloadClientPublicAndPrivateFiles()
@@ -274,7 +274,7 @@ Public Class PortalTests
         Assert.Equal("Private/Staff/Hours.txt", File.ReadAllText(Path.Combine(here, "Hours.txt")))
     End Sub
 
-    ' Job 24: the web portal opens in the browser at the account's domain; an account without a
+    ' The web portal opens in the browser at the account's domain; an account without a
     ' portal gets the Account Error message instead.
     <Fact>
     Public Sub GoToTheWebPortal()

@@ -12,7 +12,7 @@ Public Class TreeTests
         ddm.Dispose()
     End Sub
 
-    ' Job 1: the cabinets at the top, a client folder's files in the list with their type, date,
+    ' The cabinets at the top, a client folder's files in the list with their type, date,
     ' description (from the .dat beside each) and the Signed / Encrypted marks.
     <Fact>
     Public Sub BrowseShowsCabinetsAndAFoldersFiles()
@@ -28,7 +28,7 @@ Public Class TreeTests
         Assert.Contains(ddm.DdmListView1.Items.Cast(Of ListViewItem)(), Function(i) i.Text = "Return copy" AndAlso i.SubItems(1).Text = "Encrypted .pdf File")
     End Sub
 
-    ' Job 2: a cabinet (toolbar), a drawer (Setup menu) and a folder (tree menu) each make their
+    ' A cabinet (toolbar), a drawer (Setup menu) and a folder (tree menu) each make their
     ' folder on disk and are selected; a name already there is refused.
     <Fact>
     Public Sub NewCabinetDrawerAndFolder()
@@ -47,7 +47,7 @@ Public Class TreeTests
         Assert.Equal("OFFICE\Forms", ddm.DdmTree1.SelectedNode.FullPath)
     End Sub
 
-    ' Job 3: rename a folder on disk and in the tree; a name that a sibling has is refused; delete
+    ' Rename a folder on disk and in the tree; a name that a sibling has is refused; delete
     ' only an empty folder.
     <Fact>
     Public Sub RenameAndDeleteAFolder()
@@ -70,7 +70,7 @@ Public Class TreeTests
         Assert.Equal({"Engagement Letters"}, ddm.DdmTree1.Nodes(1).Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
     End Sub
 
-    ' Job 33: Find selects the first folder whose name holds the text, each further Find the next,
+    ' Find selects the first folder whose name holds the text, each further Find the next,
     ' and after the last one says it has finished. (The walk takes folders in the order the disk
     ' gives them.)
     <Fact>
@@ -90,7 +90,7 @@ Public Class TreeTests
         Assert.Equal("", ddm.TextBox1.Text)
     End Sub
 
-    ' Job 35: F5 lists what has come into the folder since; Close All collapses the tree.
+    ' F5 lists what has come into the folder since; Close All collapses the tree.
     <Fact>
     Public Sub RefreshAndCollapseAll()
         cab.Node(ddm, "OFFICE\Policies\2014")

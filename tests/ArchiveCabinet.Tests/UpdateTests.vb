@@ -2,8 +2,8 @@ Imports System.IO
 Imports DocumentManager
 
 ''' <summary>
-''' The update path: the Update Manager (job 28) and the patch manager PTCHMGR2.EXE it starts
-''' (UnvPtchM, job 38) against the update server of the service stand-in (stubs/Services) and the
+''' The update path: the Update Manager and the patch manager PTCHMGR2.EXE it starts
+''' (UnvPtchM) against the update server of the service stand-in (stubs/Services) and the
 ''' RTPatch stand-in (stubs/RTPatch).
 ''' </summary>
 Public Class UpdateTests
@@ -40,7 +40,7 @@ Public Class UpdateTests
         Return False
     End Function
 
-    ' Job 28: the notes of SERVPACK\NOTES are listed (name and release date); Automatic starts
+    ' The notes of SERVPACK\NOTES are listed (name and release date); Automatic starts
     ' DDMAUUP.EXE SHOW.
     <Fact>
     Public Sub UpdateManagerListsNotesAndStartsTheAutomaticUpdater()
@@ -54,7 +54,7 @@ Public Class UpdateTests
         End Using
     End Sub
 
-    ' Job 28 as the patch manager starts it, MIRONIX.EXE UPDATE: the Update Manager opens, and its
+    ' As the patch manager starts it, MIRONIX.EXE UPDATE: the Update Manager opens, and its
     ' Update, clicked, starts PTCHMGR2.EXE "MIRONIX.EXE UPDATE" and ends the cabinet with no error
     ' in mironix.log.
     <Fact>
@@ -79,7 +79,7 @@ Public Class UpdateTests
         Assert.False(File.Exists(Path.Combine(cab.Prog, "mironix.log")), "mironix.log was written")
     End Sub
 
-    ' Job 38: PTCHMGR2.EXE, started as the Update Manager starts it, checks the update server with
+    ' PTCHMGR2.EXE, started as the Update Manager starts it, checks the update server with
     ' the EFIN and password of PtchMgr12.INI, and Get Updates downloads the newer patch, applies it
     ' (its files replace the program folder's), archives it and files its release note.
     <Fact>

@@ -24,7 +24,7 @@ Public Class DeviceTests
         End Using
     End Sub
 
-    ' Job 15: a text file's password goes into its .dat header; then rename asks for it and a
+    ' A text file's password goes into its .dat header; then rename asks for it and a
     ' wrong one three times stops it, and open goes ahead with the right one. A PDF gets its
     ' password through Quick PDF.
     <Fact>
@@ -75,7 +75,7 @@ Public Class DeviceTests
         End Using
     End Sub
 
-    ' Job 16: the selected documents go to the mail program (Simple MAPI) as attachments, logged.
+    ' The selected documents go to the mail program (Simple MAPI) as attachments, logged.
     <Fact>
     Public Sub EmailAsAttachments()
         Dim tax As New Tax()
@@ -96,7 +96,7 @@ Public Class DeviceTests
         End Try
     End Sub
 
-    ' Job 17: a flatbed scan makes a new PDF in the folder; a feeder scan appended to a PDF adds
+    ' A flatbed scan makes a new PDF in the folder; a feeder scan appended to a PDF adds
     ' its pages.
     <Fact>
     Public Sub ScanIntoFolderAndAppend()
@@ -123,7 +123,7 @@ Public Class DeviceTests
         End Using
     End Sub
 
-    ' Job 18: right-click a PDF, merge it with a second: the bookmarked one comes first and the
+    ' Right-click a PDF, merge it with a second: the bookmarked one comes first and the
     ' merged file takes its name; the other is gone.
     <Fact>
     Public Sub MergeTwoPdfs()
@@ -145,7 +145,7 @@ Public Class DeviceTests
         End Using
     End Sub
 
-    ' Job 19: Copy to CD puts the selected files on the disc (the IMAPI2 stand-in's folder) and
+    ' Copy to CD puts the selected files on the disc (the IMAPI2 stand-in's folder) and
     ' removes its burn folder.
     <Fact>
     Public Sub CopyToCD()
@@ -166,7 +166,7 @@ Public Class DeviceTests
         End Try
     End Sub
 
-    ' Job 34: F10 opens the selected folder in the file manager.
+    ' F10 opens the selected folder in the file manager.
     <Fact>
     Public Sub F10OpensTheFolder()
         Dim tax As New Tax()

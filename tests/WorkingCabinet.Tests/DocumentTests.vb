@@ -13,7 +13,7 @@ Public Class DocumentTests
         Next
     End Sub
 
-    ' Job 7: the selected folder's files with description and status from the .dat side file
+    ' The selected folder's files with description and status from the .dat side file
     ' (status: the DocumentStatus.txt line it numbers), sorted by the column clicked, then reversed.
     <Fact>
     Public Sub FileListWithDescriptionStatusSorted()
@@ -30,7 +30,7 @@ Public Class DocumentTests
         End Using
     End Sub
 
-    ' Job 8: opening a document logs "Document Opened." in its .dat.
+    ' Opening a document logs "Document Opened." in its .dat.
     <Fact>
     Public Sub OpenLogsTheOpening()
         Dim tax As New Tax()
@@ -43,7 +43,7 @@ Public Class DocumentTests
         End Using
     End Sub
 
-    ' Job 9: a new text file in the selected folder, named as typed with .TXT added; a Word and an
+    ' A new text file in the selected folder, named as typed with .TXT added; a Word and an
     ' Excel file through the Office stand-in.
     <Fact>
     Public Sub NewTextFile()
@@ -57,7 +57,7 @@ Public Class DocumentTests
             ' A second Memo at once is refused and the list selects the first.
             Assert.Equal(2, Dialogs.WhileShowing(Sub() f.NewWordFileToolStripMenuItem.PerformClick(), Typing("Memo")).Count)
             Assert.Equal({"Memo"}, f.DdmListView1.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text))
-            ' Job 34: F5 lists a file put there from outside.
+            ' F5 lists a file put there from outside.
             File.WriteAllText(Path.Combine(tax.Docs(Tax.Baker), "Fax.txt"), "")
             Assert.DoesNotContain("Fax", Names(f))
             GetType(DDM).GetMethod("DDM_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(Keys.F5)})
@@ -67,7 +67,7 @@ Public Class DocumentTests
         End Using
     End Sub
 
-    ' Job 10: import copies a file in (logged in its .dat); a link (.DLF) names the file, and
+    ' Import copies a file in (logged in its .dat); a link (.DLF) names the file, and
     ' opening the link opens that file.
     <Fact>
     Public Sub ImportAndLink()
@@ -95,7 +95,7 @@ Public Class DocumentTests
         End Using
     End Sub
 
-    ' Job 11: copy to a location takes the document and its .dat, logging the export in one and the
+    ' Copy to a location takes the document and its .dat, logging the export in one and the
     ' import in the other.
     <Fact>
     Public Sub CopyToLocation()
@@ -111,7 +111,7 @@ Public Class DocumentTests
         End Using
     End Sub
 
-    ' Job 12: copy to the clipboard and paste into another folder (with its .dat, logged); cut and
+    ' Copy to the clipboard and paste into another folder (with its .dat, logged); cut and
     ' paste moves the file.
     <Fact>
     Public Sub ClipboardCopyCutPaste()
@@ -137,7 +137,7 @@ Public Class DocumentTests
         End Using
     End Sub
 
-    ' Job 13: rename keeps the extension and takes the .dat along; delete removes the file.
+    ' Rename keeps the extension and takes the .dat along; delete removes the file.
     <Fact>
     Public Sub RenameAndDeleteDocument()
         Dim tax As New Tax()
@@ -155,7 +155,7 @@ Public Class DocumentTests
         End Using
     End Sub
 
-    ' Job 14: properties show the description and save what is typed and the status picked; the
+    ' Properties show the description and save what is typed and the status picked; the
     ' status menu sets the status.
     <Fact>
     Public Sub PropertiesAndStatus()

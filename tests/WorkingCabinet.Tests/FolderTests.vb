@@ -2,7 +2,7 @@ Imports System.IO
 Imports DocumentManager
 
 Public Class FolderTests
-    ' Job 4: Find selects the first folder whose name holds the text, searched in the background.
+    ' Find selects the first folder whose name holds the text, searched in the background.
     <Fact>
     Public Sub FindFolderByName()
         Dim tax As New Tax()
@@ -14,7 +14,7 @@ Public Class FolderTests
         End Using
     End Sub
 
-    ' Job 5: a new folder under the selected one, renamed, then deleted once empty; a folder with
+    ' A new folder under the selected one, renamed, then deleted once empty; a folder with
     ' contents is not deleted.
     <Fact>
     Public Sub NewRenameDeleteFolder()

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports DocumentManager
 Imports Microsoft.Win32
 
-''' <summary>Jobs 6, 21, 26-29, 32, 33 and 35 (parts/001.md §2) through DDM as the program joins it.</summary>
+''' <summary>Drag and drop, Archive, DorteMex, help, the window's settings, the error log and Options through DDM as the program joins it.</summary>
 Public Class MoreJobsTests
     ''' <summary>The drag events as the drag machinery raises them on a control: enter (which sets the effect) and, when one was given, drop.</summary>
     Private Shared Function Drop(target As Control, data As DataObject, at As Point, Optional keyState As Integer = 0) As DragDropEffects
@@ -19,7 +19,7 @@ Public Class MoreJobsTests
         Return New DataObject(DataFormats.FileDrop, names)
     End Function
 
-    ' Job 6: with Drag Off nothing drops; with Drag On files dragged from the list onto a client
+    ' With Drag Off nothing drops; with Drag On files dragged from the list onto a client
     ' move there, a right-drop onto a client asks and copies, a folder dragged onto a client moves
     ' with its files, and files dropped on the list go to the selected folder (a right-drop by the
     ' Move item of its menu).
@@ -66,7 +66,7 @@ Public Class MoreJobsTests
         End Using
     End Sub
 
-    ' Job 6 with the mouse: with dragging off (as the cabinet starts) nothing is dropped; with it on
+    ' With the mouse: with dragging off (as the cabinet starts) nothing is dropped; with it on
     ' the drag goes on while the button is down, so a file dragged from the list moves once, onto
     ' the last client it is dropped on, whose highlight goes.
     <Fact>
@@ -89,7 +89,7 @@ Public Class MoreJobsTests
         End Using
     End Sub
 
-    ' Job 21: Archive opens the archive dialog on the tree's clients (not General), and the ticked
+    ' Archive opens the archive dialog on the tree's clients (not General), and the ticked
     ' client's folders are copied to the folder the EDMMGR stand-in names for its ID.
     <Fact>
     Public Sub ArchiveClients()
@@ -140,7 +140,7 @@ Public Class MoreJobsTests
         Return args
     End Function
 
-    ' Jobs 26-29: a start with argument 5 "GW" for one client starts DorteMex.exe (through mono)
+    ' A start with argument 5 "GW" for one client starts DorteMex.exe (through mono)
     ' with the paths, the preparer, the client and "GW", and so does the DorteMex button, also for
     ' a dbf path ending in "\"; the DorteMex menu's status, batch and single-job items stay hidden.
     <Fact>
@@ -157,7 +157,7 @@ Public Class MoreJobsTests
         End Using
     End Sub
 
-    ' Job 33: Help > Video Tutorials opens the video in the browser.
+    ' Help > Video Tutorials opens the video in the browser.
     <Fact>
     Public Sub VideoLinkOpensInTheBrowser()
         Dim tax As New Tax()
@@ -167,7 +167,7 @@ Public Class MoreJobsTests
         End Using
     End Sub
 
-    ' Job 35: on closing, the window's size, its state (in DMSSetup.INI beside the program) and the
+    ' On closing, the window's size, its state (in DMSSetup.INI beside the program) and the
     ' selected folder are kept; the next start without a client takes the size and that folder.
     <Fact>
     Public Sub SizeStateAndLastFolderKept()
@@ -217,7 +217,7 @@ Public Class MoreJobsTests
         Return p
     End Function
 
-    ' Job 35: an error nothing catches is appended to drkdms.log beside the program (here a
+    ' An error nothing catches is appended to drkdms.log beside the program (here a
     ' Config.14 cut short, read at a start without arguments).
     <Fact>
     Public Sub CrashLogBesideTheProgram()
@@ -231,7 +231,7 @@ Public Class MoreJobsTests
         Assert.Contains("startIndex", File.ReadAllText(Path.Combine(prog, "drkdms.log")))
     End Sub
 
-    ' Job 32: Setup > Options (menu clicks; Save): the account number goes to PtchMgr12.INI and the
+    ' Setup > Options (menu clicks; Save): the account number goes to PtchMgr12.INI and the
     ' scanner interface to DMSSetup.INI beside the program, and the status list is written there.
     <Fact>
     Public Sub OptionsSaveBesideTheProgram()

@@ -4,7 +4,7 @@ Imports System.Xml.Linq
 Imports DocumentManager
 
 ''' <summary>
-''' The portal jobs (parts/001.md §2, 22-25) through DDM's own menus against the service stand-in
+''' The portal jobs through DDM's own menus against the service stand-in
 ''' on this project's port (app.config): the sample's account 100200 (Config.14) has the portal
 ''' "harbortax" (login pat); 1002 has none.
 ''' </summary>
@@ -76,7 +76,7 @@ Public Class PortalTests
                End Sub
     End Function
 
-    ' Job 22: a wrong login is refused; the right one logs in and is kept in SCODES.DAT with the
+    ' A wrong login is refused; the right one logs in and is kept in SCODES.DAT with the
     ' account, as SFP.exe reads it (its key).
     <Fact>
     Public Sub LogInKeepsThePreparersLogin()
@@ -92,7 +92,7 @@ Public Class PortalTests
         End Using
     End Sub
 
-    ' Job 23: a client without a portal gets one (Create New), the file goes to the folder picked
+    ' A client without a portal gets one (Create New), the file goes to the folder picked
     ' and the .dat logs it; files beyond the portal's space left are not sent.
     <Fact>
     Public Sub UploadToANewClientPortal()
@@ -140,7 +140,7 @@ Public Class PortalTests
         Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(Flat(n.Nodes)))
     End Function
 
-    ' Job 22: a login kept in SCODES.DAT (by SFP.exe or an earlier session) logs in without
+    ' A login kept in SCODES.DAT (by SFP.exe or an earlier session) logs in without
     ' asking; Log Out forgets it, so the next Log In asks.
     <Fact>
     Public Sub KeptLoginLogsInUntilLogOut()
@@ -153,7 +153,7 @@ Public Class PortalTests
         Assert.NotEqual("Logged In", ddm.PortalLoginStatusLBL.Text)
     End Sub
 
-    ' Job 23: upload to a public folder (after the warning, which asks nothing) and to a private one.
+    ' Upload to a public folder (after the warning, which asks nothing) and to a private one.
     <Fact>
     Public Sub UploadToPublicAndPrivateFolders()
         ClickLogIn(Typing("pat", "pw200"))
@@ -188,7 +188,7 @@ Public Class PortalTests
         Next
     End Sub
 
-    ' Job 24: a client's files, and a public and a private file, come down into the selected
+    ' A client's files, and a public and a private file, come down into the selected
     ' folder, logged in already (a name already there gets (0)).
     <Fact>
     Public Sub DownloadClientPublicAndPrivateFiles()
@@ -222,7 +222,7 @@ Public Class PortalTests
         Assert.Equal("Private/Staff/Hours.txt", File.ReadAllText(Path.Combine(here, "Hours.txt")))
     End Sub
 
-    ' Job 25: the web portal opens in the browser at the account's domain; an account without a
+    ' The web portal opens in the browser at the account's domain; an account without a
     ' portal gets the Account Error message, whose link opens too; a service that does not answer is named.
     <Fact>
     Public Sub GoToTheWebPortal()

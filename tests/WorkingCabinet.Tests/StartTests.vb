@@ -2,7 +2,7 @@ Imports System.IO
 Imports DocumentManager
 
 Public Class StartTests
-    ' Job 1: the client tree from the tax index (LAST (last four of the ID), folder under the data
+    ' The client tree from the tax index (LAST (last four of the ID), folder under the data
     ' path), with General first.
     <Fact>
     Public Sub TreeFromTaxIndexWithGeneral()
@@ -32,7 +32,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Job 3: a client ID and folder name load that client only; Show brings the others back, Hide
+    ' A client ID and folder name load that client only; Show brings the others back, Hide
     ' takes them away again.
     <Fact>
     Public Sub SingleClientShowHide()
@@ -50,7 +50,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Job 2: a second start hands its arguments to the running window, which loads that client.
+    ' A second start hands its arguments to the running window, which loads that client.
     <Fact>
     Public Sub SecondStartHandsOnItsArguments()
         Dim tax As New Tax()
