@@ -8,28 +8,34 @@ Public Class AddNewClient
         Dim LetterFolder As String
 
         ' A business/estate name takes precedence, and the person name fields are then ignored.
-        If EntityTXT.Text <> "" Then
+        If EntityTXT.Text.Trim <> "" Then
             If SSNTXT.Text = "" Then
                 MessageBox.Show("Last four digits of ID number must be entered.", "Missing Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 SSNTXT.Focus()
                 Exit Sub
             End If
 
+            If EntityTXT.Text.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0 Then
+                MessageBox.Show("Business name contains characters that cannot be used in a folder name.", "Invalid Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                EntityTXT.Focus()
+                Exit Sub
+            End If
+
             ClientFolderName = EntityTXT.Text.Trim & " (" & SSNTXT.Text & ")"
-            LetterFolder = EntityTXT.Text.Substring(0, 1).ToUpper
-        ElseIf FirstNameTXT.Text <> "" And LastNameTXT.Text <> "" And SSNTXT.Text <> "" Then
+            LetterFolder = EntityTXT.Text.Trim.Substring(0, 1).ToUpper
+        ElseIf FirstNameTXT.Text.Trim <> "" And LastNameTXT.Text.Trim <> "" And SSNTXT.Text <> "" Then
             ' For example, "Smith", "John" and "1234" give "Smith, John (1234)" under letter
             ' folder "S".
             ClientFolderName = LastNameTXT.Text.Trim & ", " & FirstNameTXT.Text.Trim & " (" & SSNTXT.Text & ")"
-            LetterFolder = LastNameTXT.Text.Substring(0, 1).ToUpper
+            LetterFolder = LastNameTXT.Text.Trim.Substring(0, 1).ToUpper
         Else
             ' This matches the first empty field, in the order first name, last name, ID digits.
             Select Case ""
-                Case FirstNameTXT.Text
+                Case FirstNameTXT.Text.Trim
                     MessageBox.Show("First name must be entered.", "Missing Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     FirstNameTXT.Focus()
                     Exit Sub
-                Case LastNameTXT.Text
+                Case LastNameTXT.Text.Trim
                     MessageBox.Show("Last name must be entered.", "Missing Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     LastNameTXT.Focus()
                     Exit Sub
@@ -41,7 +47,11 @@ Public Class AddNewClient
         End If
 
 
+        addPath = Nothing
         AddClient(ClientFolderName, LetterFolder)
+        If addPath Is Nothing Then
+            Exit Sub
+        End If
 
 
         Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -119,6 +129,8 @@ Public Class AddNewClient
 
                 End Try
             Next
+        Else
+            MsgBox("Clients folder not found: " & aPath, MsgBoxStyle.Critical, "Make Folder")
         End If
     End Sub
 
