@@ -318,10 +318,10 @@ Partial Public Class DDM
                     Dim pathTemp As String
                     Dim pathPre As String
 
-                    ' Removes the old node text from the stored path, then appends the new name.
+                    ' Cuts the stored path after its last separator, then appends the new name.
                     ' For example, "C:\Data\Smith\Letters" becomes "C:\Data\Smith\" and then
                     ' "C:\Data\Smith\Mail".
-                    pathTemp = DdmTree1.SelectedNode.Tag.ToString.Replace(DdmTree1.SelectedNode.Text, "")
+                    pathTemp = DdmTree1.SelectedNode.Tag.ToString.Remove(DdmTree1.SelectedNode.Tag.ToString.LastIndexOf(Path.DirectorySeparatorChar) + 1)
                     DdmTree1.SelectedNode.Tag = pathTemp & newName
                     DdmTree1.SelectedNode.Text = newName
                     DdmTree1.SelectedNode.Name = newName

@@ -32,6 +32,12 @@ Public Class FolderTests
             f.DeleteToolStripMenuItem1.PerformClick()
             Assert.False(Directory.Exists(Path.Combine(docs, "Mail")))
 
+            ' A folder whose name also stands in the path above it ("documents").
+            f.DdmTree1.SelectedNode = f.DdmTree1.Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = docs)
+            Dialogs.WhileShowing(Sub() f.TSB_New_Folder.PerformClick(), Typing("doc"))
+            Dialogs.WhileShowing(Sub() f.RenameToolStripMenuItem1.PerformClick(), Typing("Memo"))
+            Assert.Equal(Path.Combine(docs, "Memo"), f.DdmTree1.SelectedNode.Tag)
+
             f.DdmTree1.SelectedNode = f.DdmTree1.Nodes(1)
             Dim seen = Dialogs.WhileShowing(Sub() f.DeleteToolStripMenuItem1.PerformClick(), Sub(d) d.Close())
             Assert.Equal({"Delete Is Not Allowed"}, seen)
