@@ -79,6 +79,11 @@ Partial Public Class DDM
    End Function
 
    Private Sub UseDocumentFeederToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseDocumentFeederToolStripMenuItem2.Click
+      If DdmListView1.SelectedItems.Count = 0 Then
+         MsgBox("Please select at least one document.", MsgBoxStyle.Exclamation, "Invalid Selection")
+         Exit Sub
+      End If
+
       ' Needs a selected list item. Column 5 holds the document's full path.
       Dim scan As New Scan(3, DdmListView1.SelectedItems(0).SubItems(5).Text)
       scan.ShowDialog()
