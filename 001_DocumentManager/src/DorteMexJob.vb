@@ -284,6 +284,7 @@ Public Class DorteMexJob
 
         If theResult.error Then
             MsgBox(theResult.errorDetails)
+            Exit Sub
         End If
 
         Dim theInventory As DorteMex.DorteMex.tokenInventory = theResult.tokenInventory
