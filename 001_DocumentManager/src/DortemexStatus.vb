@@ -75,6 +75,7 @@ Class DortemexStatus
         Dim GWPath As String = DDM.dbfPath.TrimEnd("\"c) & "\DorteMex"
         Dim gw As GWJobToSend           'Stores the parsed GWSaved ID and type from the filename
         Dim jobExists As Boolean
+        If My.Computer.FileSystem.DirectoryExists(GWPath) = False Then My.Computer.FileSystem.CreateDirectory(GWPath)
 
         'First look for a file in the DorteMex folder that has the wci.encssn in the name
         'If it is there, that is a saved job.  Populate the dialogue.
@@ -83,8 +84,7 @@ Class DortemexStatus
 
             'Build a GWJobToSend to parse out the filename
             ClearJobScreen(jobExists)
-            ' ClearJobScreen can fire the checkbox handlers, which call SaveTheJob and delete and
-            ' recreate this client's job file. So the file name is looked up again only after it.
+            ' The file name is looked up again only after ClearJobScreen has run.
             gw = New GWJobToSend(Path.GetFileName(My.Computer.FileSystem.GetFiles(GWPath, FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*")(0)))
 
             'read the contents of gw.filename and add to files to submit LBox
@@ -453,12 +453,14 @@ Class DortemexStatus
                     Exit For
                 End If
 
-                If TypePassword.hasPassword(fileName, DDM.FileType.PDF) = False Then
+                Dim pwCheck As Integer = -1
+                pwCheck = If(TypePassword.hasPassword(fileName, DDM.FileType.PDF), 1, 0)
+                If pwCheck = 0 Then
                     ' Paths are stored upper-case; ScanBTN_Click relies on this when it replaces
                     ' "GWSCAN" in a path.
                     FilestosubmitLBX.Items.Add(fileName.ToUpper)
                     edited = True
-                Else
+                ElseIf pwCheck = 1 Then
                     MsgBox(fileName & " is password protected and cannot be submitted in a DorteMex job.  Please first remove the password and then try to upload.", MsgBoxStyle.Critical, "Password Protected")
                 End If
             End If
@@ -551,12 +553,19 @@ Class DortemexStatus
 
     'Clears all the items
     Private Sub ClearJobScreen(ByVal JobExists As Boolean)
-        ' Unchecking these fires their handlers, which save the job for the selected client.
+        ' The handlers are detached while clearing, so no job is saved for the selected client here.
+        RemoveHandler TradesCHK.CheckedChanged, AddressOf TradesCHK_CheckedChanged
+        RemoveHandler PopulateCHK.CheckedChanged, AddressOf PopulateCHK_CheckedChanged
+        RemoveHandler EmailCHK.CheckedChanged, AddressOf EmailCHK_CheckedChanged
         TradesCHK.Checked = False
         PopulateCHK.Checked = False
         FilestosubmitLBX.Items.Clear()
         EmailCHK.Checked = False
         EmailTXT.Text = ""
+        AddHandler TradesCHK.CheckedChanged, AddressOf TradesCHK_CheckedChanged
+        AddHandler PopulateCHK.CheckedChanged, AddressOf PopulateCHK_CheckedChanged
+        AddHandler EmailCHK.CheckedChanged, AddressOf EmailCHK_CheckedChanged
+        Me.TokensNeededLBL.Text = "1"
 
         If JobExists = False Then
             ' This relies on late binding (SelectedItem is an Object) and needs a selected client.
@@ -651,13 +660,13 @@ Class DortemexStatus
                 Try
                     Using zip As ZipFile = New ZipFile
                         'Add files to zip
-                        Dim flist As StreamReader = My.Computer.FileSystem.OpenTextFileReader(FQfilename)
+                        Using flist As StreamReader = My.Computer.FileSystem.OpenTextFileReader(FQfilename)
                         While Not flist.EndOfStream
                             ' An empty archive folder stores every PDF at the zip root, so two
                             ' files with the same name cannot both be added.
                             zip.AddFile(flist.ReadLine, "")
                         End While
-                        flist.Close()
+                        End Using
                         'save zipfile
                         zip.Save(zipFilePath)
                     End Using
@@ -884,7 +893,7 @@ Class DortemexStatus
 
     Private Sub backgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         ' Reading e.Result rethrows if DoWork failed.
-        If e.Result Then LoadListView()
+        If e.Error Is Nothing AndAlso CBool(e.Result) Then LoadListView()
     End Sub
 
     Private Sub RefreshBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshBTN.Click
@@ -1198,6 +1207,8 @@ Class DortemexStatus
 
             Catch ex As Exception
 
+            Finally
+                If fs IsNot Nothing Then fs.Close()
             End Try
         End If
 
