@@ -53,13 +53,15 @@ Public Class GWUpload
         Dim cancel As MsgBoxResult
         ps.ClientCredentials.UserName.UserName = login
         ps.ClientCredentials.UserName.Password = pw
+        Try
         'Just use the object array.
         Dim i As Long = 0
         Dim j As Integer = 0
         For Each job As GWJobToSend In _gwJobs
             ' e.Cancel is set by the Catch blocks below, so a failed job stops the remaining ones
             ' and RunWorkerCompleted sees Cancelled.
-            If e.Cancel Then
+            If e.Cancel OrElse BKWorker.CancellationPending Then
+                e.Cancel = True
                 Exit Sub
             End If
             'Make the job (rest of it)
@@ -110,8 +112,8 @@ Public Class GWUpload
                                     vbQuestion + vbYesNo + vbMsgBoxSetForeground, "Already Submitted")
                     If cancel = vbNo Then
 
-                        ' Jumping to nextjob skips the progress report and the i increment, so
-                        ' later percentages are counted from a lower i.
+                        ' Jumping to nextjob still reports progress and advances i, so later
+                        ' percentages count this job.
                         GoTo nextjob
                     Else
                         Dim iTimes As Integer = 0
@@ -160,15 +162,22 @@ Public Class GWUpload
                 MsgBox(ex.Message)
                 e.Cancel = True
             End Try
+nextjob:
             BKWorker.ReportProgress(((i + 1) * 100) / _gwJobs.Count)
             i += 1
-nextjob:
 
         Next
+        Finally
+            Try
+                ps.Close()
+            Catch ex As Exception
+                ps.Abort()
+            End Try
+        End Try
     End Sub
     Private Sub backgroundWorker1_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BKWorker.ProgressChanged
         ' Keeps the value within the bar's default Maximum of 100, since a larger value throws.
-        If e.ProgressPercentage < 101 Then TotalPB.Value = e.ProgressPercentage
+        If Not Me.IsDisposed AndAlso e.ProgressPercentage < 101 Then TotalPB.Value = e.ProgressPercentage
     End Sub
 
     Private Sub backgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BKWorker.RunWorkerCompleted
@@ -178,6 +187,10 @@ nextjob:
             UploadingLBL.Text = "Upload Failed"
             CloseBTN.Text = "&Close"
         ElseIf e.Error IsNot Nothing Then
+            Me.WindowState = FormWindowState.Normal
+            UploadingLBL.Text = "Upload Failed"
+            CloseBTN.Text = "&Close"
+            MsgBox(e.Error.Message)
         Else
             Me.WindowState = FormWindowState.Normal
             TotalPB.Value = TotalPB.Maximum
