@@ -76,7 +76,7 @@ Public Class CreateExcelFile
         Return CreateExcelFile.CreateExcelDocument(ds, xlsxFilePath, sH1text)
     End Function
     ''' <summary>
-    ''' Both the success path and the catch return False, so the result does not tell the caller
+    ''' The success path returns True and the catch returns False, so the result tells the caller
     ''' whether the export worked.
     ''' </summary>
     Public Shared Function CreateExcelDocument(ds As DataSet, excelFilename As String, sH1text As String) As Boolean
@@ -121,7 +121,7 @@ Public Class CreateExcelFile
 
             ' Now do not save - just open it.
 
-            Return False
+            Return True
         Catch ex As Exception
             System.Diagnostics.Trace.WriteLine("Failed, exception thrown: " + ex.Message)
             Return False
@@ -164,6 +164,7 @@ Public Class CreateExcelFile
             sheet.SheetId = x
             sheet.Name = dt.TableName
             spreadsheet.WorkbookPart.Workbook.GetFirstChild(Of Sheets)().Append(sheet)
+            x += 1
         Next
     End Sub
 
@@ -228,7 +229,7 @@ Public Class CreateExcelFile
                     ' A value that does not parse, such as the empty text of DBNull, gets no cell
                     ' at all, so that position stays blank.
                     If Double.TryParse(cellValue, numericValue) Then
-                        cellValue = numericValue.ToString()
+                        cellValue = numericValue.ToString(System.Globalization.CultureInfo.InvariantCulture)
                         '// ......... append a new numeric cell ...
                         CreateExcelFile.AppendNumericCell(excelColumnNames(col) + rowIndex.ToString(), cellValue, newExcelRow)
                     End If
@@ -411,11 +412,15 @@ Public Class CreateExcelFile
             excelWkBks = excelApp.Workbooks
             excelWkBk = excelWkBks.Open(excelFilename)
         Catch ex As Exception
-
-        Finally
             If excelWkBk IsNot Nothing Then excelWkBk.Close()
             excelWkBk = Nothing
             If excelApp IsNot Nothing Then excelApp.Quit()
+            excelApp = Nothing
+            System.Diagnostics.Trace.WriteLine("Failed, exception thrown: " + ex.Message)
+            Throw
+
+        Finally
+            excelWkBk = Nothing
             excelApp = Nothing
         End Try
     End Sub
