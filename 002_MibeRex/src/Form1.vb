@@ -282,7 +282,7 @@ Partial Public Class Form1
         End If
 
         'setup prep list
-        prepList = {loggedUser}
+        prepList = {loggedUser.ToLower}
 
         'Setup Preparer View Data
         ' does the prep list have any members?
@@ -1394,7 +1394,7 @@ Partial Public Class Form1
            "Remove Imported") Then
             'removes all items which are set to imported
 
-            Dim index As Short = 0
+            Dim index As Integer = 0
             Dim beenAffected As Boolean = False
             iAmSaving = True
 

@@ -28,6 +28,22 @@ Public Class StartTests
         End Try
     End Sub
 
+    ' An ID typed in other letter case still shows that preparer's appointments in the
+    ' preparer view with nobody checked.
+    <Fact>
+    Public Sub IdTypedInOtherCaseShowsThatPreparersAppointments()
+        Dim s As New Sched()
+        Dim f = s.Open({}, Sub(d) Login("Pat", "pat-pass", d))
+        Try
+            f.TopDTP.Value = Sched.Monday
+            f.PreparerView.PerformClick()
+            Application.DoEvents()
+            Assert.Equal({"ANN"}, Sched.Shown(f))
+        Finally
+            Sched.Close(f)
+        End Try
+    End Sub
+
     ' A second start hands its arguments over: "<preparer> <ID>" opens a new appointment, a later "START" none.
     <Fact>
     Public Sub HandedOverStartOpensNoAppointmentForTheEarlierClient()
