@@ -1182,7 +1182,7 @@ Public Class FrmScheduleSetup
 
             ' The pass that reaches or passes endDate is still processed before the loop stops.
             ' The time of day from BeginDateDTP is carried onto each date.
-            If nenDate >= endDate Then
+            If nenDate.Date >= endDate.Date Then
                 goDate = False
             End If
 
