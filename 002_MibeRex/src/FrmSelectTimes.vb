@@ -88,6 +88,9 @@ Public Class FrmSelectTimes
 
         'Set to default values
         Dim sCalScroll As String = CalendarScrollTimes(mainWindow.settings.CalendarScroll)
+        If mainWindow.settings.CalendarScroll > 0 Then
+            sCalScroll = DateTime.Parse(sCalScroll, Globalization.CultureInfo.InvariantCulture).ToString("t")
+        End If
         ' CalendarScroll indexes CalendarScrollTimes, and the match is by display text.
         Dim i As Integer = 0
         For Each sT As Object In cbStartTime.Items

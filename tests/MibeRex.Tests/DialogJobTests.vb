@@ -143,15 +143,19 @@ Public Class DialogJobTests
         Dim f = s.Open({"pat", "START"})
         Try
             f.TopDTP.Value = Sched.Monday
+            f.settings.CalendarScroll = 10   ' the times open at 9:00 AM, shown in this system's format
             Application.DoEvents()
+            Dim shownStart As String = Nothing
             Dim seen = Sched.Answering(Sub() f.PrintBTN.PerformClick(), Sub(d)
                                                                  Dim t = TryCast(d, FrmSelectTimes)
                                                                  If t Is Nothing Then d.Close() : Return
+                                                                 shownStart = t.cbStartTime.Text
                                                                  t.cbStartTime.SelectedIndex = 1   ' from midnight
                                                                  t.OkBTN.PerformClick()
                                                              End Sub)
             Pump(Function() File.Exists(copy), 10)
             Assert.True(File.Exists(copy), String.Join(" / ", seen))
+            Assert.Equal(New Date(2000, 1, 1, 9, 0, 0).ToString("t"), shownStart)
             Dim html = File.ReadAllText(copy)
             Assert.Contains("ANN", html)
             Assert.DoesNotContain("CAROL", html)
