@@ -34,6 +34,8 @@ Module PrepScheduleSetup
         Dim startTime = New DateTime(1900, 1, 1, 0, 0, 0)
         Dim endTime = New DateTime(1900, 1, 1, 23, 45, 0)
         Dim curTime = startTime
+        mTimeIntervals.Clear()
+        mTimeIntervalsDisplay.Clear()
         While curTime <= endTime
             mTimeIntervals.Add(curTime.ToString("HH:mm"))
             mTimeIntervalsDisplay.Add(curTime.ToString("t"))
@@ -238,7 +240,7 @@ Module PrepScheduleSetup
             For i As Integer = selectedRowCount - 1 To 0 Step -1
                 sMsg.Clear()
                 sMsg.Append("Delete This Detail Schedule Day: ")
-                sDate = sf.dgPrepDetail.Rows(sf.dgPrepDetail.SelectedRows(i).Index).Cells(2).Value
+                sDate = sf.dgPrepDetail.Rows(sf.dgPrepDetail.SelectedRows(i).Index).Cells(0).Value
                 sMsg.Append(sDate)
                 sMsg.Append(Environment.NewLine)
                 sMsg.Append(" (")
