@@ -89,7 +89,7 @@ Public Class PrepScheduleWork
             schedRec = New PrepDayAvailable
 
             sCurDay = rec.theDate
-            If sCurDay Is Nothing Then
+            If String.IsNullOrEmpty(sCurDay) Then
                 Continue For
             End If
             Dim sChar As String = sCurDay.Substring(0, 1)
@@ -186,7 +186,7 @@ Public Class PrepScheduleWork
             schedRec = New PrepDayAvailable
 
             sCurDay = rec.theDate
-            If sCurDay Is Nothing Then
+            If String.IsNullOrEmpty(sCurDay) Then
                 Continue For
             End If
             Dim sChar As String = sCurDay.Substring(0, 1)
@@ -335,6 +335,7 @@ Public Class PrepScheduleWork
             Catch ex As Exception
                 Console.WriteLine("The file could not be read:")
                 Console.WriteLine(ex.Message)
+                If bShow Then MsgBox("The preparers schedule file could not be read: " & ex.Message, MsgBoxStyle.Exclamation, "MibeRex")
             End Try
         End If
         Return returnStatus
