@@ -332,7 +332,7 @@ Public Class RecurrenceScreen
         ' Index 4 is "last".
         If WeekOfMonthNumberCMB.SelectedIndex = 4 Then
             DayOfWeekTXT.Text = "Day"
-        Else : DayOfWeekTXT.Text = origDate.DayOfWeek.ToString
+        Else : DayOfWeekTXT.Text = ApptStartDate.DayOfWeek.ToString
         End If
     End Sub
 
@@ -396,7 +396,7 @@ Public Class RecurrenceScreen
         Select Case e.KeyCode
             Case Keys.Escape
                 ' call function to exit - closing form doesn't always work.
-                OKBTN_Click(sender, e)
+                CancelBTN_Click(sender, e)
 
             Case Keys.F1
 
