@@ -229,7 +229,7 @@ Module findNext
                                         ' this changes the shared slot object.
                                         PrepTimeSlots(i).Endtime = sChkDateEnd
                                         oneApptPerPrep.Add(PrepTimeSlots(i))
-                                        If PrepTimeSlots(i + 2).Occupied = True Then PrepTimeSlots(i + 1).Occupied = True
+                                        If i + 2 <= PrepTimeSlots.Count - 1 AndAlso PrepTimeSlots(i + 2).Occupied = True Then PrepTimeSlots(i + 1).Occupied = True
                                         ' Skips past the slots just used; with indexAhead 1 at i =
                                         ' 4, the loop resumes at 6.
                                         i = i + indexAhead
@@ -290,15 +290,18 @@ Module findNext
     End Function
     Private Function checkDurationSpan(ByVal iIndex As Integer, ByVal iCheckAhead As Integer, ByRef sEndDate As Date, ByRef TimeSlots As List(Of PreparerTimeSlots)) As Boolean
         checkDurationSpan = True
-        If iIndex + iCheckAhead > TimeSlots.Count - 1 Then
+        If iIndex + iCheckAhead > TimeSlots.Count Then
             Return False
         End If
 
         Dim iCurDay As Integer = TimeSlots(iIndex - 1).StartTime.Day
-        ' Checks slots iIndex through iIndex + iCheckAhead - 1; only the day of month and free
-        ' status are tested, not whether the times follow each other.
+        ' Checks slots iIndex through iIndex + iCheckAhead - 1; each must be free, on the same day
+        ' and follow the previous slot of the same preparer without a gap.
         For i = iIndex To iIndex + iCheckAhead - 1
             If Not iCurDay = TimeSlots(i).StartTime.Day Then
+                Return False
+            End If
+            If Not TimeSlots(i).StartTime = TimeSlots(i - 1).Endtime OrElse Not TimeSlots(i).Preparer = TimeSlots(i - 1).Preparer Then
                 Return False
             End If
             If TimeSlots(i).Occupied Then
@@ -371,7 +374,7 @@ Module findNext
                 sInTime = prepSlots.InTime
                 sOutTime = prepSlots.OutTime
                 'check if the day of the week is the same on the array.
-                If Not iDay = prepSlots.Day Then
+                If Not iDay = prepSlots.Day OrElse Not CDate(prepSlots.DetailDate) = sStartTimeIn.Date Then
                 Else
                     If CDate(sStartTime) < CDate(sInTime) Then
                         Continue For
@@ -479,14 +482,13 @@ Module findNext
     End Function
     Private Function isDateOnSpecial(ByRef prepSchedAvailable As List(Of PrepDayAvailable), _
                                      ByVal sItemStartDate As DateTime) As Boolean
-        Dim sTimeFormat As String = "MM/dd/yyyy"
         isDateOnSpecial = False
         Dim dtStart As Date
         Dim bDate As Date
         dtStart = DateTime.Parse(sItemStartDate)
-        ' Assigning the formatted text back to the DateTime parameter drops the time of day, so
+        ' Keeping only the date part of the DateTime parameter drops the time of day, so
         ' the test below matches on calendar date only.
-        sItemStartDate = dtStart.ToString(sTimeFormat)
+        sItemStartDate = dtStart.Date
         For Each Sched As PrepDayAvailable In prepSchedAvailable
             bDate = Sched.DetailDate
             If bDate = sItemStartDate Then

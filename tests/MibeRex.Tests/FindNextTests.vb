@@ -43,4 +43,35 @@ Public Class FindNextTests
             Sched.Close(f)
         End Try
     End Sub
+
+    ' A 75-minute opening is not offered across pat's lunch break (12:00 to 1:00 PM).
+    <Fact>
+    Public Sub OpeningsDoNotRunAcrossTheLunchBreak()
+        Dim s As New Sched()
+        Dim f = s.Open({"pat", "START"})
+        Dim starts As New List(Of Date)
+        Try
+            f.settings.ApptDuration = 12
+            Sched.Answering(Sub() f.NewApptBTN.PerformClick(),
+                            Sub(d)
+                                Dim q = TryCast(d, FrmFindAvailableAppt)
+                                If q IsNot Nothing Then
+                                    q.TabControl1.SelectedIndex = 1
+                                    Application.DoEvents()
+                                    starts.AddRange(q.lvQuickView.Items.Cast(Of ListViewItem).Select(Function(i) CDate(i.Text)))
+                                    q.Close()
+                                    Return
+                                End If
+                                Dim a = TryCast(d, ApptDetail)
+                                If a Is Nothing Then Sched.No(d) : Return
+                                a.PrepsLB.SelectedItem = "pat"
+                                a.TBFindNextAppt.PerformClick()
+                                a.Close()
+                            End Sub)
+            Assert.NotEmpty(starts)
+            Assert.DoesNotContain(starts, Function(t) t.TimeOfDay > New TimeSpan(10, 45, 0) AndAlso t.TimeOfDay < New TimeSpan(13, 0, 0))
+        Finally
+            Sched.Close(f)
+        End Try
+    End Sub
 End Class
