@@ -198,6 +198,7 @@ Public Class FrmClientList
             Catch ex As Exception
                 Console.WriteLine("The file could not be read:")
                 Console.WriteLine(ex.Message)
+                MessageBox.Show("The client list could not be read completely:" & vbCrLf & ex.Message, "Belritec Lookup", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try
 
         End If
