@@ -133,7 +133,7 @@ Public Class frmFindNext
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
-        If iRealStartCount + 5 < myItems.Count Then
+        If iRealStartCount + 5 <= myItems.Where(Function(p) p.Occupied = False).Count() Then
             iRealStartCount = iRealStartCount + 5
             setTimeSlots()
         Else
