@@ -2,9 +2,9 @@ Public Class BackupOverwrite
 
     ''' <summary>
     ''' Read this after the dialog closes: every button only calls Close, so ShowDialog returns
-    ''' Cancel regardless. Without a click it stays Yes, the enum's zero value.
+    ''' Cancel regardless. Without a click it stays No.
     ''' </summary>
-    Public result As OverwriteResult
+    Public result As OverwriteResult = OverwriteResult.No
 
     ''' <summary>
     ''' filename replaces the designer's sample path in the prompt.
