@@ -39,7 +39,7 @@ Public Class DDMPassword
         Return lResult
     End Function
 
-    Private Sub DDMPassword_KeyUp(sender As Object, e As KeyEventArgs) Handles PassTXT.KeyUp
+    Private Sub DDMPassword_KeyUp(sender As Object, e As KeyEventArgs) Handles PassTXT.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' Runs the OK handler, so Enter also counts wrong tries.
             OKBTN.PerformClick()
