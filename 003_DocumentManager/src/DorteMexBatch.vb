@@ -55,6 +55,7 @@ Public Class DorteMexBatch
             auth = authServ.GetGWAuthData(Val(AcctNum), pw, "XML")
         Catch ex As Exception
             MsgBox("An error occured.  Unable to connect to DorteMex Authorization server.  Please check your netowrk connection and any security software that may be preventing communication.", MsgBoxStyle.Exclamation, "Login Error")
+            Close()
             Exit Sub
         End Try
         If auth.Status.Code = 0 Then
@@ -86,6 +87,7 @@ Public Class DorteMexBatch
                 tmpDirectories = tmpDirInfo.GetDirectories()
 
             Catch excpt As System.Exception
+                BatchTVW.EndUpdate()
                 Exit Sub
             End Try
 
@@ -248,6 +250,7 @@ Public Class DorteMexBatch
                 Next
             Next
         End If
+        uploads.Dispose()
     End Sub
 
     Public Function BuildScanPath(passedPath As String) As String
@@ -315,7 +318,7 @@ Public Class DorteMexBatch
 
     Private Sub BatchLVW_DoubleClick(sender As Object, e As System.EventArgs) Handles BatchLVW.DoubleClick
         ' handles double click to allow changing type of job
-        If Not IsNothing(BatchLVW.SelectedItems(0)) Then
+        If BatchLVW.SelectedItems.Count > 0 Then
             ChangeType()
         End If
 
@@ -406,6 +409,7 @@ Public Class DorteMexBatch
         Dim jobTypeForm As New GWBatchJobType(typeChange)
         jobTypeForm.ShowDialog()
         typeChange = jobTypeForm.getJobType
+        jobTypeForm.Dispose()
         Dim newTypeNeed As Integer
         Select Case typeChange
             Case 0 To 3
