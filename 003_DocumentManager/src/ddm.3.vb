@@ -381,10 +381,14 @@ Partial Public Class DDM
         ' ThrowIfDirectoryNonEmpty makes the delete fail, rather than remove anything that appears
         ' after this check.
         If My.Computer.FileSystem.GetDirectories(DdmTree1.getPathFromNode(DdmTree1.SelectedNode)).Count = 0 And My.Computer.FileSystem.GetFiles(DdmTree1.getPathFromNode(DdmTree1.SelectedNode)).Count = 0 Then
-            My.Computer.FileSystem.DeleteDirectory(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.ThrowIfDirectoryNonEmpty)
-            ' The node is removed only after the directory delete returns. An exception there
-            ' leaves the node in place.
-            DdmTree1.SelectedNode.Remove()
+            Try
+                My.Computer.FileSystem.DeleteDirectory(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.ThrowIfDirectoryNonEmpty)
+                ' The node is removed only after the directory delete returns. An exception there
+                ' leaves the node in place.
+                DdmTree1.SelectedNode.Remove()
+            Catch ex As Exception
+                MsgBox("Unable to delete folder: " & ex.Message & ".", MsgBoxStyle.Critical, "Delete Error")
+            End Try
         Else
             MsgBox("To delete " & DdmTree1.SelectedNode.Text & ", you must first delete its subitems.", MsgBoxStyle.Critical, "Delete Is Not Allowed")
         End If
@@ -411,7 +415,6 @@ Partial Public Class DDM
             Try
 
                 oWord = New Microsoft.Office.Interop.Word.Application
-                oDoc = New Microsoft.Office.Interop.Word.Document
                 oDoc = oWord.Documents.Add()
                 ' Word is made visible and left running with the new document open for the user to
                 ' edit.
