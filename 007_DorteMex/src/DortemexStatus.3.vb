@@ -285,7 +285,7 @@ returnOutofGetClientFolderFromPath:
                     If FilestosubmitLBX.Items.Count > 9 Then
                         MsgBox("More than 10 files cannot be submitted in a DorteMex job.  Multiple PDFs can be merged together using the right click menu when two PDFs are selected in the main DDM window.", MsgBoxStyle.Critical, "Too Many Files")
                         Exit For
-                    ElseIf Not TypePassword.hasPassword(fileToAdd, FileType.PDF) Then
+                    ElseIf Not PdfHasPassword(fileToAdd) Then
                         ' Paths are stored as chosen: file names are case-sensitive here.
                         FilestosubmitLBX.Items.Add(fileToAdd)
                         edited = True
@@ -302,6 +302,17 @@ returnOutofGetClientFolderFromPath:
             AddFilesDLG.FileName = ""
         End If
     End Sub
+
+    ''' <summary>
+    ''' A file whose password state cannot be read is treated as protected, so it is not added.
+    ''' </summary>
+    Private Function PdfHasPassword(ByVal pdfPath As String) As Boolean
+        Try
+            Return TypePassword.hasPassword(pdfPath, FileType.PDF)
+        Catch ex As Exception
+            Return True
+        End Try
+    End Function
 
     Private Sub ScanBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScanBTN.Click
         Dim w As Long = 1
