@@ -97,6 +97,8 @@ Public Class GWUpload
                 If jobReturn.errorCode = 308 Then
                     Dim result As MsgBoxResult = MsgBox("A job for " & gwJ.clientName & " has already been submitted.  Are you sure you want to submit a new job?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.MsgBoxSetForeground, "Already Submitted")
                     If result = vbNo Then
+                        BKWorker.ReportProgress((total + 1) * 100 / _gwJobs.Count)
+                        total = total + 1
                         Continue For
                     Else
                         Dim y As Integer = 0
@@ -152,7 +154,10 @@ Public Class GWUpload
             Me.UploadingLBL.Text = "Upload Failed"
             Me.CloseBTN.Text = "&Close"
         ElseIf Not (e.Error Is Nothing) Then
-
+            Me.WindowState = FormWindowState.Normal
+            Me.UploadingLBL.Text = "Upload Failed"
+            Me.CloseBTN.Text = "&Close"
+            MsgBox(e.Error.Message, MsgBoxStyle.Critical, "Upload Failed")
         Else
             Me.WindowState = FormWindowState.Normal
             Me.TotalPB.Value = Me.TotalPB.Maximum
