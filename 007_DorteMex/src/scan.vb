@@ -210,7 +210,7 @@ Public Class Scan
         Dim reply As StringBuilder = New StringBuilder(512)
         Dim hideUI As Long
         Dim defaultScanner As String = ""
-        Dim keyY As RegistryKey
+        Dim keyY As RegistryKey = Nothing
         Dim errReply As Exception
 
         scanVer = EZTwain.IsAvailable
@@ -241,6 +241,8 @@ Public Class Scan
                 defaultScanner = ""
             End If
         Catch errReply
+        Finally
+            If keyY IsNot Nothing Then keyY.Close()
         End Try
 
         GetPrivateProfileString("Belritec Document Manager", _
@@ -276,9 +278,11 @@ Public Class Scan
             Dim selectScan As New SelectScanner
             selectScan.ShowDialog()
             If selectScan.DialogResult = DialogResult.Cancel Then
+                selectScan.Dispose()
                 Return 0
             End If
             scanVer = -1 And EZTwain.OpenSource(selectScan.scannerName)
+            selectScan.Dispose()
         End While
 
         If scanVer <> 0 Then
