@@ -111,7 +111,7 @@ Public Class PrepSchedule
 
         Public Overrides Function FieldToString(from As Object) As String
             Dim sTime As String
-            If from Is Nothing Then
+            If from Is Nothing OrElse Not IsDate("01/01/2000 " & CStr(from)) Then
                 sTime = ""
             Else
                 sTime = from.ToString
