@@ -35,9 +35,9 @@ Public Class OComPP
                     If MsgBoxResult.Yes = MsgBox("Appointment file is in use would you like to continue waiting?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "File In Use") Then
                         i = 0 'give it another 2 seconds
                     Else
-                        ' Declining drops the item from the in-memory list only; the file is left
+                        ' Declining keeps the item in the in-memory list; the file is left
                         ' as it was.
-                        items.RemoveAt(recordNumber)
+                        Return
                     End If
 
                 End If
