@@ -137,7 +137,7 @@ Public Class PrepScheduleWork
                     Case "Sat"
                         oPrepDayAvailable2.Day = 6
                     Case "Sun"
-                        oPrepDayAvailable2.Day = 7
+                        oPrepDayAvailable2.Day = 0
                 End Select
                 ' Only the time of day is used later, since every comparison goes through
                 ' ToShortTimeString.
@@ -215,8 +215,10 @@ Public Class PrepScheduleWork
                     oPrepDayAvailable2.DetailDate = CDate(myString)
                     nDayOfWeek = oPrepDayAvailable2.DetailDate.DayOfWeek
                     oPrepDayAvailable2.Day = nDayOfWeek
-                    oPrepDayAvailable2.InTime = CDate(oPrepSched.in1)
-                    oPrepDayAvailable2.OutTime = CDate(oPrepSched.out1)
+                    If IsDate(oPrepSched.in1) Then
+                        oPrepDayAvailable2.InTime = CDate(oPrepSched.in1)
+                        oPrepDayAvailable2.OutTime = CDate(oPrepSched.out1)
+                    End If
                     oPrepDayAvailable2.InNum = 1
                     If Val(oPrepSched.in2) > 0 Then
                         oPrepDayAvailable = New PrepDayAvailable
@@ -294,9 +296,9 @@ Public Class PrepScheduleWork
                 d = dt.Subtract(DateTime.MinValue).Add(New TimeSpan(0, minutes \ 2, 0))
                 Exit Select
         End Select
-        ' CInt rounds the minute count to a whole minute before the division, so 10:14:40 rounded
-        ' down gives 10:15. The count fits in Integer only for dates up to about year 4080.
-        Return DateTime.MinValue.Add(New TimeSpan(0, (CInt(d.TotalMinutes) \ minutes) * minutes, 0))
+        ' Math.Floor drops the seconds before the division, so 10:14:40 rounded down gives
+        ' 10:00. The count fits in Integer only for dates up to about year 4080.
+        Return DateTime.MinValue.Add(New TimeSpan(0, (CInt(Math.Floor(d.TotalMinutes)) \ minutes) * minutes, 0))
     End Function
 
 
