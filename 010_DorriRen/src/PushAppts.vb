@@ -82,6 +82,7 @@ Public Class PushAppts
                 'other product
                 MsgBox("An external calendar has not been selected.  Please go to Setup and select an external calendar.", MsgBoxStyle.Information, "Scheduler")
                 Me.Close()
+                Exit Sub
         End Select
         ' Only a successful send marks the item exported and saves it, so a failed item stays
         ' eligible for PushAll later.
