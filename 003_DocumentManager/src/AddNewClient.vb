@@ -6,7 +6,7 @@ Public Class AddNewClient
 
         ' A non-empty business/estate name takes priority, and the first and last name fields are
         ' then ignored.
-        If EntityTXT.Text <> "" Then
+        If EntityTXT.Text.Trim <> "" Then
 
             ' With mask "0000" and ExcludePromptAndLiterals, Text holds only the digits typed, so
             ' a length of 4 means all four were entered.
@@ -15,28 +15,35 @@ Public Class AddNewClient
                 SSNTXT.Focus()
                 Exit Sub
             End If
+            If EntityTXT.Text.IndexOfAny(IO.Path.GetInvalidFileNameChars()) >= 0 Then
+                MessageBox.Show("Business name contains characters that cannot be used in a folder name.", "Invalid Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                EntityTXT.Focus()
+                Exit Sub
+            End If
             ' For example, "Acme Trust" and 1234 give "Acme Trust (1234)" under the letter folder
             ' "A".
             Dim folder As String = EntityTXT.Text.Trim & " (" & SSNTXT.Text & ")"
-            Dim letterFld As String = EntityTXT.Text.Substring(0, 1).ToUpper
+            Dim letterFld As String = EntityTXT.Text.Trim.Substring(0, 1).ToUpper
             AddClient(folder, letterFld)
+            If addPath Is Nothing Then Exit Sub
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
 
-        ElseIf FirstNameTXT.Text <> "" And LastNameTXT.Text <> "" And SSNTXT.Text.Length = 4 Then
+        ElseIf FirstNameTXT.Text.Trim <> "" And LastNameTXT.Text.Trim <> "" And SSNTXT.Text.Length = 4 Then
 
             ' For example, "Smith", "Ann" and 1234 give "Smith, Ann (1234)" under "S".
             Dim folder As String = LastNameTXT.Text.Trim & ", " & FirstNameTXT.Text.Trim & " (" & SSNTXT.Text & ")"
-            Dim letterFld As String = LastNameTXT.Text.Substring(0, 1).ToUpper
+            Dim letterFld As String = LastNameTXT.Text.Trim.Substring(0, 1).ToUpper
             AddClient(folder, letterFld)
+            If addPath Is Nothing Then Exit Sub
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         Else
             Dim empty As String = ""
-            If empty = FirstNameTXT.Text Then
+            If empty = FirstNameTXT.Text.Trim Then
                 MessageBox.Show("First name must be entered.", "Missing Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 FirstNameTXT.Focus()
-            ElseIf empty = LastNameTXT.Text Then
+            ElseIf empty = LastNameTXT.Text.Trim Then
                 MessageBox.Show("Last name must be entered.", "Missing Data", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 LastNameTXT.Focus()
             ElseIf SSNTXT.Text.Length <> 4 Then
@@ -114,6 +121,8 @@ Public Class AddNewClient
 
             Next
 
+        Else
+            MsgBox("Clients folder not found: " & sBaseFolder, MsgBoxStyle.Critical, "Make Folder")
         End If
 
     End Sub

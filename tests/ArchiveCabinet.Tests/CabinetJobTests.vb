@@ -38,6 +38,15 @@ Public Class CabinetJobTests
                              End Sub)
         Assert.True(Directory.Exists(Path.Combine(cab.Data, "CLIENTS", "C", "Cole, Cy (5678)", "Tax", "2014")))
         Assert.Equal("CLIENTS\C\Cole, Cy (5678)", ddm.DdmTree1.SelectedNode.FullPath)
+        ' A name typed with a leading space goes under its first letter.
+        Dialogs.WhileShowing(Sub() ddm.AddClientBTN.PerformClick(),
+                             Sub(d)
+                                 Dim f = DirectCast(d, AddNewClient)
+                                 f.EntityTXT.Text = " Elm Trust"
+                                 f.SSNTXT.Text = "3456"
+                                 f.AddBTN.PerformClick()
+                             End Sub)
+        Assert.True(Directory.Exists(Path.Combine(cab.Data, "CLIENTS", "E", "Elm Trust (3456)")))
     End Sub
 
     ' A folder added to the client template is saved in DDMFLDRS.CFG, and the next client
