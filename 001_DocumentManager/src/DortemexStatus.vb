@@ -1114,7 +1114,7 @@ Class DortemexStatus
             Exit Sub
         End Try
 
-        If tokenInventoryRsp.error = True Then MsgBox(tokenInventoryRsp.errorDetails)
+        If tokenInventoryRsp.error = True Then MsgBox(tokenInventoryRsp.errorDetails) : Exit Sub
         Dim ti As DorteMex.DorteMex.tokenInventory = tokenInventoryRsp.tokenInventory
         Me.TokensAvailableLBL.Text = ti.balance.ToString
         TokensLeftLBL.Text = ti.balance.ToString

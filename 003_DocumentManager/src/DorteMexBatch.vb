@@ -289,7 +289,7 @@ Public Class DorteMexBatch
             Exit Sub
         End Try
 
-        If tokens.error Then MsgBox(tokens.errorDetails)
+        If tokens.error Then MsgBox(tokens.errorDetails) : Exit Sub
 
         Dim inv As DorteMex.DorteMex.tokenInventory = tokens.tokenInventory
         TokensAvailableLBL.Text = inv.balance.ToString

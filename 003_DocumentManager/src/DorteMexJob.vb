@@ -306,6 +306,7 @@ Public Class DorteMexJob
 
         If ti.error = True Then
             MsgBox(ti.errorDetails)
+            Exit Sub
         End If
 
         Dim info As DorteMex.DorteMex.tokenInventory = ti.tokenInventory

@@ -436,6 +436,7 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
         If tokenRet.error Then
             MsgBox(tokenRet.errorDetails)
+            Exit Sub
         End If
         tokenInv = tokenRet.tokenInventory
 

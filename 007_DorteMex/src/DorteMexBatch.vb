@@ -332,6 +332,7 @@ Public Class DorteMexBatch
 
     If ret.error Then
       MsgBox(ret.errorDetails)
+      Exit Sub
     End If
 
     Dim t As DorteMex.tokenInventory = ret.tokenInventory

@@ -291,6 +291,7 @@ Partial Public Class DortemexStatus
         'got here. get tokens
         If gwToks.error Then
             MsgBox(gwToks.errorDetails)
+            Exit Sub
         End If
         toks = gwToks.tokenInventory
         TokensAvailableLBL.Text = toks.balance.ToString
