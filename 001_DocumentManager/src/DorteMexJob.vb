@@ -143,18 +143,20 @@ Public Class DorteMexJob
         AddFilesDLG.InitialDirectory = DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode)
         AddFilesDLG.ShowDialog()
         For Each aFile As String In AddFilesDLG.FileNames
-            If FilestosubmitLBX.Items.Contains(aFile) = False And aFile <> "" Then
+            If FilestosubmitLBX.Items.Contains(aFile.ToUpper) = False And aFile <> "" Then
                 ' Checked before adding, so the list holds at most 10 files and the 11th gets the
                 ' message.
                 If FilestosubmitLBX.Items.Count > 9 Then
                     MsgBox("More than 10 files cannot be submitted in a DorteMex job.  Multiple PDFs can be merged together using the right click menu when two PDFs are selected in the main DDM window.", MsgBoxStyle.Critical, "Too Many Files")
                     Exit For
                 End If
-                If TypePassword.hasPassword(aFile, DDM.FileType.PDF) = False Then
+                Dim pwCheck As Integer = -1
+                pwCheck = If(TypePassword.hasPassword(aFile, DDM.FileType.PDF), 1, 0)
+                If pwCheck = 0 Then
                     ' Stored in upper case to match scan entries, which are also upper case, when
                     ' the list checks Contains.
                     FilestosubmitLBX.Items.Add(aFile.ToUpper)
-                Else
+                ElseIf pwCheck = 1 Then
                     MsgBox(aFile & " is password protected and cannot be submitted in a DorteMex job.  Please first remove the password and then try to upload.", MsgBoxStyle.Exclamation, "Password Protected")
                 End If
             End If

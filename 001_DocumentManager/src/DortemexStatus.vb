@@ -446,7 +446,7 @@ Class DortemexStatus
         Dim fileName As String      'tempstring
 
         For Each fileName In AddFilesDLG.FileNames()
-            If (FilestosubmitLBX.Items.Contains(fileName) = False) And fileName <> "" Then
+            If (FilestosubmitLBX.Items.Contains(fileName.ToUpper) = False) And fileName <> "" Then
                 ' Nine or fewer entries may take one more, so the list stops at 10 files.
                 If FilestosubmitLBX.Items.Count > 9 Then
                     MsgBox("More than 10 files cannot be submitted in a DorteMex job.  Multiple PDFs can be merged together using the right click menu when two PDFs are selected in the main DDM window.", MsgBoxStyle.Critical, "Too Many Files")

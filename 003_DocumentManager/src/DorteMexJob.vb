@@ -157,17 +157,19 @@ Public Class DorteMexJob
 
         Dim fileName As String
         For Each fileName In AddFilesDLG.FileNames
-            If Not FilestosubmitLBX.Items.Contains(fileName) And Not fileName = "" Then
+            If Not FilestosubmitLBX.Items.Contains(fileName.ToUpper) And Not fileName = "" Then
                 ' A count of 10 is full. The file that would be the 11th and any later selections
                 ' are dropped.
                 If FilestosubmitLBX.Items.Count > 9 Then
                     MsgBox("More than 10 files cannot be submitted in a DorteMex job.  Multiple PDFs can be merged together using the right click menu when two PDFs are selected in the main DDM window.", MsgBoxStyle.Critical, "Too Many Files")
                     Exit For
                 End If
-                If Not TypePassword.hasPassword(fileName, DDM.FileType.PDF) Then
+                Dim pwCheck As Integer = -1
+                pwCheck = If(TypePassword.hasPassword(fileName, DDM.FileType.PDF), 1, 0)
+                If pwCheck = 0 Then
                     ' Names are stored in upper case.
                     FilestosubmitLBX.Items.Add(fileName.ToUpper)
-                Else
+                ElseIf pwCheck = 1 Then
                     MsgBox(fileName & " is password protected and cannot be submitted in a DorteMex job.  Please first remove the password and then try to upload.", MsgBoxStyle.Critical, "Password Protected")
                 End If
 
