@@ -230,6 +230,8 @@ Public Class DDMTree
             Catch ex As Exception
                 MsgBox("ERROR: " & ex.Message)
                 MsgBox(junk)
+            Finally
+                If ddmNDX IsNot Nothing Then ddmNDX.Close()
             End Try
         Else
             MsgBox("The Tax software has not been setup yet.  Please go into the tax software and choose, Tools>Repair Index Files.  Choose Repair All, and then Replace Current Index.", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "Setup Error")

@@ -375,6 +375,8 @@ Partial Public Class DortemexStatus
             Catch ex As Exception
                 'Do Nothing
 
+            Finally
+                If fs IsNot Nothing Then fs.Close()
             End Try
 
         Else
