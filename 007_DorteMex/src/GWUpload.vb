@@ -48,6 +48,7 @@ Public Class GWUpload
         Dim x As Integer = 0
         Dim total As Long = 0
         Dim jobReturn As GWService.submitJobRsp
+        Try
         For Each gwJ As GWJobToSend In _gwJobs
             ' A catch below sets e.Cancel, so one failure or timeout stops the run before the next
             ' job.
@@ -139,11 +140,18 @@ Public Class GWUpload
             BKWorker.ReportProgress((total + 1) * 100 / _gwJobs.Count)
             total = total + 1
         Next
+        Finally
+            Try
+                svc.Close()
+            Catch ex As Exception
+                svc.Abort()
+            End Try
+        End Try
     End Sub
 
     Private Sub backgroundWorker1_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BKWorker.ProgressChanged
         ' ProgressBar.Value throws outside its 0 to 100 range, so larger values are dropped.
-        If e.ProgressPercentage < 101 Then
+        If Not Me.IsDisposed AndAlso e.ProgressPercentage < 101 Then
             TotalPB.Value = e.ProgressPercentage
         End If
     End Sub
