@@ -6,10 +6,9 @@ Public Class BackupOverwrite
         NoToAll
     End Enum
     ''' <summary>
-    ''' Starts as Yes, the enum's zero value, and keeps it if the form closes without a button
-    ''' click.
+    ''' Starts as No, and keeps it if the form closes without a button click.
     ''' </summary>
-    Public result As OverwriteResult
+    Public result As OverwriteResult = OverwriteResult.No
 
     Sub New(ByVal filename As String)
 
