@@ -76,6 +76,7 @@ Public Class DorteMexBatch
         wsret = Threading.Tasks.Task.Run(Function() wcl.GetGWAuthData(CInt(Val(accountNumber)), authPw, "XML")).Result
       Catch ex As Exception
         MsgBox("An error occured.  Unable to connect to DorteMex Authorization server.  Please check your netowrk connection and any security software that may be preventing communication.", MsgBoxStyle.Exclamation, "Login Error")
+        Me.Close()
         Exit Sub
       End Try
       If wsret.Status.Code = 0 Then
@@ -105,6 +106,7 @@ Public Class DorteMexBatch
       Try
         fls = folders.GetDirectories
       Catch ex As Exception
+        BatchTVW.EndUpdate()
         Exit Sub
       End Try
       For Each fls2 As DirectoryInfo In fls
@@ -288,6 +290,7 @@ Public Class DorteMexBatch
         Next
       Next
     End If
+    pm.Dispose()
     'don't get token # - not sure we need to
   End Sub
 
@@ -437,6 +440,7 @@ Public Class DorteMexBatch
     Dim jt As New GWBatchJobType(jtype)
     jt.ShowDialog()
     jtype = jt.getJobType
+    jt.Dispose()
 
     'now convert the new job type to tokens
     Select Case jtype
