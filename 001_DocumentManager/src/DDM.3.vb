@@ -21,10 +21,14 @@ Partial Public Class DDM
 
             ' ThrowIfDirectoryNonEmpty guards again in case something appeared in the folder after
             ' the check above.
-            My.Computer.FileSystem.DeleteDirectory(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), FileIO.DeleteDirectoryOption.ThrowIfDirectoryNonEmpty)
-            ' The tree node is removed only after the delete returns, so a failed delete leaves
-            ' the node in place.
-            DdmTree1.SelectedNode.Remove()
+            Try
+                My.Computer.FileSystem.DeleteDirectory(DdmTree1.getPathFromNode(DdmTree1.SelectedNode), FileIO.DeleteDirectoryOption.ThrowIfDirectoryNonEmpty)
+                ' The tree node is removed only after the delete returns, so a failed delete leaves
+                ' the node in place.
+                DdmTree1.SelectedNode.Remove()
+            Catch ex As Exception
+                MsgBox("Unable to delete folder: " & ex.Message & ".", MsgBoxStyle.Critical, "Delete Error")
+            End Try
         Else
             MsgBox("To delete " & DdmTree1.SelectedNode.Text & ", you must first delete its subitems.", MsgBoxStyle.Critical, "Delete Is Not Allowed")
 
@@ -57,7 +61,7 @@ Partial Public Class DDM
         Else
             Try
                 Dim oWordApp As New Microsoft.Office.Interop.Word.Application
-                Dim oWordDoc As New Microsoft.Office.Interop.Word.Document
+                Dim oWordDoc As Microsoft.Office.Interop.Word.Document
 
                 ' Create New Word Document on disk
                 oWordDoc = oWordApp.Documents.Add
