@@ -261,8 +261,8 @@ Public Class PrepScheduleWork
         Return True
     End Function
     ''' <summary>
-    ''' Works on whole minutes counted from DateTime.MinValue. CInt rounds to the nearest minute
-    ''' first, so 10:07:40 counts as 10:08. minutes must be positive, or the division throws. The
+    ''' Works on whole minutes counted from DateTime.MinValue. Seconds are dropped first, so
+    ''' 10:07:40 counts as 10:07. minutes must be positive, or the division throws. The
     ''' minute count overflows Integer for dates past roughly year 4083.
     ''' </summary>
     Public Function RoundDateTime(ByVal dt As DateTime, ByVal minutes As Integer, ByVal direction As eRoundingDirection) As DateTime
@@ -287,7 +287,7 @@ Public Class PrepScheduleWork
         ' Then round down using the minutes we want
         ' First get rid of the part that is less than our number,
         ' leaving us with a result evenly divisible by our minutes
-        Return DateTime.MinValue.Add(New TimeSpan(0, (CInt(span.TotalMinutes) \ minutes) * minutes, 0))
+        Return DateTime.MinValue.Add(New TimeSpan(0, (CInt(Math.Floor(span.TotalMinutes)) \ minutes) * minutes, 0))
 
     End Function
 
