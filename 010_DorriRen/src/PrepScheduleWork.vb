@@ -102,7 +102,7 @@ Public Class PrepScheduleWork
             Dim oPrepDayAvailable2 As New PrepDayAvailable
             With OSchedSetting
                 Dim myString As String = .theDate
-                If myString Is Nothing Then
+                If String.IsNullOrEmpty(myString) Then
                     Continue For
                 End If
                 Dim ascii As String = myString.Substring(0, 1)
@@ -201,7 +201,7 @@ Public Class PrepScheduleWork
             Dim oPrepDayAvailable2 As New PrepDayAvailable
             With oPrepSched
                 Dim myString As String = .theDate
-                If myString Is Nothing Then
+                If String.IsNullOrEmpty(myString) Then
                     Continue For
                 End If
                 Dim ascii As String = myString.Substring(0, 1)
