@@ -118,7 +118,7 @@ Public Class AddNewClient
             For lineIndex = 1 To UBound(possibleSubTypeFolders)
                 possibleSubTypeFolder = possibleSubTypeFolders(lineIndex)
 
-                possibleSubTypeFolder = possibleSubTypeFolder.Replace("<CURYEAR>", "2014")
+                possibleSubTypeFolder = possibleSubTypeFolder.Replace("<CURYEAR>", DDM.TAXYEAR)
                 Try
                     ' Replacing "DDMROOTCLIENTNAMEDDM\" maps a template line onto the client
                     ' folder. For example, "DDMROOTCLIENTNAMEDDM\Tax\<CURYEAR>" becomes

@@ -181,8 +181,8 @@ Public Class DDMTree
             ddmPath = ddmPath.TrimEnd("\")
             ddmPath = ddmPath.TrimEnd("#")
         End If
-        ' "2014".Substring(2) is "14", so a dbfPath of C:\TAX gives C:\TAX\name14.ndx.
-        Dim ddmNDXPath = Path.Combine(dbfPath, "name" & "2014".Substring(2) & ".ndx")
+        ' TAXYEAR.Substring(2) is "14", so a dbfPath of C:\TAX gives C:\TAX\name14.ndx.
+        Dim ddmNDXPath = Path.Combine(dbfPath, "name" & DDM.TAXYEAR.Substring(2) & ".ndx")
         If My.Computer.FileSystem.FileExists(ddmNDXPath) Then
             Dim ddmNDX As FileStream = Nothing
             Dim clientNode As TreeNode

@@ -109,7 +109,7 @@ Public Class AddNewClient
             ' which was created above.
             For x As Integer = 1 To UBound(saFolders)
                 Dim sSubFolder As String = saFolders(x)
-                sSubFolder = sSubFolder.Replace("<CURYEAR>", "2014")
+                sSubFolder = sSubFolder.Replace("<CURYEAR>", DDM.TAXYEAR)
 
                 Try
                     ' A failure on one line is ignored so the remaining subfolders are still

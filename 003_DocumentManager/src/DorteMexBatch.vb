@@ -256,7 +256,7 @@ Public Class DorteMexBatch
     Public Function BuildScanPath(passedPath As String) As String
         Dim clientFolder As String = "Clients\"
         Dim clientCode As String = passedPath
-        Dim taxYear As String = "2014"
+        Dim taxYear As String = DDM.TAXYEAR
 
 
         Dim clientPath As String = clientFolder & clientCode.TrimEnd("\") & "\" & "Tax" & "\" & taxYear & "\" & "DorteMex"

@@ -43,8 +43,8 @@ Public Class TreeFolderSetup
                 nodeNodes(cnt) = childNode
                 nodeText = childNode.Text
                 ' The shown year folder is saved as the <CURYEAR> token; LoadTree turns it back
-                ' into "2014".
-                If nodeText = "2014" Then
+                ' into TAXYEAR.
+                If nodeText = DDM.TAXYEAR Then
                     nodeText = "<CURYEAR>"
                 End If
                 nodePath(cnt) = nodePath(x) & "\" & nodeText
@@ -73,7 +73,7 @@ Public Class TreeFolderSetup
                 For Each nodeText In line.Split("\")
                     ' The root token maps to the sample client node already added above.
                     If Not nodeText = rootText Then
-                        If nodeText = "<CURYEAR>" Then nodeText = "2014"
+                        If nodeText = "<CURYEAR>" Then nodeText = DDM.TAXYEAR
                         If childNode.Nodes.ContainsKey(nodeText) Then
                             ' If node exists, update  child node
                             childNode = childNode.Nodes.Find(nodeText, False)(0)
@@ -87,7 +87,7 @@ Public Class TreeFolderSetup
         Else
             parentNode = CustTree.Nodes.Add("Sample, Joe (6789)", "Sample, Joe (6789)", 2, 2)
             childNode = parentNode.Nodes.Add("Tax", "Tax", 2, 2)
-            childNode = childNode.Nodes.Add("2014", "2014", 2, 2)
+            childNode = childNode.Nodes.Add(DDM.TAXYEAR, DDM.TAXYEAR, 2, 2)
         End If
         CustTree.ExpandAll()
     End Sub
@@ -143,7 +143,7 @@ Public Class TreeFolderSetup
                     Exit Sub
                 End If
             Case 2
-                If UCase(selectedNode.Text) = "2014" And UCase(parentNode.Text) = "TAX" Then
+                If UCase(selectedNode.Text) = DDM.TAXYEAR And UCase(parentNode.Text) = "TAX" Then
                     MsgBox("You cannot edit or remove the required folders.", MsgBoxStyle.Critical, "Remove Not Allowed")
                     Exit Sub
                 End If
@@ -201,7 +201,7 @@ Public Class TreeFolderSetup
                     Exit Sub
                 End If
             Case 2
-                If UCase(selectedNode.Text) = "2014" And UCase(parentNode.Text) = "TAX" Then
+                If UCase(selectedNode.Text) = DDM.TAXYEAR And UCase(parentNode.Text) = "TAX" Then
                     MsgBox("You cannot edit or remove the required folders.", MsgBoxStyle.Critical, "Remove Not Allowed")
                     Exit Sub
                 End If

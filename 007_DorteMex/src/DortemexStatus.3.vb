@@ -543,7 +543,7 @@ returnOutofGetClientFolderFromPath:
                 Dim jobPath As String = getPathFromSSN(SSN)
                 If jobPath = "" Then
                     If intOrExt Then
-                        jobPath = Path.Combine(DortemexStatus.extDataPath, "CLIENTS", tempJob.clientName.Substring(0, 1), tempJob.clientName, "TAX", "2014", "DorteMex")
+                        jobPath = Path.Combine(DortemexStatus.extDataPath, "CLIENTS", tempJob.clientName.Substring(0, 1), tempJob.clientName, "TAX", TAXYEAR, "DorteMex")
                     Else
                         Dim SSNLong As Long = Val(GWDownload.decryptSSN(SSN))
 
