@@ -39,7 +39,7 @@ Public Class DDMPassword
         Return lResult
     End Function
 
-    Private Sub DDMPassword_KeyUp(sender As Object, e As KeyEventArgs) Handles PassTXT.KeyDown
+    Private Sub PassTXT_KeyDown(sender As Object, e As KeyEventArgs) Handles PassTXT.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' Runs the OK handler, so Enter also counts wrong tries.
             OKBTN.PerformClick()
