@@ -413,9 +413,7 @@ Public Class CreateExcelFile
             excelWkBk = excelWkBks.Open(excelFilename)
         Catch ex As Exception
             If excelWkBk IsNot Nothing Then excelWkBk.Close()
-            excelWkBk = Nothing
             If excelApp IsNot Nothing Then excelApp.Quit()
-            excelApp = Nothing
             System.Diagnostics.Trace.WriteLine("Failed, exception thrown: " + ex.Message)
             Throw
 

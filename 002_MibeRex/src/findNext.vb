@@ -374,7 +374,7 @@ Module findNext
                 sInTime = prepSlots.InTime
                 sOutTime = prepSlots.OutTime
                 'check if the day of the week is the same on the array.
-                If Not iDay = prepSlots.Day OrElse Not CDate(prepSlots.DetailDate) = sStartTimeIn.Date Then
+                If Not iDay = prepSlots.Day OrElse Not prepSlots.DetailDate = sStartTimeIn.Date Then
                 Else
                     If CDate(sStartTime) < CDate(sInTime) Then
                         Continue For
