@@ -264,16 +264,17 @@ Public Class Backup
                 End If
             Else
                 ' Both labels are converted back to MB before comparing. For example, "2.5 GB"
-                ' becomes 2560. Val reads only the leading number.
+                ' becomes 2560. The number before the unit is read as FormatSpace wrote it, with its
+                ' thousands separators ("1,234.5 GB").
                 If EstimatedSizeLBL.Text.Trim.EndsWith("GB") Then
-                    estimatedRequirement = Val(EstimatedSizeLBL.Text) * 1024
+                    estimatedRequirement = CDbl(EstimatedSizeLBL.Text.Trim.Split(" "c)(0)) * 1024
                 Else
-                    estimatedRequirement = Val(EstimatedSizeLBL.Text)
+                    estimatedRequirement = CDbl(EstimatedSizeLBL.Text.Trim.Split(" "c)(0))
                 End If
                 If FreeSpaceLBL.Text.Trim.EndsWith("GB") Then
-                    remainingSpace = Val(FreeSpaceLBL.Text) * 1024
+                    remainingSpace = CDbl(FreeSpaceLBL.Text.Trim.Split(" "c)(0)) * 1024
                 Else
-                    remainingSpace = Val(FreeSpaceLBL.Text)
+                    remainingSpace = CDbl(FreeSpaceLBL.Text.Trim.Split(" "c)(0))
                 End If
                 If estimatedRequirement > remainingSpace Then
                     MsgBox("There is not enough free space in the backup location.  Please select a different location.", MsgBoxStyle.Critical, "Not Enough Free Space")
@@ -380,7 +381,8 @@ Public Class Backup
     Private Sub backgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
 
         If e.Cancelled = True Then
-            ProgressLBL.Text = "Backup Canceled.  " + e.Result.numberofFolders + " folders copied from: " + e.Result.basePath + " to " + e.Result.backupPath
+            ' A cancelled worker's Result cannot be read (it throws).
+            ProgressLBL.Text = "Backup Canceled."
         ElseIf Not (e.Error Is Nothing) Then
             ProgressLBL.Text = "Error: " + e.Error.Message
         Else
@@ -545,7 +547,8 @@ Public Class Backup
     Private Sub backgroundworker2_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker2.RunWorkerCompleted
 
         If e.Cancelled = True Then
-            ProgressLBL.Text = "Restore Canceled.  " + e.Result.numberofFolders + " folders copied from: " + e.Result.basePath + " to " + e.Result.backupPath
+            ' A cancelled worker's Result cannot be read (it throws).
+            ProgressLBL.Text = "Restore Canceled."
         ElseIf Not (e.Error Is Nothing) Then
             ProgressLBL.Text = "Error: " + e.Error.Message
         Else

@@ -57,7 +57,7 @@ Public Class DDMListView
                 Dim status As String = ""
                 ' A name ending in DLF is a link file. Its type shows the first three characters
                 ' of its first line, e.g. "Linked - doc File".
-                If fileInfo.Name.Substring(Len(fileInfo.Name) - 3, 3).ToUpper = "DLF" Then
+                If fileInfo.Name.ToUpper.EndsWith("DLF") Then
                     f = FreeFile()
                     FileOpen(f, fileInfo.FullName, OpenMode.Input)
                     Dim linkName As String = LineInput(f)

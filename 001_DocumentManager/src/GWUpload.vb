@@ -31,8 +31,8 @@ Public Class GWUpload
         End Get
     End Property
     ''' <summary>
-    ''' Only the list constructor fills _gwJobs, which the upload loop reads; this one stores the
-    ''' text in gwJobs.
+    ''' The callers' "<"-separated records, "client|folder|job type|zip file|tokens|e-mail|client ID"
+    ''' (DorteMexJob's); DorteMexBatch's end after the tokens, and its client's name stands for its ID.
     ''' </summary>
     Public Sub New(ByVal passedS As String, ByVal userName As String, ByVal password As String)
         ' This call is required by the Windows Form Designer.
@@ -40,6 +40,9 @@ Public Class GWUpload
         login = userName
         pw = password
         gwJobs = passedS
+        _gwJobs = (From rec In gwJobs.Split("<"c) Where rec.Trim <> "" Let f = rec.Split("|"c)
+                   Select New GWJobToSend With {.encSSN = If(f.Length > 6, f(6), f(0)), .clientName = f(0), .jobType = f(2), .ZipFile = f(3),
+                                                .downloadFolder = Path.GetDirectoryName(f(3)), .emailAddress = f(5).Trim}).ToArray
        
     End Sub
     Private Sub UploadGWJobs(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BKWorker.DoWork

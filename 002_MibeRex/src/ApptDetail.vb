@@ -1225,7 +1225,8 @@ Public Class ApptDetail
             MessageBox.Show("Stack Trace: " & vbNewLine & ex.StackTrace)
         End Try
 
-        If Not FTReturn Is Nothing Then
+        ' A reply without all 14 fields (no stored return, or the call failed) fills nothing.
+        If Not FTReturn Is Nothing AndAlso UBound(Split(FTReturn, "|")) >= 13 Then
             If bDisplayMsg Then
                 Dim answer As Int32
                 answer = MessageBox.Show("Do you want to auto fill from the tax return?", "Auto Fill", MessageBoxButtons.YesNo, MessageBoxIcon.Question)

@@ -915,15 +915,15 @@ Partial Public Class Form1
                         MsgBox("EX = " & ex.Message)
                     End Try
 
+                    If (mainI = 0) Then
+                        MsgBox("Invalid preparer ID or password.", MsgBoxStyle.Critical, "Login Failed")
+                    ElseIf (mainI < 0) Then
+                        MsgBox("This preparer ID does not have access rights to the Scheduler.", MsgBoxStyle.Critical, "Login Failed")
+                    End If
                     If login <> "" Then
-                        mainI = 1
+                        ' A preparer the tax program passed that the DLL refuses logs in at the window instead.
+                        If (mainI < 1) Then login = ""
                     Else
-                        If (mainI = 0) Then
-                            MsgBox("Invalid preparer ID or password.", MsgBoxStyle.Critical, "Login Failed")
-                        ElseIf (mainI < 0) Then
-                            MsgBox("This preparer ID does not have access rights to the Scheduler.", MsgBoxStyle.Critical, "Login Failed")
-                        End If
-
                         loggedUser = loginWindow.IDTXT.Text.Trim
                     End If
                     If (mainI < 1) Then

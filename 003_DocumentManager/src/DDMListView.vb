@@ -69,7 +69,7 @@ Public Class DDMListView
                     ' Any name whose last three characters are DLF, in any case, is a link file.
                     ' The first three characters of its first line give the linked type: a first
                     ' line starting "PDF" shows "Linked - PDF".
-                    If Fil.Name().Substring(Len(Fil.Name) - 3, 3).ToUpper = "DLF" Then
+                    If Fil.Name().ToUpper.EndsWith("DLF") Then
                         'links to a file
                         fNum = FreeFile()
                         FileOpen(fNum, Fil.FullName, OpenMode.Input)

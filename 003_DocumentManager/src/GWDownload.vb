@@ -251,7 +251,7 @@ Public Class GWDownload
                     vsSSN = vsSSN.Replace("-", "")
                     If vsSSN.EndsWith(vsBelritecPin) And vsSSN.Length = 9 And IsNumeric(vsSSN) Then
                         SSN = vsSSN
-                        Return SSN
+                        Exit While
                     Else
                         counter = counter + 1
                         vsSSN = tradesWS.Cells(counter, 28).value

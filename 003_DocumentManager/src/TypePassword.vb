@@ -179,6 +179,13 @@ Public Class TypePassword
                         retval = True
                     Else
                         MsgBox("An error occured during the PDF password set.  Error - " + pdf.LastErrorCode().ToString, MsgBoxStyle.Critical, "PDF Error")
+                        ' The backup is gone by now: the decrypted copy takes the document's place.
+                        Try
+                            FileCopy(cpFile, fileName)
+                            Kill(cpFile)
+                        Catch ex As Exception
+
+                        End Try
                     End If
                 Else
                     retval = True

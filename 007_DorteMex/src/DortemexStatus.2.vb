@@ -134,8 +134,8 @@ Partial Public Class DortemexStatus
         gwPath = Path.Combine(dbfPath, "DorteMex")
 
         ' Job files are found by the encrypted SSN as a file name prefix, and only the first match
-        ' is used.
-        If My.Computer.FileSystem.GetFiles(gwPath, FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*").Count > 0 Then
+        ' is used. Before the first job is saved there is no job folder.
+        If My.Computer.FileSystem.DirectoryExists(gwPath) AndAlso My.Computer.FileSystem.GetFiles(gwPath, FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*").Count > 0 Then
             ClearJobScreen(True)
             job = New GWJobToSend(Path.GetFileName(My.Computer.FileSystem.GetFiles(gwPath, FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*")(0)))
             FilestosubmitLBX.Items.Clear()
@@ -199,7 +199,7 @@ Partial Public Class DortemexStatus
 
         ' The existing job is read before its file is deleted below, so its created date carries
         ' over.
-        If My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"), FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*").Count > 0 Then
+        If My.Computer.FileSystem.DirectoryExists(Path.Combine(dbfPath, "DorteMex")) AndAlso My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"), FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*").Count > 0 Then
             oldJob = New GWJobToSend(Path.GetFileName(My.Computer.FileSystem.GetFiles(Path.Combine(dbfPath, "DorteMex"), FileIO.SearchOption.SearchTopLevelOnly, wci.encSSN & "*")(0)))
         End If
 

@@ -171,10 +171,12 @@ Public Class OComPP
         If userArg <> "" Then
             loggedUser = userArg
         End If
-        ' schedDir is set only here, so ItemsFile needs this config file. The path is relative to
-        ' the working directory.
+        ' schedDir comes from this config file, relative to the working directory; without it, the
+        ' scheduler's own default (MibeRex's Form1_Load).
         If My.Computer.FileSystem.FileExists(Path.Combine("..", "cf", "Config.14")) Then
             ReadTaxSetupFile(Path.Combine("..", "cf", "Config.14"))
+        Else
+            schedDir = (System.IO.Path.GetPathRoot(exeDir).TrimEnd("\"c) & "\BELRITEC14\SCHEDULE\").Replace("\"c, Path.DirectorySeparatorChar)
         End If
         ItemsFile = New FileInfo(Path.Combine(schedDir, "appts.sch"))
         iAmSaving = False

@@ -75,6 +75,16 @@ Public Class JobTests
         End Using
     End Sub
 
+    ' Without the tax program's Config.14 the schedule folder is the scheduler's default, and the pull starts.
+    <Fact>
+    Public Sub PullStartsWithoutTheConfigFile()
+        Using r As New DorriRenRun()
+            File.Delete(Path.Combine(r.Root, "cf", "Config.14"))
+            Assert.Equal(0, r.Run("pat 2", SignIn("wrong"), Answer("Scheduler", "key Return")))
+            Assert.Equal({"Sign in to Outlook.com", "Scheduler"}, r.Seen)
+        End Using
+    End Sub
+
     ' SHUTDOWN: ends at once, with no window (a sign-in left unanswered would time out) and nothing written.
     <Fact>
     Public Sub ShutdownEndsAtOnce()

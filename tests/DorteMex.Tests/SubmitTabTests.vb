@@ -154,6 +154,19 @@ Public Class SubmitTabTests
         Assert.Equal("00ECB570 (1)", second.Element("clientId").Value)
     End Sub
 
+    ' Before the first job is saved there is no job folder: picking a client clears the screen and
+    ' its first option saves the job.
+    <Fact>
+    Public Sub WithNoJobFolderYetPickingAClientSavesItsJob()
+        Directory.Delete(Path.Combine(host.Dbf, "DorteMex"))
+        Dim f = host.Start()
+        Host.NoMessage(Sub()
+                           f.WhichClientCMB.SelectedIndex = 0
+                           f.PopulateCHK.Checked = True
+                       End Sub)
+        Assert.Single(JobFiles())
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         host.Dispose()
     End Sub

@@ -94,6 +94,7 @@ public class PdfSignTests
         ISignatureInfo info = verify.GetSignatureInfo("Sig1");
         Assert.Equal("Return prepared", info.Reason);
         Assert.Equal("adbe.pkcs7.detached", info.SubFilter);
+        Assert.Equal("SHA256", new iTextSharp.text.pdf.PdfReader(signed).AcroFields.VerifySignature("Sig1").GetHashAlgorithm());
         Assert.Contains("Pat Preparer", verify.GetCertificateDetails("Sig1").IssuedTo);
         Assert.Equal("P0012345", verify.GetCustomDictionary("Sig1", "Practice").GetItem("Preparer"));
         Assert.Equal("Sig1", verify.GetRevisionFieldName(1));

@@ -58,6 +58,19 @@ Public Class StartTests
         End Try
     End Sub
 
+    ' A preparer the tax program passes that EXTSCHED does not know is told so and logs in at the window.
+    <Fact>
+    Public Sub StartForAnUnknownPreparerAsksForALogin()
+        Dim s As New Sched()
+        Dim f = s.Open({"nobody", "START"}, Sub(d) Login("pat", "pat-pass", d))
+        Try
+            Assert.Contains(s.Seen, Function(t) t.Contains("Invalid preparer ID or password"))
+            Assert.Equal("pat", f.loggedUser)
+        Finally
+            Sched.Close(f)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub LoginScreenRefusesWrongPasswordAndNoAccessThenLetsIn()
         Dim s As New Sched()

@@ -45,6 +45,30 @@ Public Class PortalTests
         DDM.exeDir = tax.Root ' SCODES.DAT is kept beside the program
     End Sub
 
+    ' Batch Upload (DorteMexBatch) hands the upload window its jobs as text records; each reaches
+    ' the DorteMex service (the same stand-in) and is listed as uploaded.
+    <Fact>
+    Public Sub UploadWindowSendsTheTextRecordsJobs()
+        Dim data = Path.GetDirectoryName(portal)
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(data, "GWAuthorize")).FullName, "accounts.txt"), "4242|pass42|firm42|svc42|0" & vbLf)
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(data, "PrimaryServices", "firm42")).FullName, "tokens"), "5")
+        Dim zip = Path.Combine(tax.Root, "gwtosend.zip")
+        File.WriteAllBytes(zip, {1, 2, 3})
+        Dim up As New GWUpload("ADAMS ANN|CLIENTS\A\ADAMS ANN|2|" & zip & "|3| ", "firm42", "svc42")
+        Dim seen = Dialogs.WhileShowing(Sub() up.ShowDialog(), Sub(d)
+                                                                   If d IsNot up Then d.Close() : Return
+                                                                   Dim t As New Timer With {.Interval = 100}
+                                                                   AddHandler t.Tick, Sub()
+                                                                                          If up.CloseBTN.Text = "&Close" Then t.Stop() : up.CloseBTN.PerformClick()
+                                                                                      End Sub
+                                                                   t.Start()
+                                                               End Sub)
+        Assert.Equal({up.Text}, seen)
+        Assert.Equal({"ADAMS ANN"}, up.uploaded)
+        Dim job = Directory.GetDirectories(Path.Combine(data, "PrimaryServices", "firm42", "jobs")).Single()
+        Assert.Equal("POPULATE", XElement.Load(Path.Combine(job, "job.xml")).Element("type").Value)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         ddm.Dispose()
         WindowsFormsSynchronizationContext.AutoInstall = True

@@ -489,7 +489,7 @@ namespace Evrinex.MultiPlatformSDK.Embed.PDFSigner
                 ss.Close();
 
                 byte[] encodedSig = null;
-                PdfPkcs7 sgn = new PdfPkcs7(pk, chain, null, "SHA1", false);
+                PdfPkcs7 sgn = new PdfPkcs7(pk, chain, null, "SHA256", false);
                 sgn.Update(bb, 0, bb.Length);
                 encodedSig = sgn.GetEncodedPkcs7();
 
