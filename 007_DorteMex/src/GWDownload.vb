@@ -281,7 +281,7 @@ Public Class GWDownload
                     If testSSN.EndsWith(ssnPart) Then
                         If testSSN.Length = 9 And IsNumeric(testSSN) Then
                             returnSS = testSSN
-                            Return returnSS
+                            Exit While
                         End If
                     End If
                     currentRow += 1

@@ -148,6 +148,9 @@ Public Class TypePassword
                         retval = True
                     Else
                         MsgBox("An error occured during the PDF password set.  Error - " & pdfComp.LastErrorCode.ToString, MsgBoxStyle.Critical, "PDF Error")
+                        ' The backup is gone by now: the decrypted copy takes the document's place.
+                        FileSystem.FileCopy(tempEncr, fileName)
+                        FileSystem.Kill(tempEncr)
                     End If
                 Else
                     retval = True
@@ -171,6 +174,9 @@ Public Class TypePassword
                     retval = True
                 Else
                     MsgBox("An error occured during the PDF password set.  Error - " & pdfComp.LastErrorCode.ToString, MsgBoxStyle.Critical, "PDF Error")
+                    ' The original copy is put back.
+                    FileSystem.FileCopy(tempEncr, fileName)
+                    FileSystem.Kill(tempEncr)
                 End If
             Else
                 ' A blank password on an unprotected file is rejected and the original copy put

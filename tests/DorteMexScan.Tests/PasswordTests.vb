@@ -68,6 +68,12 @@ Public Class PasswordTests
         Assert.False(TypePassword.hasPassword(pdf, pdfType))
         Assert.True(OpensWith(pdf, ""))
 
+        ' A file the library cannot encrypt is kept as it was.
+        Dim damaged = Path.Combine(root, "damaged.pdf")
+        File.WriteAllText(damaged, "not a pdf")
+        Assert.Equal({"PDF Error"}, Protect(damaged, pdfType, "", "first1").Seen)
+        Assert.Equal("not a pdf", File.ReadAllText(damaged))
+
         ' A blank password for an unprotected file is refused and the file kept.
         Assert.Equal({"Missing Password"}, Protect(pdf, pdfType, "", "").Seen)
         Assert.True(OpensWith(pdf, ""))
