@@ -85,6 +85,7 @@ Public Class TreeTests
         Dim first = ddm.DdmTree1.SelectedNode.FullPath
         Assert.Contains(first, both)
         Pump(Function() Not ddm.DdmTree1.BackgroundWorker1.IsBusy)
+        Pump(Function() False, 1) ' Mono's worker can stop being busy before its last progress report is delivered
         ddm.Button1.PerformClick()
         Assert.Equal(both.Single(Function(p) p <> first), ddm.DdmTree1.SelectedNode.FullPath)
         Pump(Function() Not ddm.DdmTree1.BackgroundWorker1.IsBusy)
