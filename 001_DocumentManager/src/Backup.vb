@@ -65,7 +65,7 @@ Public Class Backup
         defaultData = Path.GetPathRoot(Application.StartupPath) + "DDMBackup" + Path.DirectorySeparatorChar
         ' The fallback is "DDMBackup\" at the root of the drive the application runs from, for
         ' example "C:\DDMBackup\".
-        GetPrivateProfileString("Belritec Document Manager", "BackupLocation", defaultData, siniSB, siniSB.MaxCapacity, Path.Combine(DDM.exeDir, "DMSSetup.INI"))
+        GetPrivateProfileString("Belritec Document Manager", "BackupLocation", defaultData, siniSB, siniSB.Capacity, Path.Combine(DDM.exeDir, "DMSSetup.INI"))
 
         ' A key that is present but blank also falls back to the default.
         If siniSB.ToString.Trim = "" Then
@@ -223,6 +223,10 @@ Public Class Backup
                 fileInfo = New IO.FileInfo(currentFile)
                 totalSize = totalSize + fileInfo.Length
             End While
+        Catch ex As Exception
+            ' A folder that is gone or can't be read leaves the label at "Calculating...", so
+            ' Start asks before going on.
+            Return
         Finally
             ' fileNames is Nothing if GetFiles threw before returning.
             If Not fileNames Is Nothing Then fileNames.Dispose()
@@ -537,6 +541,8 @@ Public Class Backup
                 ProgressLBL.Text = "Creating Directory Structure..."
             Case 998
                 ProgressLBL.Text = "Copying Files..."
+            Case Is > 100
+                ProgressBar1.Value = 100
             Case Else
                 ProgressBar1.Value = e.ProgressPercentage
         End Select

@@ -82,12 +82,14 @@ Public Class CreateFilePassword
         f1 = FreeFile()
         If My.Computer.FileSystem.FileExists(datafile) Then
             FileOpen(f1, datafile, OpenMode.Input)
-            aline = LineInput(f1)
-            If Not aline.StartsWith(Chr(1)) Then
-                'we have previous line here
-                ReDim Preserve arrText(arrText.GetUpperBound(0) + 1)
-                arrText(arrText.GetUpperBound(0)) = aline
-            End If
+            Do While Not EOF(f1)
+                aline = LineInput(f1)
+                If Not aline.StartsWith(Chr(1)) Then
+                    'we have previous line here
+                    ReDim Preserve arrText(arrText.GetUpperBound(0) + 1)
+                    arrText(arrText.GetUpperBound(0)) = aline
+                End If
+            Loop
 
             FileClose(f1)
         Else

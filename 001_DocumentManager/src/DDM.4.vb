@@ -219,7 +219,7 @@ Partial Public Class DDM
 
             If Me.Height < 400 Then Me.Height = 400
 
-            GetPrivateProfileString("Dimensions", "Maximized", "0", maximizedValue, maximizedValue.MaxCapacity, Path.Combine(exeDir, "DMSSetup.INI"))
+            GetPrivateProfileString("Dimensions", "Maximized", "0", maximizedValue, maximizedValue.Capacity, Path.Combine(exeDir, "DMSSetup.INI"))
 
             ' Val of "-1" is nonzero and counts as True; "0" or an unreadable value keeps the
             ' normal state.

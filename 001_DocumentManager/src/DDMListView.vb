@@ -60,8 +60,8 @@ Public Class DDMListView
                 If fileInfo.Name.ToUpper.EndsWith("DLF") Then
                     f = FreeFile()
                     FileOpen(f, fileInfo.FullName, OpenMode.Input)
-                    Dim linkName As String = LineInput(f)
-                    extension = "Linked - " & linkName.Substring(0, 3)
+                    Dim linkName As String = If(EOF(f), "", LineInput(f))
+                    extension = "Linked - " & Strings.Left(linkName, 3)
                     FileClose(f)
                 Else
                     extension = fileInfo.Extension.ToString

@@ -48,6 +48,7 @@ Public Class DDMTree
         ddmPath = DDM.dataPath
     End Sub
     Sub New(ByVal dataPath As String, ByVal dbfPath As String)
+        InitializeComponent()
         ImageList = New System.Windows.Forms.ImageList
         ImageList.Images.Add(My.Resources.FOLDER16x16)
         Sorted = True

@@ -189,13 +189,13 @@ Public Class DorteMexJob
         Dim strAccount As String = ""
         Dim pwString As String = ""
         ' The same buffer is reused for each read. A missing key yields the "" default.
-        GetPrivateProfileString("PatchManager", "ACCT", "", sb, sb.MaxCapacity, DDM.exeDir & "\PatchManager.INI")
+        GetPrivateProfileString("PatchManager", "ACCT", "", sb, sb.Capacity, DDM.exeDir & "\PatchManager.INI")
         If sb.ToString.Trim = "" Then
             strAccount = ""
         Else
             strAccount = sb.ToString.Trim
         End If
-        GetPrivateProfileString("PatchManager", "PWD", "", sb, sb.MaxCapacity, DDM.exeDir & "\PatchManager.INI")
+        GetPrivateProfileString("PatchManager", "PWD", "", sb, sb.Capacity, DDM.exeDir & "\PatchManager.INI")
         If sb.ToString.Trim = "" Then
             pwString = ""
         Else
@@ -209,7 +209,7 @@ Public Class DorteMexJob
             Exit Sub
         End If
 
-        GetPrivateProfileString("Belritec Document Manager", "GWEmail", "", sb, sb.MaxCapacity, DDM.exeDir & "\DMSSetup.INI")
+        GetPrivateProfileString("Belritec Document Manager", "GWEmail", "", sb, sb.Capacity, DDM.exeDir & "\DMSSetup.INI")
         If sb.ToString.Trim = "" Then
             EmailTXT.Text = ""
         Else

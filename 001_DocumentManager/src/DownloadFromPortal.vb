@@ -268,7 +268,7 @@ Public Class DownloadFromPortal
             Do While My.Computer.FileSystem.FileExists(IO.Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), newName))
                 ' Duplicate names get a counter before the extension that starts at zero, so if
                 ' "report.pdf" exists the file is tried as "report(0).pdf", then "report(1).pdf".
-                newName = fName.Replace(IO.Path.GetExtension(fName), "(" & sfx.ToString & ")" & IO.Path.GetExtension(fName))
+                newName = IO.Path.GetFileNameWithoutExtension(fName) & "(" & sfx.ToString & ")" & IO.Path.GetExtension(fName)
                 sfx += 1
             Loop
             IO.File.WriteAllBytes(IO.Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), newName), fileBytes)

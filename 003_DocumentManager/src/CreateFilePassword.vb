@@ -69,11 +69,13 @@ Public Class CreateFilePassword
         FileNumber = FreeFile()
         If My.Computer.FileSystem.FileExists(sFile) Then
             FileOpen(FileNumber, sFile, OpenMode.Input)
-            sInBuffer = LineInput(FileNumber)
-            If Not sInBuffer.StartsWith(Chr(1)) Then
-                ReDim Preserve myIN(0 To UBound(myIN) + 1)
-                myIN(UBound(myIN)) = sInBuffer
-            End If
+            Do While Not EOF(FileNumber)
+                sInBuffer = LineInput(FileNumber)
+                If Not sInBuffer.StartsWith(Chr(1)) Then
+                    ReDim Preserve myIN(0 To UBound(myIN) + 1)
+                    myIN(UBound(myIN)) = sInBuffer
+                End If
+            Loop
             FileClose(FileNumber)
         Else
             ReDim Preserve myIN(0 To UBound(myIN) + 1)

@@ -513,7 +513,7 @@ Partial Public Class DDM
         Dim sArray() As String
 
 
-        GetPrivateProfileString("Belritec Document Manager", "Data Path", "\BelritecDDM\", sb, sb.MaxCapacity, exeDir & "\DMSSetup.INI")
+        GetPrivateProfileString("Belritec Document Manager", "Data Path", "\BelritecDDM\", sb, sb.Capacity, exeDir & "\DMSSetup.INI")
         ' An empty setting or a missing folder falls back to the program folder.
         If sb.ToString.Trim = "" Or Not My.Computer.FileSystem.DirectoryExists(sb.ToString.Trim) Then
             pdataPath = exeDir.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
@@ -570,7 +570,7 @@ Partial Public Class DDM
             End If
 
             'Set Maximized
-            GetPrivateProfileString("Dimensions", "Maximized", "0", sb, sb.MaxCapacity, exeDir & "\DMSSetup.INI")
+            GetPrivateProfileString("Dimensions", "Maximized", "0", sb, sb.Capacity, exeDir & "\DMSSetup.INI")
             ' Val turns a non-numeric entry into 0, which leaves the window normal.
             If Val(sb.ToString.Trim) <> 0 Then
                 Me.WindowState = Windows.Forms.FormWindowState.Maximized

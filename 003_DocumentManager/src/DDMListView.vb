@@ -73,8 +73,8 @@ Public Class DDMListView
                         'links to a file
                         fNum = FreeFile()
                         FileOpen(fNum, Fil.FullName, OpenMode.Input)
-                        ddmLineInput = LineInput(fNum)
-                        Extension = "Linked - " + ddmLineInput.Substring(0, 3)
+                        ddmLineInput = If(EOF(fNum), "", LineInput(fNum))
+                        Extension = "Linked - " + Strings.Left(ddmLineInput, 3)
                         FileClose(fNum)
                     Else
                         Extension = Fil.Extension.ToString()

@@ -41,6 +41,7 @@ Partial Public Class DDMTree
 
     Sub New(ByVal dataPath As String)
         MyBase.New()
+        InitializeComponent()
 
         Me.ImageList = New ImageList
         With Me.ImageList.Images

@@ -92,7 +92,7 @@ Public Class DisplayProperties
         Loop
         Dim n As Integer
         FileClose(filenum)
-        If loadstring(cnt).StartsWith(Chr(1)) Then
+        If cnt <= UBound(loadstring) AndAlso loadstring(cnt).StartsWith(Chr(1)) Then
             cnt = cnt + 1
         End If
         If cnt > loadstring.GetUpperBound(0) Then

@@ -23,7 +23,7 @@ Public Class DorteMexBatch
 
         Dim DuplexSetting As New StringBuilder(512)
         Dim DirectDuplex As String = "0"
-        GetPrivateProfileString("Belritec Document Manager", "Duplex", DirectDuplex, DuplexSetting, DuplexSetting.MaxCapacity, DDM.exeDir & "\DMSSetup.INI")
+        GetPrivateProfileString("Belritec Document Manager", "Duplex", DirectDuplex, DuplexSetting, DuplexSetting.Capacity, DDM.exeDir & "\DMSSetup.INI")
 
         ' checks the registry for last used setting
         Dim duplexValue As String = CType(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Belritec Software\Belritec DDM\Scanners", "Duplex", DuplexSetting.ToString), String)
@@ -36,11 +36,11 @@ Public Class DorteMexBatch
         'get login information
         Dim Acct As String = ""
         Dim AcctNum As String
-        GetPrivateProfileString("PatchManager", "ACCT", Acct, DuplexSetting, DuplexSetting.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "ACCT", Acct, DuplexSetting, DuplexSetting.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         If DuplexSetting.ToString.Trim = "" Then AcctNum = "" Else AcctNum = DuplexSetting.ToString.Trim
 
         Acct = ""
-        GetPrivateProfileString("PatchManager", "PWD", Acct, DuplexSetting, DuplexSetting.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "PWD", Acct, DuplexSetting, DuplexSetting.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         Dim pass1 As String
         If DuplexSetting.ToString.Trim = "" Then pass1 = "" Else pass1 = Encode(DuplexSetting.ToString.Trim)
         If pass1 = "" Or AcctNum = "" Or Val(AcctNum) = 0 Then

@@ -206,13 +206,13 @@ Public Class DorteMexJob
         Dim encodedPassword As String
 
         ' The same buffer is reused for each read, and every call overwrites it.
-        GetPrivateProfileString("PatchManager", "ACCT", "", StrAnswer, StrAnswer.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "ACCT", "", StrAnswer, StrAnswer.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         If StrAnswer.ToString.Trim = "" Then
             strAccount = ""
         Else
             strAccount = StrAnswer.ToString.Trim
         End If
-        GetPrivateProfileString("PatchManager", "PWD", "", StrAnswer, StrAnswer.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "PWD", "", StrAnswer, StrAnswer.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         If StrAnswer.ToString.Trim = "" Then
             strPassword = ""
         Else
@@ -225,7 +225,7 @@ Public Class DorteMexJob
             Me.Close()
             Exit Sub
         End If
-        GetPrivateProfileString("Belritec Document Manager", "GWEmail", "", StrAnswer, StrAnswer.MaxCapacity, DDM.exeDir & "\DMSSetup.INI")
+        GetPrivateProfileString("Belritec Document Manager", "GWEmail", "", StrAnswer, StrAnswer.Capacity, DDM.exeDir & "\DMSSetup.INI")
         If StrAnswer.ToString.Trim = "" Then
             EmailTXT.Text = ""
         Else

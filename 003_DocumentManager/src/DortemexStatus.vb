@@ -48,7 +48,7 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
         ' The same buffer is reused for both INI reads, so each read overwrites the value before
         ' it.
-        GetPrivateProfileString("PatchManager", "ACCT", retStr, sb, sb.MaxCapacity, DDM.exeDir & "\" & "PtchMgr12" & ".INI")
+        GetPrivateProfileString("PatchManager", "ACCT", retStr, sb, sb.Capacity, DDM.exeDir & "\" & "PtchMgr12" & ".INI")
         If sb.ToString.Trim = "" Then
             uId = ""
         Else
@@ -56,7 +56,7 @@ ByVal nSize As Integer, ByVal lpFileName As String) As Integer
         End If
 
         retStr = ""
-        GetPrivateProfileString("PatchManager", "PWD", retStr, sb, sb.MaxCapacity, DDM.exeDir & "\" & "PtchMgr12" & ".INI")
+        GetPrivateProfileString("PatchManager", "PWD", retStr, sb, sb.Capacity, DDM.exeDir & "\" & "PtchMgr12" & ".INI")
         If sb.ToString.Trim = "" Then
             pass = ""
         Else

@@ -286,7 +286,7 @@ Public Class DownloadFromPortal
         ' A missing key or settings file leaves the buffer empty, which yields 0 and the
         ' account-number message.
         GetPrivateProfileString("PatchManager", "ACCT", test,
-        sBuf, sBuf.MaxCapacity, Path.Combine(DDM.exeDir, "PtchMgr12.INI"))
+        sBuf, sBuf.Capacity, Path.Combine(DDM.exeDir, "PtchMgr12.INI"))
 
         If sBuf.ToString.Trim = "" Then
             tNum = 0
@@ -325,7 +325,7 @@ Public Class DownloadFromPortal
             ' report(0).pdf, report(1).pdf, until a free name is found, so no file in the folder
             ' is overwritten.
             Do While My.Computer.FileSystem.FileExists(Path.Combine(DDM.DdmTree1.getPathFromNode(DDM.DdmTree1.SelectedNode), adjName))
-                adjName = fileName.Replace(Path.GetExtension(fileName), "(" & vCpy.ToString & ")" & Path.GetExtension(fileName))
+                adjName = Path.GetFileNameWithoutExtension(fileName) & "(" & vCpy.ToString & ")" & Path.GetExtension(fileName)
                 vCpy = vCpy + 1
             Loop
 

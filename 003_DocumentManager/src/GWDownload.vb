@@ -231,8 +231,9 @@ Public Class GWDownload
         End If
     End Sub
     Private Function readXLS(xmlFile As String, clientFolder As String) As String
+        Dim trades As Microsoft.Office.Interop.Excel.Application = Nothing
         Try
-            Dim trades As New Microsoft.Office.Interop.Excel.Application
+            trades = New Microsoft.Office.Interop.Excel.Application
             Dim tradesWB As Microsoft.Office.Interop.Excel.Workbook
             Dim tradesWS As Microsoft.Office.Interop.Excel.Worksheet
 
@@ -257,14 +258,15 @@ Public Class GWDownload
                         vsSSN = tradesWS.Cells(counter, 28).value
                     End If
                 End While
-                tradesWB.Close()
-                trades.Quit()
-                releaseObject(tradesWS)
-                releaseObject(tradesWB)
-                releaseObject(trades)
-                Return vsSSN
             End If
+            tradesWB.Close()
+            trades.Quit()
+            releaseObject(tradesWS)
+            releaseObject(tradesWB)
+            releaseObject(trades)
+            Return vsSSN
         Catch exc As Exception
+            If trades IsNot Nothing Then trades.Quit()
             Return "ERROR"
         End Try
     End Function

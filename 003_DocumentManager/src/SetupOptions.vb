@@ -33,7 +33,7 @@ Public Class SetupOptions
 
         'Get existing Data Path
         defaultvalue = "\BelritecDDM\"
-        GetPrivateProfileString("Belritec Document Manager", "Data Path", defaultvalue, returnedString, returnedString.MaxCapacity, DDM.exeDir & "\DMSSetup.INI")
+        GetPrivateProfileString("Belritec Document Manager", "Data Path", defaultvalue, returnedString, returnedString.Capacity, DDM.exeDir & "\DMSSetup.INI")
         If returnedString.ToString.Trim = "" Then
             DataPathTXT.Text = DDM.exeDir.TrimEnd("\") & "\"
             OriginalDataPath = DDM.exeDir.TrimEnd("\") & "\"
@@ -44,7 +44,7 @@ Public Class SetupOptions
 
         'Get default scan interface
         defaultvalue = "0"
-        GetPrivateProfileString("Belritec Document Manager", "USECR", defaultvalue, returnedString, returnedString.MaxCapacity, DDM.exeDir & "\DMSSetup.INI")
+        GetPrivateProfileString("Belritec Document Manager", "USECR", defaultvalue, returnedString, returnedString.Capacity, DDM.exeDir & "\DMSSetup.INI")
         If returnedString.ToString.Trim = "" Then
             curUser = False
         ElseIf returnedString.ToString = "1" Or returnedString.ToString = "True" Then
@@ -54,7 +54,7 @@ Public Class SetupOptions
         End If
 
         defaultvalue = "1"
-        GetPrivateProfileString("Belritec Document Manager", "Scan Interface", defaultvalue, returnedString, returnedString.MaxCapacity, DDM.exeDir & "\DMSSetup.INI")
+        GetPrivateProfileString("Belritec Document Manager", "Scan Interface", defaultvalue, returnedString, returnedString.Capacity, DDM.exeDir & "\DMSSetup.INI")
         If returnedString.ToString.Trim = "" Then
             ScannerUICHK.Checked = True
         ElseIf returnedString.ToString = "1" Or returnedString.ToString = "True" Then
@@ -64,7 +64,7 @@ Public Class SetupOptions
         End If
 
         defaultvalue = ""
-        GetPrivateProfileString("PatchManager", "ACCT", defaultvalue, returnedString, returnedString.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "ACCT", defaultvalue, returnedString, returnedString.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         If returnedString.ToString.Trim = "" Then
             AcctTXT.Text = ""
         Else
@@ -72,14 +72,14 @@ Public Class SetupOptions
         End If
 
         defaultvalue = ""
-        GetPrivateProfileString("PatchManager", "EFIN", defaultvalue, returnedString, returnedString.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "EFIN", defaultvalue, returnedString, returnedString.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         If returnedString.ToString.Trim = "" Then
             EFINTXT.Text = ""
         Else
             EFINTXT.Text = returnedString.ToString.Trim()
         End If
         defaultvalue = ""
-        GetPrivateProfileString("PatchManager", "PWD", defaultvalue, returnedString, returnedString.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "PWD", defaultvalue, returnedString, returnedString.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         If returnedString.ToString.Trim = "" Then
             PasswordTXT.Text = ""
         Else
@@ -362,20 +362,20 @@ Public Class SetupOptions
         Dim defaultvalue As String = ""
 
         temp = 0
-        GetPrivateProfileString("PatchManager", "ACCT", defaultvalue, returnedString, returnedString.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "ACCT", defaultvalue, returnedString, returnedString.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         If returnedString.ToString.Trim = "" Then
             temp = temp + 4
         End If
 
 
         defaultvalue = ""
-        GetPrivateProfileString("PatchManager", "EFIN", defaultvalue, returnedString, returnedString.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "EFIN", defaultvalue, returnedString, returnedString.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         If returnedString.ToString.Trim = "" Then
             temp = temp + 2
         End If
 
         defaultvalue = ""
-        GetPrivateProfileString("PatchManager", "PWD", defaultvalue, returnedString, returnedString.MaxCapacity, DDM.exeDir & "\PtchMgr12.INI")
+        GetPrivateProfileString("PatchManager", "PWD", defaultvalue, returnedString, returnedString.Capacity, DDM.exeDir & "\PtchMgr12.INI")
         If returnedString.ToString.Trim = "" Then
             temp = temp + 1
         End If

@@ -715,7 +715,7 @@ skiptocomponent:
                     Else
                         intTemp = 0
 
-                        For i As Long = 0 To UBound(arrUpdate)
+                        For i As Long = 0 To UBound(arrUpdate) - 1
 
                             If intTemp = 0 Then
 
@@ -735,15 +735,16 @@ skiptocomponent:
                                 intUpdate = -1
                                 For j As Long = 1 To gapCount
                                     If intTemp = 0 And arrUpdate(0) > 1 Then
-                                        tempStr = i.ToString.Trim.PadLeft(5, "0"c)
+                                        tempStr = j.ToString.Trim.PadLeft(5, "0"c)
 
                                     Else
-                                        tempStr = (arrUpdate(intTemp) + i).ToString.Trim.PadLeft(5, "0"c)
+                                        tempStr = (arrUpdate(intTemp) + j).ToString.Trim.PadLeft(5, "0"c)
                                     End If
                                     postData = postData & "XX=" & comp(x) & "9" & tempStr & ".RTP" & "&"
                                 Next
 
                             End If
+                            intTemp += 1
                         Next
 
                     End If

@@ -89,8 +89,8 @@ Public Class UpdateManager
                 lstSort.SubItems.Add(fileName)
                 UpdateNotes.Items.Add(lstSort)
             Next
-        Finally
-
+        Catch ex As DirectoryNotFoundException
+            ' No service pack has filed a note yet: the list stays empty.
         End Try
         SortNotes()
     End Sub

@@ -306,7 +306,7 @@ Public Class UploadToPortal
         Dim acct As Integer
         acctstring = ""
 
-        GetPrivateProfileString("PatchManager", "ACCT", acctstring, account, account.MaxCapacity, IO.Path.Combine(DDM.exeDir, "PtchMgr12.INI"))
+        GetPrivateProfileString("PatchManager", "ACCT", acctstring, account, account.Capacity, IO.Path.Combine(DDM.exeDir, "PtchMgr12.INI"))
         If account.ToString().Trim() = "" Then
             acct = 0
         Else

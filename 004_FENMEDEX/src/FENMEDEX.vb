@@ -151,6 +151,12 @@ Public Class FENMEDEX
                                 + totalFolders.ToString _
                                 + vbNewLine _
                                 + "Process Canceled"
+        ElseIf e.Error IsNot Nothing Then
+            ProgressLBL.Text = "Archiving: " + currentFolder.ToString _
+                                + " of: " _
+                                + totalFolders.ToString _
+                                + vbNewLine _
+                                + "Process Failed: " + e.Error.Message
         Else
             ProgressLBL.Text = "Archiving: " + currentFolder.ToString _
                                + " of: " _

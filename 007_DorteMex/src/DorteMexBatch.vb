@@ -29,7 +29,7 @@ Public Class DorteMexBatch
     Dim s As New System.Text.StringBuilder(512)
     Dim shome As String = "0"
     Dim duplexstr As String
-    GetPrivateProfileString("Belritec Document Manager", "Duplex", shome, s, s.MaxCapacity, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
+    GetPrivateProfileString("Belritec Document Manager", "Duplex", shome, s, s.Capacity, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
     duplexstr = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Belritec Software\Belritec DDM\Scanners", "Duplex", s.ToString))
     If IsNothing(duplexstr) Then
       DuplexCHK.Checked = False
@@ -43,7 +43,7 @@ Public Class DorteMexBatch
 
     'retrieve login and password information (PtchMgr12.INI, the file the cabinet's Setup>Options writes)
     Dim shome2 As String = ""
-    GetPrivateProfileString("PatchManager", "ACCT", shome2, s, s.MaxCapacity, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "PtchMgr12.INI")
+    GetPrivateProfileString("PatchManager", "ACCT", shome2, s, s.Capacity, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "PtchMgr12.INI")
     Dim accountNumber As String
     If s.ToString.Trim = "" Then
       accountNumber = ""
@@ -51,7 +51,7 @@ Public Class DorteMexBatch
       accountNumber = s.ToString.Trim
     End If
     shome2 = ""
-    GetPrivateProfileString("PatchManager", "PWD", shome2, s, s.MaxCapacity, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "PtchMgr12.INI")
+    GetPrivateProfileString("PatchManager", "PWD", shome2, s, s.Capacity, DortemexStatus.exeDir & Path.DirectorySeparatorChar & "PtchMgr12.INI")
     Dim drakepassword As String
     If s.ToString.Trim = "" Then
       drakepassword = ""

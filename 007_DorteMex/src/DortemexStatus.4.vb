@@ -382,7 +382,9 @@ Partial Public Class DortemexStatus
         Else
 
             MsgBox("The Tax software has not been setup yet.  Please go into the tax software and choose, Tools>Repair Index Files.  Choose Repair All, and then Replace Current Index.", MsgBoxStyle.Critical, "Setup Error")
-            Me.Close()
+            ' The worker's thread does not own the form: it is closed on the form's own thread.
+            Me.Invoke(New MethodInvoker(AddressOf Me.Close))
+            Exit Sub
         End If
 
         'load sent files

@@ -264,10 +264,11 @@ Public Class GWDownload
         'Read xls
         'http://support.microsoft.com/kb/306022
 
+        Dim ExcelApp As Microsoft.Office.Interop.Excel.Application = Nothing
         Try
 
             'open spreadsheet
-            Dim ExcelApp As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application
+            ExcelApp = New Microsoft.Office.Interop.Excel.Application
             Dim xlsDoc As Microsoft.Office.Interop.Excel.Workbook = ExcelApp.Workbooks.Open(xlsFile)
             Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = DirectCast(xlsDoc.Worksheets("Trades"), Microsoft.Office.Interop.Excel.Worksheet)
             Dim returnSS As String = ""
@@ -287,14 +288,15 @@ Public Class GWDownload
                     currentRow += 1
                     testSSN = sheet.Cells(currentRow, 28).value
                 End While
-                xlsDoc.Close()
-                ExcelApp.Quit()
-                releaseObject(sheet)
-                releaseObject(xlsDoc)
-                releaseObject(ExcelApp)
-                Return testSSN
             End If
+            xlsDoc.Close()
+            ExcelApp.Quit()
+            releaseObject(sheet)
+            releaseObject(xlsDoc)
+            releaseObject(ExcelApp)
+            Return testSSN
         Catch
+            If ExcelApp IsNot Nothing Then ExcelApp.Quit()
             Return "ERROR"
         End Try
     End Function

@@ -55,7 +55,7 @@ Public Class Scan
                                          "Duplex", _
                                          "0", _
                                          reply, _
-                                         reply.MaxCapacity, _
+                                         reply.Capacity, _
                                          DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
 
         ' The INI value is only the fallback. The registry value wins when present; a missing key
@@ -76,7 +76,7 @@ Public Class Scan
                                          "AddName", _
                                          "1", _
                                          reply, _
-                                         reply.MaxCapacity, _
+                                         reply.Capacity, _
                                          DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
 
         ' Same precedence as duplex, but AddName defaults to checked when both sources are
@@ -249,7 +249,7 @@ Public Class Scan
                                          "Scan Interface", _
                                          "1", _
                                          reply, _
-                                         reply.MaxCapacity, _
+                                         reply.Capacity, _
                                          DortemexStatus.exeDir & Path.DirectorySeparatorChar & "DMSSetup.INI")
 
         ' A blank value, "1" or "True" passes -1 to SetHideUI; any other value passes 0.

@@ -371,7 +371,7 @@ namespace SchInter
 
         /// <summary>
         /// Returns the Restrict result for appointments that start on or after startTime and end on
-        /// or before endTime, or null when nothing matches or Outlook throws. While a pass counts
+        /// or before endTime, or null when nothing matches. While a pass counts
         /// more than 200 items, the end of the range is pulled back 30 days and the query runs
         /// again.
         /// </summary>
@@ -420,9 +420,9 @@ namespace SchInter
                 }
                 catch
                 {
-                    // Any Outlook failure here also gives null, and the caller then writes an
-                    // empty result file.
-                    return null;
+                    // An Outlook failure goes on to the caller, which writes it as the "*ERROR:"
+                    // line of the result file.
+                    throw;
                 }//~try&catch
 
                 // Each pass moves the end of the range 30 days earlier. The start never moves.

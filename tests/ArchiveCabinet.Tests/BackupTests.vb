@@ -77,6 +77,18 @@ Public Class BackupTests
         End Using
     End Sub
 
+    ' A selected folder gone from disk leaves the backup's size unknown; the cabinet stays open.
+    <Fact>
+    Public Sub BackupOfAFolderGoneFromDisk()
+        Using p As New Program(cab, Folder("CLIENTS", "A", "Adams, Ann (1234)"), "")
+            Directory.Delete(Folder("CLIENTS", "A", "Adams, Ann (1234)"), True)
+            Click(p, Nothing, 217, 74)
+            Click(p, "^Backup$", 87, 54)
+            Threading.Thread.Sleep(2000)
+            Assert.False(p.Proc.HasExited, "the cabinet ended")
+        End Using
+    End Sub
+
     ' Entire DDM backs up every cabinet as FULL-<day>; restored with No to All it puts back only
     ' what is missing and keeps the files that are there.
     <Fact>

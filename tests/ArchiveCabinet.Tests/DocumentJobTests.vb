@@ -196,15 +196,29 @@ Public Class DocumentJobTests
         Assert.Equal({"New File"}, log)
         Assert.StartsWith("Description, ""Corrected W-2"", ""0""", Dat(Adams, "W-2 Acme Corp"))
         Assert.Equal("Corrected W-2", Pick("W-2 Acme Corp").SubItems(3).Text)
+
+        ' An empty .dat gets the description as its first line.
+        File.WriteAllText(Path.Combine(Folder(Adams), "1099-B Brokerage.dat"), "")
+        Pick("1099-B Brokerage")
+        Dialogs.WhileShowing(Sub() ddm.PropertiesToolStripMenuItem.PerformClick(),
+                             Sub(d)
+                                 Dim p = DirectCast(d, DisplayProperties)
+                                 p.StatusCombo.Items.Add("")
+                                 p.DescRTB.Text = "Brokerage 1099"
+                                 p.OKButton.PerformClick()
+                             End Sub)
+        Assert.StartsWith("Description, ""Brokerage 1099"", ""0""", Dat(Adams, "1099-B Brokerage"))
     End Sub
 
-    ' A text file's password goes into its .dat header, and then open, rename,
-    ' delete and properties ask for it first; a wrong one three times stops them. A file whose .dat
-    ' has no header opens without asking.
+    ' A text file's password goes into its .dat header, above the lines the .dat had, and then
+    ' open, rename, delete and properties ask for it first; a wrong one three times stops them. A
+    ' file whose .dat has no header opens without asking.
     <Fact>
     Public Sub DatPasswordGatesTheFile()
         cab.Node(ddm, Policies)
         Pick("Office policy")
+        Dim lines = Dat(Policies, "Office policy") & """Document Opened."",""1-5-2015 09:00:00"",""pat""" & vbCrLf
+        File.WriteAllText(Path.Combine(Folder(Policies), "Office policy.dat"), lines)
         Dialogs.WhileShowing(Sub() ddm.LVWPasswordProtection.PerformClick(),
                              Sub(d)
                                  Dim p = DirectCast(d, CreateFilePassword)
@@ -213,6 +227,7 @@ Public Class DocumentJobTests
                                  p.SaveBTN.PerformClick()
                              End Sub)
         Assert.StartsWith(Chr(1), Dat(Policies, "Office policy"))
+        Assert.EndsWith(vbCrLf & lines, Dat(Policies, "Office policy"))
 
         Dim asked = 0
         Dim shown = Dialogs.WhileShowing(Sub()

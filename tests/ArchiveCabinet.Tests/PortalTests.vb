@@ -40,7 +40,7 @@ Public Class PortalTests
         File.WriteAllText(Path.Combine(portal, "accounts.xml"),
             "<Accounts><Account Number='1001' Domain='harbortax' SpaceMB='100' MaxFileKB='10240' ExcludedExts='mp3' ClientFolders='From Preparer,To Preparer'>" &
             "<Preparer Login='jdoe' Password='pw1001' Folder='From Preparer'/></Account><Account Number='1002' Domain='/NONE/'/></Accounts>")
-        For Each f In {"Public/Forms/Checklist.txt", "Private/Staff/Hours.txt"}
+        For Each f In {"Public/Forms/Checklist.txt", "Private/Staff/Hours"}
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(portal, "harbortax", f)))
             File.WriteAllText(Path.Combine(portal, "harbortax", f), f)
         Next
@@ -232,7 +232,8 @@ Public Class PortalTests
     End Sub
 
     ' Download a client's files, and a public and a private file, into the selected
-    ' folder; the saved login logs in on its own.
+    ' folder; the saved login logs in on its own. A name already there without an extension
+    ' gets (0).
     <Fact>
     Public Sub DownloadClientPublicAndPrivateFiles()
         ClickLogIn(Typing("jdoe", "pw1001"))
@@ -255,6 +256,7 @@ Public Class PortalTests
         Dim here = Path.Combine(cab.Data, "CLIENTS", "A", "Adams, Ann (1234)", "Tax", "2014")
         Assert.Equal("receipts", File.ReadAllText(Path.Combine(here, "Receipts.txt")))
 
+        File.WriteAllText(Path.Combine(here, "Hours"), "kept")
         For Each kind In {"Public\Forms", "Private\Staff"}
             Dim menu = If(kind.StartsWith("Public"), ddm.PublicDownloadTSMI, ddm.PrivateDownloadTSMI)
             Run(Sub() menu.PerformClick(),
@@ -271,7 +273,7 @@ Public Class PortalTests
                 End Sub)
         Next
         Assert.Equal("Public/Forms/Checklist.txt", File.ReadAllText(Path.Combine(here, "Checklist.txt")))
-        Assert.Equal("Private/Staff/Hours.txt", File.ReadAllText(Path.Combine(here, "Hours.txt")))
+        Assert.Equal("Private/Staff/Hours", File.ReadAllText(Path.Combine(here, "Hours(0)")))
     End Sub
 
     ' The web portal opens in the browser at the account's domain; an account without a

@@ -24,11 +24,13 @@ Public Class TreeTests
         Assert.Equal("W-2 from Acme Corp", rows("W-2 Acme Corp")(3))
         Assert.Equal("Signed .pdf File", rows("Form 8879 signed")(1))
         Assert.Equal(File.GetLastWriteTime(rows("W-2 Acme Corp")(5)).ToString(), rows("W-2 Acme Corp")(2))
-        ' A name shorter than a link file's "DLF" ending is listed too.
+        ' A name shorter than a link file's "DLF" ending is listed too, and so is an empty link file.
         File.WriteAllText(Path.Combine(cab.Data, "CLIENTS", "B", "Baker, Bob (4444)", "Tax", "2014", "W2"), "")
+        File.WriteAllText(Path.Combine(cab.Data, "CLIENTS", "B", "Baker, Bob (4444)", "Tax", "2014", "Empty.DLF"), "")
         cab.Node(ddm, "CLIENTS\B\Baker, Bob (4444)\Tax\2014")
         Assert.Contains(ddm.DdmListView1.Items.Cast(Of ListViewItem)(), Function(i) i.Text = "Return copy" AndAlso i.SubItems(1).Text = "Encrypted .pdf File")
         Assert.Contains(ddm.DdmListView1.Items.Cast(Of ListViewItem)(), Function(i) i.Text = "W2")
+        Assert.Contains(ddm.DdmListView1.Items.Cast(Of ListViewItem)(), Function(i) i.Text = "Empty" AndAlso i.SubItems(1).Text = "Linked -  File")
     End Sub
 
     ' A cabinet (toolbar), a drawer (Setup menu) and a folder (tree menu) each make their

@@ -41,7 +41,7 @@ Public Class UpdateTests
     End Function
 
     ' The notes of SERVPACK\NOTES are listed (name and release date); Automatic starts
-    ' DDMAUUP.EXE SHOW.
+    ' DDMAUUP.EXE SHOW. Without that folder (no service pack yet) the list is empty.
     <Fact>
     Public Sub UpdateManagerListsNotesAndStartsTheAutomaticUpdater()
         Dim auto = Copy("DDMAUUP.EXE")
@@ -51,6 +51,10 @@ Public Class UpdateTests
             Assert.Equal({"DDM 2014.1", "01/15/2015"}, {note.Text, note.SubItems(1).Text})
             m.Automatic.PerformClick()
             Assert.True(Ran(auto, "SHOW"), "DDMAUUP.EXE SHOW was not started")
+            Directory.Delete(Path.Combine(cab.Prog, "SERVPACK", "NOTES"), True)
+            Using none As New UpdateManager()
+                Assert.Empty(none.UpdateNotes.Items)
+            End Using
         End Using
     End Sub
 

@@ -143,4 +143,19 @@ Public Class ArchiveTests
         Assert.True(File.Exists(Path.Combine(archive, "11", "a.txt")))
         Assert.False(Directory.Exists(Path.Combine(archive, "12")))
     End Sub
+
+    ' A copy that fails (a file holds the client's archive folder name) is reported as failed.
+    <Fact>
+    Public Sub FailedCopyIsReported()
+        Dim client = ClientNode(13, "Dunn (00013)")
+        File.WriteAllText(Path.Combine(CStr(client.Tag), "c.txt"), "c")
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(MapArchive(13)).FullName, "13"), "a file")
+        Dim tree As New TreeView
+        tree.Nodes.Add(client)
+        Using dlg As New Global.FENMEDEX.FENMEDEX(tree.Nodes)
+            dlg.Show()
+            RunArchive(dlg)
+            Assert.StartsWith("Archiving: 1 of: 1" & vbNewLine & "Process Failed: ", dlg.ProgressLBL.Text)
+        End Using
+    End Sub
 End Class

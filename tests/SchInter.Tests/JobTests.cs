@@ -113,6 +113,17 @@ namespace SchInter.Tests
             Assert.Equal("Jones, Mary||Jones, Mary notes||Branch||1400||03182027||90!!\r\n", Output(".DWN"));
         }
 
+        // A calendar Outlook cannot read gives the error line, not an empty result.
+        [Fact]
+        public void ReadOutlook_WritesOutlooksError()
+        {
+            OutlookAppointment("a", "Damaged", "not a date", "2027-03-18T15:30:00");
+
+            Run("2", "2", "", "", "", "0000", "03012027", "0000", "03312027", "", "", belritecUser);
+
+            Assert.StartsWith("*ERROR: ", Output(".DWN"));
+        }
+
         [Fact]
         public void ListCalendars_WritesTitleAndIdOfEachOwnCalendar()
         {

@@ -213,7 +213,7 @@ Public Class PortalTests
     End Sub
 
     ' A client's files, and a public and a private file, come down into the selected
-    ' folder, logged in already (a name already there gets (0)).
+    ' folder, logged in already (a name already there gets (0), one without an extension too).
     <Fact>
     Public Sub DownloadClientPublicAndPrivateFiles()
         ClickLogIn(Typing("pat", "pw200"))
@@ -221,11 +221,12 @@ Public Class PortalTests
         Application.DoEvents()
         Dim client = ddm.DdmTree1.selectedClientFolder
         File.WriteAllText(Path.Combine(portal, "accounts.xml"), File.ReadAllText(Path.Combine(portal, "accounts.xml")).Replace("</Account>", "<Client ID='1' Portal='" & client & "'/></Account>"))
-        For Each f In {"Users/Clients/" & client & "/To Preparer/W2.pdf", "Public/Forms/Checklist.txt", "Private/Staff/Hours.txt"}
+        For Each f In {"Users/Clients/" & client & "/To Preparer/W2.pdf", "Public/Forms/Checklist.txt", "Private/Staff/Hours"}
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(portal, "harbortax", f)))
             File.WriteAllText(Path.Combine(portal, "harbortax", f), f)
         Next
         Dim here = ddm.DdmTree1.getPathFromNode(ddm.DdmTree1.SelectedNode)
+        File.WriteAllText(Path.Combine(here, "Hours"), "kept")
         For Each menu In {ddm.ClientDownloadTSMI, ddm.PublicDownloadTSMI, ddm.PrivateDownloadTSMI}
             Run(Sub() menu.PerformClick(),
                 Sub(d)
@@ -243,7 +244,7 @@ Public Class PortalTests
         Next
         Assert.Equal("Users/Clients/" & client & "/To Preparer/W2.pdf", File.ReadAllText(Path.Combine(here, "W2(0).pdf")))
         Assert.Equal("Public/Forms/Checklist.txt", File.ReadAllText(Path.Combine(here, "Checklist.txt")))
-        Assert.Equal("Private/Staff/Hours.txt", File.ReadAllText(Path.Combine(here, "Hours.txt")))
+        Assert.Equal("Private/Staff/Hours", File.ReadAllText(Path.Combine(here, "Hours(0)")))
     End Sub
 
     ' The web portal opens in the browser at the account's domain; an account without a
