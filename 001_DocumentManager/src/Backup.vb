@@ -79,10 +79,11 @@ Public Class Backup
     End Sub
 
     Private Sub CloseBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseBTN.Click
-        ' While a job runs this button reads "&Cancel". Only BackgroundWorker1 receives the cancel
-        ' request.
+        ' While a job runs this button reads "&Cancel". The backup and the restore worker both
+        ' receive the cancel request.
         If CloseBTN.Text = "&Cancel" Then
             BackgroundWorker1.CancelAsync()
+            BackgroundWorker2.CancelAsync()
         Else
             ' The location is saved only through this button, or Esc, which is the form's
             ' CancelButton. Closing the window another way does not write it.
@@ -690,13 +691,14 @@ Public Class Backup
                     My.Computer.FileSystem.CopyFile(sourcePath, destPath, True)
 
                 Catch ex As Exception
-                    ' A cancellation ends the restore. Any other per-file error is ignored and
-                    ' that file is skipped.
+                    ' A cancellation ends the restore. Any other per-file error ends it too, and
+                    ' RunWorkerCompleted shows it.
                     If ex.GetType.Equals(New OperationCanceledException().GetType) Then
                         e.Result = result
                         e.Cancel = True
                         Exit Sub
                     End If
+                    Throw
                 End Try
             Next
         Next

@@ -255,7 +255,7 @@ Public Class DDMTree
             AddDirectories2(generalNode)
         End If
 
-        If IsNothing(SelectedNode) Then SelectedNode = Nodes.Item(0)
+        If IsNothing(SelectedNode) AndAlso Nodes.Count > 0 Then SelectedNode = Nodes.Item(0)
 
         ResumeLayout()
         EndUpdate()
@@ -334,6 +334,11 @@ Public Class DDMTree
         End If
     End Sub
     Private Sub backgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        ' A folder that cannot be read ends the search, and its error is shown.
+        If e.Error IsNot Nothing Then
+            MsgBox("Search Failed: " & e.Error.Message, MsgBoxStyle.Critical, "Search")
+            Exit Sub
+        End If
         ' Completion is announced only when nothing matched and the search ran to the end. A
         ' cancelled search stays silent.
         If UBound(foundFolders) = -1 And e.Cancelled = False Then

@@ -105,7 +105,8 @@ Public Class DisplayProperties
         Else
             statusNUM = StatusCombo.SelectedIndex
         End If
-        descriptionJustSaved(CInt(lineCounter)) = "Description, """ & DescRTB.Text & """, """ & statusNUM.ToString & """"
+        ' The record is read back with Input, which has no escape for a quote or a line break.
+        descriptionJustSaved(CInt(lineCounter)) = "Description, """ & DescRTB.Text.Replace("""", "'").Replace(vbCr, "").Replace(vbLf, " ") & """, """ & statusNUM.ToString & """"
         filenum = FreeFile()
         FileOpen(CInt(filenum), fileToload, OpenMode.Output, OpenAccess.Default, OpenShare.LockWrite)
         For lineIndex = 0 To UBound(descriptionJustSaved)

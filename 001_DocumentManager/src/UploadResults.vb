@@ -19,8 +19,10 @@ Public Class UploadData
         spaceTotal = totalSpace
         domainName = UsersDomain
     End Sub
-    Public Sub AddFile(ByVal fname As String)
+    ' The first reply that is not "OK" becomes the result.
+    Public Sub AddFile(ByVal fname As String, ByVal reply As String)
         fileName.Add(fname)
+        If successOrNot = "OK" Then successOrNot = reply
     End Sub
     ReadOnly Property Status() As String
         Get

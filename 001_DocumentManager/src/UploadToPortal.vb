@@ -254,7 +254,7 @@ Public Class UploadToPortal
             If IsNothing(UD) Then
                 UD = New UploadData(uploadRetVal, selectedFileName, uploadPath, 1)
             Else
-                UD.AddFile(selectedFileName)
+                UD.AddFile(selectedFileName, uploadRetVal)
             End If
         Next
         Return UD

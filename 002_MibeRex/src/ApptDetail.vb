@@ -283,7 +283,7 @@ Public Class ApptDetail
         LoadNewAppt(p1)
         Me.StartPosition = FormStartPosition.CenterScreen
 
-        PrepsLB.SelectedItem = mainWindow.SelectedPrepCMB.Items.IndexOf(PrepName.ToLower)
+        PrepsLB.SelectedIndex = mainWindow.SelectedPrepCMB.Items.IndexOf(PrepName.ToLower)
         IDTXT.Text = SSNum
         ' The constructor holds bOnLoad True, so TextChanged on IDTXT did not load the return
         ' data; it is loaded explicitly here, without the prompt.
@@ -1360,9 +1360,8 @@ Public Class ApptDetail
                     If loItem.ItemCount = ItemCount Then
                         ApptDateDTP.Text = loItem.StartTime.ToShortDateString
                         StartTimeDTP.Value = loItem.StartTime
-                        ' The end time uses the duration table directly, so ApptDuration must be 0
-                        ' to 13 here.
-                        EndTimeDTP.Value = loItem.StartTime.AddMinutes(iApptDurationMinutes(mainWindow.settings.ApptDuration))
+                        ' A negative ApptDuration falls back to entry 2 (15 minutes), as in LoadNewAppt.
+                        EndTimeDTP.Value = loItem.StartTime.AddMinutes(iApptDurationMinutes(If(mainWindow.settings.ApptDuration >= 0, mainWindow.settings.ApptDuration, 2)))
                         PrepsLB.SelectedItems.Clear()
                         preparer = (loItem.Preparer)
                         ' Preparer names are lowercased before lookup, so list entries must be

@@ -204,7 +204,7 @@ Module findNext
                 Next
 
                 Dim bDurationsOk As Boolean = False
-                Dim indexAhead As Integer = iApptDurationIndex(mainWindow.settings.ApptDuration)
+                Dim indexAhead As Integer = iApptDurationIndex(If(mainWindow.settings.ApptDuration >= 0, mainWindow.settings.ApptDuration, 2))
                 For i As Integer = 0 To PrepTimeSlots.Count - 1
                     Dim sChkDateEnd As Date
 

@@ -333,6 +333,11 @@ Partial Public Class DDMTree
     End Sub
 
     Private Sub backgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        ' A folder that cannot be read ends the search, and its error is shown.
+        If e.Error IsNot Nothing Then
+            MsgBox("Search Failed: " & e.Error.Message, MsgBoxStyle.Critical, "Search")
+            Exit Sub
+        End If
         ' The message appears only when the search finished uncancelled with no match at all.
         If UBound(foundFolders) = -1 And e.Cancelled = False Then
             MsgBox("Finished Searching.", MsgBoxStyle.Information, "Search")

@@ -103,7 +103,8 @@ Public Class DisplayProperties
         Else
             Status = StatusCombo.SelectedIndex
         End If
-        loadstring(cnt) = "Description, """ & DescRTB.Text & """, """ & Status.ToString & """"
+        ' The record is read back with Input, which has no escape for a quote or a line break.
+        loadstring(cnt) = "Description, """ & DescRTB.Text.Replace("""", "'").Replace(vbCr, "").Replace(vbLf, " ") & """, """ & Status.ToString & """"
         filenum = FreeFile()
         FileOpen(filenum, origfile, OpenMode.Output, , OpenShare.LockWrite)
         For n = 0 To UBound(loadstring)

@@ -40,6 +40,10 @@ Public Class GWDownload
         Dim cnt As Integer
         cnt = 0
         For Each checked As ListViewItem In checkedlvi
+            If BackgroundWorker1.CancellationPending Then
+                e.Cancel = True
+                Exit Sub
+            End If
             Dim newjob As DorteMex.DorteMex.job = New DorteMex.DorteMex.job()
             newjob.id = checked.SubItems(0).Text
 
@@ -325,6 +329,7 @@ Public Class GWDownload
 
     Public Delegate Function UpdateDelegate() As Object
     Private Sub CancelBTN_Click(sender As Object, e As EventArgs) Handles CancelBTN.Click
-
+        ' The worker checks CancellationPending between jobs, so a download already running still finishes.
+        BackgroundWorker1.CancelAsync()
     End Sub
 End Class

@@ -71,7 +71,7 @@ Public Class TypePassword
 #Region "-Pdf Funcitons--"
 
     Private Shared Sub xlsHasPass(ByVal fileToProtect As String, ByRef retval As Integer)
-        Dim xlsApp As Excel.Application
+        Dim xlsApp As Excel.Application = Nothing
         Dim objworkbooks1 As Excel.Workbook = Nothing
         Try
             Dim appGuid As New Guid("00024500-0000-0000-C000-000000000046")
@@ -87,11 +87,13 @@ Public Class TypePassword
             If Err.Number() = 1004 Then
                 retval = -1
             End If
+        Finally
+            If xlsApp IsNot Nothing Then xlsApp.Quit()
         End Try
     End Sub
 
     Private Shared Sub docHasPass(ByVal fileToProtect As String, ByRef retval As Integer)
-        Dim app As Word.Application
+        Dim app As Word.Application = Nothing
         Dim objdoc As Word.Document = Nothing
         Try
             Dim appGuid As New Guid("000209FF-0000-0000-C000-000000000046")
@@ -106,6 +108,8 @@ Public Class TypePassword
             If Err.Number() = 5408 Then
                 retval = -1
             End If
+        Finally
+            If app IsNot Nothing Then app.Quit()
         End Try
     End Sub
 
@@ -263,12 +267,12 @@ Public Class TypePassword
 
         FileCopy(fileName, cpFile)
         FileCopy(fileName, cpFile1)
+        Dim word As Word.Application = Nothing
 
         Try
             Kill(fileName)
             Dim appGuid As New Guid("000209FF-0000-0000-C000-000000000046")
             'Early binding for Word1997-2016
-            Dim word As Word.Application
             word = New Word.Application() ' no COM activation by CLSID on Mono (it aborts): the interop class
 
             Dim objdoc As Word.Document = Nothing
@@ -293,6 +297,7 @@ Public Class TypePassword
             objdoc.Close()
 
             objdoc = Nothing
+            word.Quit()
             word = Nothing
             Kill(cpFile)
             Kill(cpFile1)
@@ -318,6 +323,8 @@ Public Class TypePassword
             End Try
 
             Return False
+        Finally
+            If word IsNot Nothing Then word.Quit()
         End Try
 
     End Function
@@ -328,6 +335,7 @@ Public Class TypePassword
 
         Dim cpFile As String = System.IO.Path.GetTempFileName()
         Dim cpFile1 As String = System.IO.Path.GetTempFileName()
+        Dim xls As Excel.Application = Nothing
 
         Try
             FileCopy(fileName, cpFile)
@@ -336,7 +344,6 @@ Public Class TypePassword
             Kill(fileName)
             Dim appGuid As New Guid("00024500-0000-0000-C000-000000000046")
             'Early binding for Excel1997-2016
-            Dim xls As Excel.Application
             xls = New Excel.Application() ' no COM activation by CLSID on Mono (it aborts): the interop class
 
             Dim wb As Excel.Workbook = Nothing
@@ -383,6 +390,8 @@ Public Class TypePassword
             End Try
 
             Return False
+        Finally
+            If xls IsNot Nothing Then xls.Quit()
         End Try
 
     End Function

@@ -482,6 +482,8 @@ skiptocomponent:
         If calledEx = 1 Or calledEx = 2 Then
             calledExternal = calledEx
             GetGlobals()
+            ' GetGlobals sets 999 when the settings are missing, and the window is closed by then.
+            If calledExternal = 999 Then Return 0
         End If
 
         Dim msg As String = ""

@@ -3,7 +3,8 @@ Public Class UploadData
     Dim resultStatus As Long
     Dim fileName As New ArrayList
     ''' <summary>
-    ''' The first uploaded name seeds the file list; AddFile appends any further names.
+    ''' The first uploaded name seeds the file list; AddFile appends any further names, and the
+    ''' first reply that is not "OK" becomes the result.
     ''' </summary>
     Public Sub New(ByVal SuccessMessage As String, ByVal FileUploadedName As String, ByVal locationOnServer As String, ByVal lResult As Long)
         successOrNot = SuccessMessage
@@ -17,8 +18,9 @@ Public Class UploadData
         spaceTotal = totalSpace
         domainName = UsersDomain
     End Sub
-    Public Sub AddFile(ByVal fname As String)
+    Public Sub AddFile(ByVal fname As String, ByVal reply As String)
         fileName.Add(fname)
+        If successOrNot = "OK" Then successOrNot = reply
     End Sub
     Public ReadOnly Property Status() As String
         Get
@@ -41,18 +43,19 @@ Public Class UploadData
         End Get
     End Property
     ''' <summary>
-    ''' Sizes arrive as megabyte counts. Reading this rewrites the stored field with unit text, e.g.
-    ''' 1536 becomes "1.5GB" and 512 becomes "512MB", so PercentAvailable must be read first.
+    ''' Sizes arrive as megabyte counts and are shown with unit text, e.g. 1536 gives "1.5GB" and
+    ''' 512 gives "512MB".
     ''' </summary>
     Public ReadOnly Property FreeSpace() As String
         Get
             Dim lFreeSpace As Double = Val(spaceRemaining)
+            Dim shown As String
             If lFreeSpace / 1024 > 1 Then
-                spaceRemaining = Math.Round(lFreeSpace / 1024, 2).ToString & "GB"
+                shown = Math.Round(lFreeSpace / 1024, 2).ToString & "GB"
             Else
-                spaceRemaining &= "MB"
+                shown = spaceRemaining & "MB"
             End If
-            Return spaceRemaining
+            Return shown
         End Get
     End Property
     ''' <summary>
@@ -67,17 +70,18 @@ Public Class UploadData
         End Get
     End Property
     ''' <summary>
-    ''' Same formatting and field rewrite as FreeSpace.
+    ''' Same formatting as FreeSpace.
     ''' </summary>
     Public ReadOnly Property TotalSpace() As String
         Get
             Dim lTotalSpace As Double = Val(spaceTotal)
+            Dim shown As String
             If lTotalSpace / 1024 > 1 Then
-                spaceTotal = Math.Round(lTotalSpace / 1024, 2).ToString & "GB"
+                shown = Math.Round(lTotalSpace / 1024, 2).ToString & "GB"
             Else
-                spaceTotal &= "MB"
+                shown = spaceTotal & "MB"
             End If
-            Return spaceTotal
+            Return shown
         End Get
     End Property
     Public ReadOnly Property Domain() As String

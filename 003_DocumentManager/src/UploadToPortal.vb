@@ -348,7 +348,7 @@ Public Class UploadToPortal
             If IsNothing(uploadInfo) Then
                 uploadInfo = New UploadData(uploadString, fileName, uploadPath, 1)
             Else
-                uploadInfo.AddFile(fileName)
+                uploadInfo.AddFile(fileName, uploadString)
             End If
         Next
 

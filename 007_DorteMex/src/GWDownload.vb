@@ -52,6 +52,10 @@ Public Class GWDownload
         Dim folderPath As String
 
         For Each job In checkedlvi
+            If BackgroundWorker1.CancellationPending Then
+                e.Cancel = True
+                Exit Sub
+            End If
             Dim GWJob As New DorteMex.job
             GWJob.id = job.SubItems(0).Text
 
@@ -69,6 +73,11 @@ Public Class GWDownload
                         clientId = clientId.Substring(0, InStr(clientId, " "))
                     End If
                     clientId = clientId.Trim
+                    ' A cancelled window is closed by now, and Invoke would fail on it.
+                    If BackgroundWorker1.CancellationPending Then
+                        e.Cancel = True
+                        Exit Sub
+                    End If
                     Invoke(New getPathDel(AddressOf setTargetDIR), clientId)
                     If gTargetdir <> "" Then
                         gTargetdir = Path.Combine(gTargetdir, "DorteMex")
@@ -357,7 +366,8 @@ Public Class GWDownload
     End Function
 
     Private Sub CancelBTN_Click(sender As System.Object, e As System.EventArgs) Handles CancelBTN.Click
-
+        ' The worker checks CancellationPending between jobs, so a download already running still finishes.
+        BackgroundWorker1.CancelAsync()
     End Sub
 
     Public Shared Function decryptSSN(encSSN As String) As String

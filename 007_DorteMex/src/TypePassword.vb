@@ -64,8 +64,9 @@ Public Class TypePassword
     End Function
 
     Private Shared Sub xlsHasPass(ByVal fileToProtect As String, ByRef retval As Integer)
+        Dim xlsApp As Excel.Application = Nothing
         Try
-            Dim xlsApp As New Excel.Application
+            xlsApp = New Excel.Application
             Dim xlsWkBk As Excel.Workbook
             ' Opens read-only with a fixed password. Error 1004 marks the workbook as protected; a
             ' successful open marks it as unprotected.
@@ -77,12 +78,15 @@ Public Class TypePassword
             If Err.Number = 1004 Then
                 retval = -1
             End If
+        Finally
+            If xlsApp IsNot Nothing Then xlsApp.Quit()
         End Try
     End Sub
 
     Private Shared Sub docHasPass(ByVal fileToProtect As String, ByRef retval As Integer)
+        Dim wordApp As Word.Application = Nothing
         Try
-            Dim wordApp As New Word.Application
+            wordApp = New Word.Application
             Dim wdDoc As Word.Document
             ' Opens read-only with a fixed password. Error 5408 marks the document as protected; a
             ' successful open marks it as unprotected.
@@ -93,6 +97,8 @@ Public Class TypePassword
             If Err.Number = 5408 Then
                 retval = -1
             End If
+        Finally
+            If wordApp IsNot Nothing Then wordApp.Quit()
         End Try
     End Sub
 
@@ -201,7 +207,7 @@ Public Class TypePassword
         FileSystem.FileCopy(fileName, tempEncr)
         FileSystem.FileCopy(fileName, _tempEncr)
 
-        Dim wordApplication As Word.Application
+        Dim wordApplication As Word.Application = Nothing
         Dim thisDoc As Word.Document
         Try
             FileSystem.Kill(fileName)
@@ -227,6 +233,7 @@ Public Class TypePassword
             thisDoc.SaveAs(fileName, Type.Missing, Type.Missing, setPass)
             thisDoc.Close()
             thisDoc = Nothing
+            wordApplication.Quit()
             wordApplication = Nothing
             FileSystem.Kill(tempEncr)
             FileSystem.Kill(_tempEncr)
@@ -252,6 +259,8 @@ Public Class TypePassword
             Catch
             End Try
             Return False
+        Finally
+            If wordApplication IsNot Nothing Then wordApplication.Quit()
         End Try
 
     End Function
@@ -261,6 +270,7 @@ Public Class TypePassword
 
         tempEncr = System.IO.Path.GetTempFileName
         _tempEncr = System.IO.Path.GetTempFileName
+        Dim xlsApp As Excel.Application = Nothing
 
         Try
 
@@ -268,7 +278,7 @@ Public Class TypePassword
             FileSystem.FileCopy(fileName, _tempEncr)
             FileSystem.Kill(fileName)
 
-            Dim xlsApp As New Excel.Application
+            xlsApp = New Excel.Application
             Dim xlsWkBk As Excel.Workbook
             Try
                 ' Read-only open of the copy; error 1004 is taken as a wrong old password.
@@ -309,6 +319,8 @@ Public Class TypePassword
             Catch
             End Try
             Return False
+        Finally
+            If xlsApp IsNot Nothing Then xlsApp.Quit()
         End Try
     End Function
 

@@ -1,11 +1,15 @@
 ' Stand-in for the Word host program (Microsoft.Office.Interop.Word), the members the suite calls:
-' open a document (with its password), add a new one, save it (with a password, or none), close.
+' open a document (with its password), add a new one, save it (with a password, or none), close,
+' quit.
 ' A wrong password raises Word's error 5408, as the callers expect. File form: OfficeFile.vb.
 Namespace Word
 
     Public Class Application
         Public Property Visible As Boolean
         Public ReadOnly Property Documents As New Documents()
+
+        Public Sub Quit()
+        End Sub
     End Class
 
     Public Class Documents

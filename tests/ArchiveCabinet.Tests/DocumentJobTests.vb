@@ -190,12 +190,13 @@ Public Class DocumentJobTests
                                  log = p.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
                                  Assert.Equal("W-2 from Acme Corp", p.DescRTB.Text)
                                  p.StatusCombo.Items.Add("")
-                                 p.DescRTB.Text = "Corrected W-2"
+                                 p.DescRTB.Text = "Corrected ""W-2""" & vbLf & "from Acme"
                                  p.OKButton.PerformClick()
                              End Sub)
         Assert.Equal({"New File"}, log)
-        Assert.StartsWith("Description, ""Corrected W-2"", ""0""", Dat(Adams, "W-2 Acme Corp"))
-        Assert.Equal("Corrected W-2", Pick("W-2 Acme Corp").SubItems(3).Text)
+        ' A quote or a line break would end the record early, so they are written as ' and a space.
+        Assert.StartsWith("Description, ""Corrected 'W-2' from Acme"", ""0""", Dat(Adams, "W-2 Acme Corp"))
+        Assert.Equal("Corrected 'W-2' from Acme", Pick("W-2 Acme Corp").SubItems(3).Text)
 
         ' An empty .dat gets the description as its first line.
         File.WriteAllText(Path.Combine(Folder(Adams), "1099-B Brokerage.dat"), "")

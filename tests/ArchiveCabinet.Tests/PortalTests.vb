@@ -200,7 +200,8 @@ Public Class PortalTests
         Assert.False(File.Exists(Path.Combine(clientDir, "From Preparer", "memo.mp3")))
     End Sub
 
-    ' Upload to a public folder (after the warning) and to a private one.
+    ' Upload to a public folder (after the warning) and to a private one; with under a tenth of
+    ' the portal's space left the result warns.
     <Fact>
     Public Sub UploadToPublicAndPrivateFolders()
         ClickLogIn(Typing("jdoe", "pw1001"))
@@ -219,16 +220,27 @@ Public Class PortalTests
         Assert.Contains("Public Folders", seen)
         Assert.True(File.Exists(Path.Combine(portal, "harbortax", "Public", "Forms", "1099-B Brokerage.pdf")))
 
+        File.WriteAllText(Path.Combine(portal, "accounts.xml"), File.ReadAllText(Path.Combine(portal, "accounts.xml")).Replace("SpaceMB='100'", "SpaceMB='1100'"))
+        Using used As New FileStream(Path.Combine(portal, "harbortax", "Private", "archive.bin"), FileMode.Create)
+            used.SetLength(1000L * 1024 * 1024)   ' sparse: 99 MB of 1100 are left
+        End Using
+        Dim size = "", warned = False
         Run(Sub() ddm.PrivateUploadTSMI.PerformClick(),
             Sub(d)
                 If TypeOf d Is PortalPrivateFolders Then
                     Pick(DirectCast(d, PortalPrivateFolders).FoldersTVW, "Private\Staff")
                     DirectCast(d, PortalPrivateFolders).UploadBTN.PerformClick()
+                ElseIf TypeOf d Is UploadResult Then
+                    size = DirectCast(d, UploadResult).SizeLBL.Text
+                    warned = DirectCast(d, UploadResult).SpaceWarningLBL.Visible
+                    d.Close()
                 Else
                     d.Close()
                 End If
             End Sub)
         Assert.True(File.Exists(Path.Combine(portal, "harbortax", "Private", "Staff", "1099-B Brokerage.pdf")))
+        Assert.Equal("99MB of 1.07GB available.", size)
+        Assert.True(warned)
     End Sub
 
     ' Download a client's files, and a public and a private file, into the selected

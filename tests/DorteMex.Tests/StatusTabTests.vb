@@ -76,6 +76,23 @@ Public Class StatusTabTests
         Assert.True(File.Exists(import))
     End Sub
 
+    ' Cancel closes the download window and stops the download, with no error for the job in hand.
+    <Fact>
+    Public Sub CancelStopsTheDownloadBeforeTheNextJob()
+        host.BuyTokens(2)
+        Dim f = host.Start()
+        SubmitTabTests.SubmitJob(host, f)
+        SubmitTabTests.SubmitJob(host, f)
+        f.TabControl1.SelectedTab = f.StatusPAGE
+        Refresh(f)
+        Assert.Equal(2, f.JobsLVW.Items.Count)
+        Dim dlg As New GWDownload(f.JobsLVW.Items.Cast(Of ListViewItem).ToArray(), host.Login, "svc" & host.Acct)
+        AddHandler dlg.Shown, Sub() dlg.CancelBTN.PerformClick()
+        dlg.ShowDialog()
+        Assert.Empty(Dialogs.WhileShowing(Sub() Pump(Function() Not dlg.BackgroundWorker1.IsBusy), Sub(d) d.Close()))
+        Assert.True(dlg.downloaded.Length < 2, String.Join(" ", dlg.downloaded))
+    End Sub
+
     ' A trades-only result comes as TradeSheet.xls: it is turned into CSV beside it and copied to IMPORT.
     <Fact>
     Public Sub ATradeSheetIsConvertedToCsvAndCopiedToImport()

@@ -3,13 +3,17 @@ Imports MibeRex
 ''' <summary>Find the next free slot from the appointment dialog (the preparer's .dsh schedule).</summary>
 Public Class FindNextTests
     ' The quick list offers pat's openings from now on; picking the first puts its date and
-    ' start time in the appointment, with the default length (settings.ApptDuration) after it.
-    <Fact>
-    Public Sub PickingAnOpeningFromTheQuickListFillsTheAppointment()
+    ' start time in the appointment, with the default length (settings.ApptDuration) after it,
+    ' 15 minutes for a length below 0.
+    <Theory>
+    <InlineData(2)>
+    <InlineData(-1)>
+    Public Sub PickingAnOpeningFromTheQuickListFillsTheAppointment(length As Integer)
         Dim s As New Sched()
         Dim f = s.Open({"pat", "START"})
         Dim first As Date, count As Integer, got As Date(), done As Boolean
         Try
+            f.settings.ApptDuration = length
             Dim seen = Sched.Answering(Sub() f.NewApptBTN.PerformClick(),
                             Sub(d)
                                 Dim q = TryCast(d, FrmFindAvailableAppt)
@@ -38,7 +42,7 @@ Public Class FindNextTests
             Assert.True(count > 0 AndAlso first > Now)
             Assert.Equal(first.Date, got(0))
             Assert.Equal(first.TimeOfDay, got(1).TimeOfDay)
-            Assert.Equal(first.AddMinutes({5, 10, 15, 20, 25, 30, 35, 40, 45, 50, 55, 60, 75, 90}(f.settings.ApptDuration)).TimeOfDay, got(2).TimeOfDay)
+            Assert.Equal(first.AddMinutes(15).TimeOfDay, got(2).TimeOfDay)
         Finally
             Sched.Close(f)
         End Try

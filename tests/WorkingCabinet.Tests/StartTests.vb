@@ -16,8 +16,8 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Without arguments the paths come from ..\cf\Config.14; without it the program says the tax
-    ' software is not set up and closes.
+    ' Without arguments the paths come from ..\cf\Config.14; without it, or without the index
+    ' and the General folder, the program says the tax software is not set up and closes.
     <Fact>
     Public Sub NoArgumentsReadsConfigOrCloses()
         Dim tax As New Tax()
@@ -28,6 +28,13 @@ Public Class StartTests
         File.Delete(Path.Combine(tax.Root, "cf", "Config.14"))
         Using f = tax.Open({})
             Assert.Equal({"Setup Error"}, tax.Seen)
+            Assert.False(f.Visible)
+        End Using
+        Dim bare As New Tax()
+        File.Delete(Path.Combine(bare.Dbf, "name14.ndx"))
+        Directory.Delete(Path.Combine(bare.Root, "BELRITEC14", "DDM", "GENERAL"), True)
+        Using f = bare.Open({})
+            Assert.Equal({"Setup Error"}, bare.Seen)
             Assert.False(f.Visible)
         End Using
     End Sub
