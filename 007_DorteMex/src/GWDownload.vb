@@ -366,7 +366,7 @@ Public Class GWDownload
     End Function
 
     Private Sub CancelBTN_Click(sender As System.Object, e As System.EventArgs) Handles CancelBTN.Click
-        ' The worker checks CancellationPending between jobs, so a download already running still finishes.
+        ' The worker checks CancellationPending between jobs and before it saves a job's result.
         BackgroundWorker1.CancelAsync()
     End Sub
 
