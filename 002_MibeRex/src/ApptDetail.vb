@@ -283,7 +283,7 @@ Public Class ApptDetail
         LoadNewAppt(p1)
         Me.StartPosition = FormStartPosition.CenterScreen
 
-        PrepsLB.SelectedIndex = mainWindow.SelectedPrepCMB.Items.IndexOf(PrepName.ToLower)
+        PrepsLB.SelectedItem = mainWindow.SelectedPrepCMB.Items.IndexOf(PrepName.ToLower)
         IDTXT.Text = SSNum
         ' The constructor holds bOnLoad True, so TextChanged on IDTXT did not load the return
         ' data; it is loaded explicitly here, without the prompt.

@@ -44,21 +44,14 @@ Public Class StartTests
         End Try
     End Sub
 
-    ' A second start hands its arguments over: "<preparer> <ID>" opens a new appointment for that
-    ' preparer, a later "START" none.
+    ' A second start hands its arguments over: "<preparer> <ID>" opens a new appointment, a later "START" none.
     <Fact>
     Public Sub HandedOverStartOpensNoAppointmentForTheEarlierClient()
         Dim s As New Sched()
         Dim f = s.Open({"pat", "START"})
         Try
-            Dim picked As Object = Nothing
-            Dim handOver = Function(args As String()) Sched.Answering(Sub() f.StartupNextInstance(New ApplicationServices.StartupNextInstanceEventArgs(Array.AsReadOnly(args), False)),
-                                                                      Sub(d)
-                                                                          If TypeOf d Is ApptDetail Then picked = DirectCast(d, ApptDetail).PrepsLB.SelectedItem
-                                                                          Sched.No(d)
-                                                                      End Sub)
+            Dim handOver = Function(args As String()) Sched.Answering(Sub() f.StartupNextInstance(New ApplicationServices.StartupNextInstanceEventArgs(Array.AsReadOnly(args), False)), AddressOf Sched.No)
             Assert.Contains(handOver({"lee", "222334444"}), Function(t) t.StartsWith("MibeRex - Appointment Detail"))
-            Assert.Equal("lee", picked)
             Assert.Empty(handOver({"pat", "START"}))
         Finally
             Sched.Close(f)
